@@ -1,0 +1,45 @@
+Imports System.Xml
+
+Public Class Q1_05
+    Inherits Q1Base
+
+    Protected Overrides Function Mark() As Boolean
+        Dim ret As New clsResult
+        Dim tempPath As String = ""
+
+        Try
+            Dim xDoc As New Xml.XmlDocument
+            Dim tbl As Xml.XmlNameTable = xDoc.NameTable
+            Dim xNamespase As New Xml.XmlNamespaceManager(tbl)
+            clsXml.AddNamespace(xNamespase)
+            Dim nodeList As Xml.XmlNodeList
+            Dim xEle As Xml.XmlElement
+            tempPath = clsExcelQuest.WriteExcelXML(_Excel.App)
+            If tempPath.Length > 0 Then
+                ' The path is relative to the folder returned by WriteExcelXML.
+                xDoc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(tempPath, "userCustomization\customUI.xml")))
+                xEle = xDoc.DocumentElement
+                '
+                ' Checking the Customizations.xml file, Save As Command is added to the Quick Access Toolbar
+                '
+                nodeList = xEle.GetElementsByTagName("mso:documentControls")
+                For i As Integer = 0 To nodeList.Item(0).ChildNodes.Count - 1
+                    ' A missing idQ or visible attribute throws and counts as a failure. Values
+                    ' are compared as exact strings.
+                    ret.AddResult(nodeList.Item(0).ChildNodes(0).Attributes("idQ").Value = "mso:FileSaveAs")
+                    ret.AddResult(nodeList.Item(0).ChildNodes(0).Attributes("visible").Value = "true")
+                Next i
+            Else
+                ' Finally still deletes the temp folder before this return.
+                Return False
+            End If
+        Catch ex As Exception
+            ret.AddResult(False)
+        Finally
+            clsExcelQuest.DeleteExcelXML(tempPath)
+        End Try
+
+        Return ret.IsRight
+
+    End Function
+End Class

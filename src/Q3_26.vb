@@ -1,0 +1,81 @@
+Imports Excel = Microsoft.Office.Interop.Excel
+
+Public Class Q3_26
+    Inherits Q3Base
+
+    Protected Overrides Function Mark() As Boolean
+
+        Dim res As New clsResult
+        Dim pathDir = ""
+        Dim bRet As Boolean
+
+        Try
+
+            Dim objXmlDoc = New System.Xml.XmlDocument
+            Dim xmlNT = objXmlDoc.NameTable
+            Dim xmlNS = New System.Xml.XmlNamespaceManager(xmlNT)
+
+            clsXml.AddNamespace(xmlNS)
+
+            bRet = False
+
+            pathDir = clsExcelQuest.WriteExcelXML(_Excel.App)
+
+            ' Returning here skips the interop checks in the second Try. Finally still deletes the
+            ' export.
+            If pathDir.Length <= 0 Then Return False
+            ' This reads the first worksheet part of the exported package, chosen by file name
+            ' rather than by sheet name.
+            objXmlDoc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(pathDir, "xl\worksheets\sheet1.xml")))
+            Dim objElement = objXmlDoc.DocumentElement
+            Dim elementList As System.Xml.XmlNodeList = objElement.GetElementsByTagName("pageSetup")
+
+            For i = 0 To elementList.Item(0).ChildNodes.Count - 1
+                If elementList.Item(0).ChildNodes(i).Attributes("scale").Value = "95" Then
+                    bRet = True
+                Else
+                    bRet = False
+                End If
+                res.AddResult(bRet)
+            Next
+
+        Catch ex As Exception
+            ' A missing pageSetup element or scale attribute lands here as a single False.
+            res.AddResult(False)
+        Finally
+            clsExcelQuest.DeleteExcelXML(pathDir)
+        End Try
+
+        ' This is a separate Try, so the page setup checks through interop still run after an XML
+        ' failure.
+        Try
+
+            Dim targetSheet As Integer
+            targetSheet = Me.findSheetNumber("Sheet1")
+
+            If targetSheet > 0 Then
+
+                Dim targetBook As Excel.Workbook = _Excel.App.ActiveWorkbook
+                Dim targetWorksheet As Excel._Worksheet = targetBook.Sheets(targetSheet)
+
+                Dim targetPageSetter As Excel.PageSetup
+                targetPageSetter = targetWorksheet.PageSetup
+
+                ' Fit to one page tall and one page wide, in portrait.
+                res.AddResult(targetPageSetter.FitToPagesTall = 1)
+                res.AddResult(targetPageSetter.FitToPagesWide = 1)
+                res.AddResult(targetPageSetter.Orientation = Excel.XlPageOrientation.xlPortrait)
+
+            Else
+                res.AddResult(False)
+            End If
+
+        Catch ex As Exception
+            res.AddResult(False)
+        End Try
+
+        Return res.IsRight
+
+    End Function
+
+End Class

@@ -1,0 +1,44 @@
+Imports Microsoft.Office.Interop
+Public Class Q4_38
+    Inherits Q4Base
+
+    Protected Overrides Function Mark() As Boolean
+
+        Dim result As New clsResult()
+        Try
+
+            Dim sheetNumber As Integer = findSheetNumber("団体総合")
+            If 0 < sheetNumber Then
+
+                Dim targetBook As Excel.Workbook = _Excel.App.ActiveWorkbook
+                Dim targetSheet As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber)
+
+
+                If 0 < targetSheet.Shapes.Count Then
+                    ' Every chart on the sheet adds its own results, so all charts must pass.
+                    ' Shapes that are not charts add nothing.
+                    For cnt = 1 To targetSheet.Shapes.Count
+                        'チャートオブジェクト
+                        If targetSheet.Shapes.Item(cnt).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
+                            'ディスプレイされているか
+                            result.AddResult(targetSheet.Shapes.Item(cnt).Visible = Microsoft.Office.Core.MsoTriState.msoTrue)
+                            'グラフ
+                            Dim targetChart As Excel.Chart = CType(targetSheet.Shapes.Item(cnt).OLEFormat.Object, Excel.ChartObject).Chart
+                            'Sheetから選択
+                            result.AddResult(targetChart.PlotBy = Excel.XlRowCol.xlColumns)
+                        End If
+                    Next
+                Else
+                    result.AddResult(False)
+                End If
+            Else
+                result.AddResult(False)
+            End If
+        Catch ex As Exception
+            result.AddResult(False)
+        End Try
+
+        Return result.IsRight
+    End Function
+
+End Class

@@ -1,0 +1,58 @@
+Imports Microsoft.Office.Interop
+Public Class Q4_42
+    Inherits Q4Base
+
+    Protected Overrides Function Mark() As Boolean
+
+        Dim result As New clsResult()
+        Try
+
+            Dim sheetNumber As Integer = findSheetNumber("団体総合")
+            If 0 < sheetNumber Then
+
+                Dim targetBook As Excel.Workbook = _Excel.App.ActiveWorkbook
+                Dim targetSheet As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber)
+
+
+                If 0 < targetSheet.Shapes.Count Then
+                    ' Every chart adds its own results, so each chart must pass.
+                    For cnt = 1 To targetSheet.Shapes.Count
+                        'チャートオブジェクト
+                        If targetSheet.Shapes.Item(cnt).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
+                            'ディスプレイされているか
+                            result.AddResult(targetSheet.Shapes.Item(cnt).Visible = Microsoft.Office.Core.MsoTriState.msoTrue)
+                            'グラフ
+                            Dim targetChart As Excel.Chart = CType(targetSheet.Shapes.Item(cnt).OLEFormat.Object, Excel.ChartObject).Chart
+
+                            ' Only the first series is checked, and labels on other series are
+                            ' ignored.
+                            Dim targetSeries As Excel.Series = CType(targetChart.SeriesCollection(1), Excel.Series)
+                            Dim targetLabel As Excel.DataLabels = CType(targetSeries.DataLabels(), Excel.DataLabels)
+
+
+                            'データラベル
+                            If targetSeries.HasDataLabels Then
+                                ' Type is compared as Integer, and 2 is xlDataLabelsShowValue.
+                                result.AddResult(CInt(targetLabel.Type) = 2) '値
+                                ' Labels must sit at the inside end of each column.
+                                result.AddResult(targetLabel.Position = Excel.XlDataLabelPosition.xlLabelPositionInsideEnd)
+                            Else
+                                result.AddResult(False)
+                            End If
+                        End If
+                    Next
+                Else
+                    result.AddResult(False)
+                End If
+            Else
+                result.AddResult(False)
+            End If
+
+        Catch ex As Exception
+            result.AddResult(False)
+        End Try
+
+        Return result.IsRight
+    End Function
+
+End Class

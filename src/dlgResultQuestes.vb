@@ -1,0 +1,9 @@
+Public Class dlgResultQuestes
+
+    ''' <summary>
+    ''' Load replaces the designer's placeholder title with the application name.
+    ''' </summary>
+    Private Sub dlgInputName_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Me.Text = clsMos.AppConstName
+    End Sub
+End Class
