@@ -206,10 +206,10 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        ''' <summary>Excel takes a style name and gives back a Style; so does this.</summary>
+        ''' <summary>Excel takes a style name and gives back a Style ("Normal" where none was set); so does this.</summary>
         Public Property Style As Object
             Get
-                Return _Style
+                Return If(_Style, New Style With {.Name = "Normal"})
             End Get
             Set(value As Object)
                 _Style = If(TypeOf value Is String, New Style With {.Name = value}, value)

@@ -129,7 +129,7 @@ Namespace ExcelStandIn
     ''' m map, a list) and c (the class of an object or an enum).
     ''' </summary>
     Friend Module State
-        Private ReadOnly _Fresh As New Dictionary(Of Type, XElement)
+        Private ReadOnly _Fresh As New Dictionary(Of Type, Object)
 
         Private Iterator Function _Fields(t As Type) As IEnumerable(Of FieldInfo)
             While t IsNot Nothing AndAlso t IsNot GetType(Object)
@@ -168,25 +168,19 @@ Namespace ExcelStandIn
                     If Not x.HasElements Then Return Nothing
                 Case TypeOf value Is Node
                     x.SetAttributeValue("t", "o") : x.SetAttributeValue("c", value.GetType().FullName)
+                    If Not _Fresh.ContainsKey(value.GetType()) Then _Fresh(value.GetType()) = Activator.CreateInstance(value.GetType())
                     For Each f In _Fields(value.GetType())
-                        x.Add(Write(f.Name, f.GetValue(value)))
+                        ' A value as the constructor leaves it is not written: reading makes it again.
+                        Dim v As Object = f.GetValue(value)
+                        If v IsNot Nothing AndAlso v.Equals(f.GetValue(_Fresh(value.GetType()))) Then Continue For
+                        x.Add(Write(f.Name, v))
                     Next
-                    ' An object left as constructed is not written (it is made again when read), except
-                    ' as a collection item, where it keeps its place.
-                    If name IsNot Nothing AndAlso Not name.Contains("|") AndAlso _IsFresh(value.GetType(), x) Then Return Nothing
+                    ' So is an object with nothing written, except in a list, where it keeps its place.
+                    If name IsNot Nothing AndAlso Not name.Contains("|") AndAlso Not x.HasElements Then Return Nothing
                 Case Else
                     Return Nothing
             End Select
             Return x
-        End Function
-
-        Private Function _IsFresh(t As Type, x As XElement) As Boolean
-            If Not _Fresh.ContainsKey(t) Then
-                _Fresh(t) = Nothing
-                _Fresh(t) = Write("|", Activator.CreateInstance(t))
-            End If
-            If _Fresh(t) Is Nothing Then Return False
-            Return XNode.DeepEquals(New XElement("v", x.Elements()), New XElement("v", _Fresh(t).Elements()))
         End Function
 
         Friend Function Read(x As XElement) As Object
