@@ -555,7 +555,7 @@ Public MustInherit Class clsExcelQuest
 
             My.Computer.FileSystem.CopyFile(app.ActiveWorkbook.FullName, zipPath, True)
 
-            Using zipfile As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(zipPath, System.Text.Encoding.GetEncoding("shift_jis"))
+            Using zipfile As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(zipPath, New Ionic.Zip.ReadOptions With {.Encoding = System.Text.Encoding.GetEncoding("shift_jis")})
                 zipfile.ExtractExistingFile = Ionic.Zip.ExtractExistingFileAction.OverwriteSilently
                 zipfile.ExtractAll(tmpPath)
             End Using

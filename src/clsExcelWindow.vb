@@ -63,6 +63,14 @@ Public Class clsExcelWindow
     End Function
 
     ''' <summary>
+    ''' ブックを閉じる前のイベントで、終了してよいとき以外のクローズをキャンセルします。
+    ''' </summary>
+    ''' <remarks></remarks>
+    Protected Overrides Sub _AddClosingHandler()
+        AddHandler _Excel.WorkbookBeforeClose, AddressOf _Closing
+    End Sub
+
+    ''' <summary>
     ''' オフィスまたはサービスを開きます。
     ''' </summary>
     ''' <remarks></remarks>

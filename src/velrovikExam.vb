@@ -152,6 +152,89 @@ Public Class velrovikExam
         AddHandler Me.Load, AddressOf velrovikExam_Load
     End Sub
 
+    ''' <summary>
+    ''' Builds the task list for the review mode, or reads it back from the backup of an
+    ''' interrupted exam, starts the exam clock and the timers, and opens the first project.
+    ''' </summary>
+    Private Sub velrovikExam_Load(sender As Object, e As EventArgs)
+        Dim exam As clsExam = _StartMenu.Exam
+        ' A backup exists only while an exam is interrupted, so it means this is a resumed exam.
+        Dim isRestore As Boolean = clsBackup.IsExist
+
+        If isRestore Then
+            Dim backup As New clsBackup
+            Me._QuestContainerList = backup.ReadBackupContainerListXml(exam)
+            Me.ReviewMode = backup.ReadBackupReviewModeXml()
+            Me._QuestContainerIndex = backup.ReadBackupQuestContainerIndexXml()
+            exam.IsRandom = backup.ReadBackupRandomModeXml()
+        Else
+            Me._QuestContainerList = _MakeQuestContainerList(exam, Me.ReviewMode)
+            Me._QuestContainerIndex = 0
+            If Me.ReviewMode = ReviewModes.Number Then
+                Me._QuestContainerIndex = exam.StartQuestIndex
+            End If
+            ' History, review files and backups are keyed by the start of a new exam.
+            If Not Me.IsReview Then
+                exam.StartDate = Date.Now
+            End If
+        End If
+
+        '試験時間：時間を使用しない場合はカウントアップ
+        Me.ExamTime = New clsExamTimer(exam.NoUseTimeCount)
+        Me.ExamTime.Start()
+        ' A resumed exam or a review carries on from the time it has used so far.
+        If Me.IsReview Then
+            Me.ExamTime.UseTime = exam.ReviewTime
+        Else
+            Me.ExamTime.UseTime = exam.ExamTime
+        End If
+
+        If exam.IsRandom Then
+            Me.lblTitle.Text = "ランダム試験"
+        Else
+            Me.lblTitle.Text = String.Format("第{0}回模擬試験", exam.ExamNo)
+        End If
+
+        Me.timExamCount.Enabled = True
+        Me.timOfficeSize.Enabled = True
+        Me.timOfficeSaveCheck.Enabled = True
+
+        Me._QuestStart(isRestore)
+        Me.IsFormLoaded = True
+    End Sub
+
+    ''' <summary>
+    ''' Every task for a normal exam; in review, every task of each project that holds a task the
+    ''' mode picks, since a project is worked in one file.
+    ''' </summary>
+    Private Shared Function _MakeQuestContainerList(exam As clsExam, reviewMode As ReviewModes) As List(Of clsExamQuestContainer)
+        Dim containerList As New List(Of clsExamQuestContainer)
+        For Each projectNo As Short In exam.QuestList.Select(Function(quest) quest.ProjectNo).Distinct()
+            Dim indexList As List(Of Integer) = Enumerable.Range(0, exam.QuestList.Count).Where(Function(index) exam.QuestList(index).ProjectNo = projectNo).ToList()
+            If indexList.Any(Function(index) _IsReviewQuest(exam.QuestList(index), reviewMode)) Then
+                For Each index As Integer In indexList
+                    containerList.Add(New clsExamQuestContainer With {.QuestIndex = index, .ExamQuest = exam.QuestList(index)})
+                Next
+            End If
+        Next
+        Return containerList
+    End Function
+
+    Private Shared Function _IsReviewQuest(quest As clsExamQuest, reviewMode As ReviewModes) As Boolean
+        Select Case reviewMode
+            Case ReviewModes.Miss
+                Return Not quest.IsAllRight
+            Case ReviewModes.CheckOn
+                Return quest.Check
+            Case ReviewModes.CheckOff
+                Return Not quest.Check
+            Case ReviewModes.Mark
+                Return quest.Mark
+            Case Else
+                Return True
+        End Select
+    End Function
+
     Private Sub _TileForms()
         Dim MyScreen As Rectangle = Screen.PrimaryScreen.WorkingArea
 

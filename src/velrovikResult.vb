@@ -413,7 +413,10 @@ Public Class velrovikResult
             If sfd.ShowDialog() = DialogResult.OK Then
                 Dim doc As PdfSharp.Pdf.PdfDocument = New PdfSharp.Pdf.PdfDocument()
                 Dim pdfPage As PdfSharp.Pdf.PdfPage = doc.AddPage()
-                Dim xImg As PdfSharp.Drawing.XImage = PdfSharp.Drawing.XImage.FromGdiPlusImage(bmp)
+                ' The served PDFsharp build reads images from streams, so the capture goes in as a BMP.
+                Dim bmpStream As New IO.MemoryStream()
+                bmp.Save(bmpStream, Imaging.ImageFormat.Bmp)
+                Dim xImg As PdfSharp.Drawing.XImage = PdfSharp.Drawing.XImage.FromStream(bmpStream)
                 ' Page size is given in points, and here it is set from pixel counts. An 800×600
                 ' pixel capture therefore gives an 800×600 point page.
                 pdfPage.Width = xImg.PixelWidth
