@@ -15,7 +15,7 @@ Public Class Q1_14
     ''' fresh.
     ''' </summary>
     Public Overrides Sub BeforeOpen(Optional ByVal isRestore As Boolean = False)
-        _Excel.CloseOffice(DeleteFile:=False)
+        _Excel.CloseOffice(isReset:=False)
 
         MyBase.BeforeOpen()
     End Sub

@@ -16,7 +16,7 @@ Public Class Q1_18
     ''' caller passed.
     ''' </summary>
     Public Overrides Sub BeforeOpen(Optional ByVal isRestore As Boolean = False)
-        _Excel.CloseOffice(DeleteFile:=False)
+        _Excel.CloseOffice(isReset:=False)
         MyBase.BeforeOpen(False)
     End Sub
 
