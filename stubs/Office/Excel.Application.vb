@@ -65,8 +65,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>
-        ''' Opens an .xlsx: one sheet per sheet of its xl/workbook.xml (chart sheets as Chart) and the
-        ''' state the stand-in saved in it. A file already open gives its open workbook.
+        ''' Opens an .xlsx: one sheet per sheet of its xl/workbook.xml (chart sheets as Chart, hidden
+        ''' sheets hidden) and the state the stand-in saved in it. A file already open gives its open workbook.
         ''' </summary>
         Public Function Open(Filename As String, Optional UpdateLinks As Object = Nothing, Optional [ReadOnly] As Object = Nothing, Optional Format As Object = Nothing, Optional Password As Object = Nothing, Optional WriteResPassword As Object = Nothing, Optional IgnoreReadOnlyRecommended As Object = Nothing, Optional Origin As Object = Nothing, Optional Delimiter As Object = Nothing, Optional Editable As Object = Nothing, Optional Notify As Object = Nothing, Optional Converter As Object = Nothing, Optional AddToMru As Object = Nothing, Optional Local As Object = Nothing, Optional CorruptLoad As Object = Nothing) As Workbook
             Dim path As String = Package.FullPath(Filename)
@@ -292,7 +292,8 @@ Namespace Microsoft.Office.Interop.Excel
                     Dim target = rels.Root.Elements(_PkgRel + "Relationship").FirstOrDefault(Function(r) CStr(r.Attribute("Id")) = CStr(s.Attribute(_Rel + "id")))
                     Dim isChart As Boolean = target IsNot Nothing AndAlso CStr(target.Attribute("Type")).EndsWith("/chartsheet")
                     Dim sheet As Object = savedSheets.FirstOrDefault(Function(o) (TypeOf o Is _Chart) = isChart AndAlso o.Name = name)
-                    If sheet Is Nothing Then sheet = If(isChart, New Chart With {.Name = name}, New Worksheet With {.Name = name})
+                    Dim visible As XlSheetVisibility = If(CStr(s.Attribute("state")) = "hidden", XlSheetVisibility.xlSheetHidden, If(CStr(s.Attribute("state")) = "veryHidden", XlSheetVisibility.xlSheetVeryHidden, XlSheetVisibility.xlSheetVisible))
+                    If sheet Is Nothing Then sheet = If(isChart, New Chart With {.Name = name}, New Worksheet With {.Name = name, .Visible = visible})
                     wb.Sheets.Items.Add(sheet)
                 Next
             End Using
