@@ -296,6 +296,9 @@ Namespace Microsoft.Office.Interop.Excel
                     If sheet Is Nothing Then sheet = If(isChart, New Chart With {.Name = name}, New Worksheet With {.Name = name, .Visible = visible})
                     wb.Sheets.Items.Add(sheet)
                 Next
+                For Each w As Window In wb.Windows
+                    w.Book = wb
+                Next
             End Using
             Return wb
         End Function
