@@ -342,6 +342,7 @@ Public Class velrovikExam
         _OfcApp.Enabled = False
         Me._QuestStartNum = startNum
         Me._QuestContainerIndex = startNum
+        Me._QuestCurrentNum = startNum
         Dim container = Me._QuestContainerList(startNum)
 
         Dim projectCount As Integer = 0
@@ -665,6 +666,8 @@ Public Class velrovikExam
             ' refers to the last container, not the one on screen.
             _QuestContainerIndex = contIndex
 
+            _QuestCategoryList = New clsExamQuestCategoryList
+            _QuestCategoryList.SetCategoryList(_NowQuest.ExamNo)
             _ClsQuestCategory = _QuestCategoryList.GetCategory(_NowQuest.QuestNo, False)
 
             ' The name uses StartDate formatted as yyyyMMddHHmmss, not StartDateStr.
@@ -740,6 +743,8 @@ Public Class velrovikExam
                     _removeUserFileForReview()
                 End If
                 _deleteAllFiles(_StartMenu.StudyFolder.Path)
+                ' Mono ignores Close on a disabled form, and ChangeForm closes this one.
+                Me.Enabled = True
                 _StartMenu.ChangeForm(Me, GetType(velrovikResult))
                 _ProgressBarForm.Close()
             Else
@@ -869,6 +874,7 @@ Public Class velrovikExam
                 _removeUserFileForReview()
             End If
             _deleteAllFiles(_StartMenu.StudyFolder.Path)
+            Me.Enabled = True
             _StartMenu.ChangeForm(Me, GetType(velrovikResult))
             Cursor = Cursors.Default
             _ProgressBarForm.Close()
@@ -1842,7 +1848,9 @@ Public Class velrovikExam
         Next
 
         Dim container = Me._QuestContainerList(index)
-        Dim bckexamfile As String = clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo, container.ExamQuest.ProjectNo)
+        Dim categoryList As New clsExamQuestCategoryList
+        categoryList.SetCategoryList(container.ExamQuest.ExamNo)
+        Dim bckexamfile As String = clsMosBase.ExamFileName(Me._NowQuest.FileName, container.ExamQuest.ExamNo, categoryList.GetCategory(container.ExamQuest.QuestNo, False).CategoryNo)
         Dim exafile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, bckexamfile)
         Dim bkcupfile As String = IO.Path.Combine(backupFolder, bckexamfile)
 
@@ -1934,6 +1942,7 @@ Public Class velrovikExam
             Dim container = Me._QuestContainerList(contIndex)
             ' This reloads _QuestCategoryList for each container, leaving it set for the last
             ' container's exam. RefreshProject builds a new list anyway.
+            Me._QuestCategoryList = New clsExamQuestCategoryList
             Me._QuestCategoryList.SetCategoryList(container.ExamQuest.ExamNo)
             Dim category As clsExamQuestCategory = Me._QuestCategoryList.GetCategory(container.ExamQuest.QuestNo, False)
             Dim historyFile As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), clsMosBase.ExamReviewFileName(container.ExamQuest.ProjectNo, timeStr))

@@ -448,6 +448,8 @@ Public Class velrovikStartMenu
         Exam.UseAnswer = pbpUseAnswerCheckBox.Checked
         ' A freshly started exam always begins outside review mode.
         velrovikExam.ReviewMode = velrovikExam.ReviewModes.None
+        ' A review leaves its project files in the backup folder, which the new exam would open.
+        _clearBackupDirectory()
 
         ChangeForm(Me, GetType(velrovikExam))
 
