@@ -202,7 +202,7 @@ Public Class ucAnswer
         Return IO.Path.Combine(path, fileName)
     End Function
     Private Function _GetAnswerFilesPath() As String
-        Return String.Format(System.AppDomain.CurrentDomain.BaseDirectory + "data\{0:0}\answerfiles\", _ExamNo)
+        Return IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "data", _ExamNo.ToString("0"), "answerfiles")
     End Function
 
     Private Sub wmpAnswer_PlayStateChange(sender As Object, e As AxWMPLib._WMPOCXEvents_PlayStateChangeEvent) Handles wmpAnswer.PlayStateChange
