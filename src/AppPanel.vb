@@ -24,8 +24,8 @@ Public Class AppPanel
 
     Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
         If m.Msg <> WM_MOUSEWHEEL OrElse Not Me.Visible OrElse Not Me.VerticalScroll.Visible Then Return False
-        ' The wheel distance is the high word of wParam; one notch (120) scrolls three lines.
-        Dim delta As Integer = CShort((m.WParam.ToInt64() >> 16) And &HFFFF)
+        ' The wheel distance is the signed high word of wParam; one notch (120) scrolls three lines.
+        Dim delta As Integer = CInt((m.WParam.ToInt64() << 32) >> 48)
         Dim y As Integer = -Me.AutoScrollPosition.Y - delta * SystemInformation.MouseWheelScrollLines * Me.Font.Height \ 120
         Me.AutoScrollPosition = New Point(-Me.AutoScrollPosition.X, Math.Max(0, y))
         Return True
