@@ -39,37 +39,37 @@ Partial Class ucResultExam
         Me.lblExamNo.Name = "lblExamNo"
         Me.lblExamNo.Size = New System.Drawing.Size(67, 15)
         Me.lblExamNo.TabIndex = 0
-        Me.lblExamNo.Text = "受験履歴"
+        Me.lblExamNo.Text = ""
         '
         'lblCount
         '
-        Me.lblCount.AutoSize = True
         Me.lblCount.Font = New System.Drawing.Font("ＭＳ ゴシック", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.lblCount.Location = New System.Drawing.Point(160, 12)
+        Me.lblCount.Location = New System.Drawing.Point(200, 0)
         Me.lblCount.Name = "lblCount"
-        Me.lblCount.Size = New System.Drawing.Size(51, 15)
+        Me.lblCount.Size = New System.Drawing.Size(80, 38)
         Me.lblCount.TabIndex = 1
         Me.lblCount.Text = "1回目"
+        Me.lblCount.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'lblDate
         '
-        Me.lblDate.AutoSize = True
         Me.lblDate.Font = New System.Drawing.Font("ＭＳ ゴシック", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.lblDate.Location = New System.Drawing.Point(260, 12)
+        Me.lblDate.Location = New System.Drawing.Point(275, 0)
         Me.lblDate.Name = "lblDate"
-        Me.lblDate.Size = New System.Drawing.Size(155, 15)
+        Me.lblDate.Size = New System.Drawing.Size(200, 38)
         Me.lblDate.TabIndex = 2
         Me.lblDate.Text = "0000/00/00 00:00:00"
+        Me.lblDate.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'lblRate
         '
-        Me.lblRate.AutoSize = True
         Me.lblRate.Font = New System.Drawing.Font("ＭＳ ゴシック", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.lblRate.Location = New System.Drawing.Point(500, 12)
+        Me.lblRate.Location = New System.Drawing.Point(478, 0)
         Me.lblRate.Name = "lblRate"
-        Me.lblRate.Size = New System.Drawing.Size(99, 15)
+        Me.lblRate.Size = New System.Drawing.Size(297, 38)
         Me.lblRate.TabIndex = 3
-        Me.lblRate.Text = "正答率 0%"
+        Me.lblRate.Text = "0%"
+        Me.lblRate.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'pbpResult
         '

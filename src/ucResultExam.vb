@@ -30,7 +30,7 @@ Public Class ucResultExam
 
         Me.XmlIndex = data.StartDate
         Me.lblDate.Text = data.StartDate
-        Me.lblRate.Text = String.Format("正答率 {0}%", data.Rate)
+        Me.lblRate.Text = String.Format("{0}%", data.Rate)
     End Sub
 
     Private Sub pbpResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbpResult.Click

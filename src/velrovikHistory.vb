@@ -98,7 +98,7 @@ Public Class velrovikHistory
                     pnl.Controls.Add(Right)
                     Dim ExamNo As Label = New Label()
                     ExamNo.Location = New Point(42, 9)
-                    ExamNo.Size = New Size(136, 14)
+                    ExamNo.Size = New Size(136, 20)
                     ' CInt throws if an exam key is not numeric.
                     If CInt(strExamNo) <> clsMosBase.ExamRandomNo Then
                         ExamNo.Text = String.Format("第{0}回模擬試験", CInt(strExamNo))

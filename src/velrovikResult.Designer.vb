@@ -298,7 +298,7 @@ Partial Class velrovikResult
         Me.lblExamTime.ForeColor = System.Drawing.Color.Black
         Me.lblExamTime.Location = New System.Drawing.Point(70, 32)
         Me.lblExamTime.Name = "lblExamTime"
-        Me.lblExamTime.Size = New System.Drawing.Size(100, 12)
+        Me.lblExamTime.Size = New System.Drawing.Size(100, 15)
         Me.lblExamTime.TabIndex = 4
         Me.lblExamTime.Text = "00:00"
         '
@@ -309,7 +309,7 @@ Partial Class velrovikResult
         Me.lblReviewTime.ForeColor = System.Drawing.Color.Black
         Me.lblReviewTime.Location = New System.Drawing.Point(70, 51)
         Me.lblReviewTime.Name = "lblReviewTime"
-        Me.lblReviewTime.Size = New System.Drawing.Size(100, 12)
+        Me.lblReviewTime.Size = New System.Drawing.Size(100, 15)
         Me.lblReviewTime.TabIndex = 5
         Me.lblReviewTime.Text = "00:00"
         '
@@ -320,7 +320,7 @@ Partial Class velrovikResult
         Me.lblStartDate.ForeColor = System.Drawing.Color.Black
         Me.lblStartDate.Location = New System.Drawing.Point(70, 13)
         Me.lblStartDate.Name = "lblStartDate"
-        Me.lblStartDate.Size = New System.Drawing.Size(100, 12)
+        Me.lblStartDate.Size = New System.Drawing.Size(100, 15)
         Me.lblStartDate.TabIndex = 3
         Me.lblStartDate.Text = "2010.01.01"
         '

@@ -422,7 +422,7 @@ Public Class velrovikResult
                 pdfPage.Width = xImg.PixelWidth
                 pdfPage.Height = xImg.PixelHeight
                 Dim xg As PdfSharp.Drawing.XGraphics = PdfSharp.Drawing.XGraphics.FromPdfPage(pdfPage)
-                xg.DrawImage(xImg, 0, 100, xImg.PixelWidth, xImg.PixelHeight)
+                xg.DrawImage(xImg, 0, 0, xImg.PixelWidth, xImg.PixelHeight)
 
                 doc.Save(sfd.FileName)
                 doc.Dispose()
