@@ -89,7 +89,7 @@ Public Class clsPrint
         ' parts covered on screen.
         b = New Bitmap(ctrl.ClientRectangle.Width, ctrl.ClientRectangle.Height, g)
 
-        ctrl.DrawToBitmap(b,
+        DrawToBitmap(ctrl, b,
         New Rectangle(0, 0,
         ctrl.ClientRectangle.Width,
         ctrl.ClientRectangle.Height))
@@ -98,6 +98,20 @@ Public Class clsPrint
 
         Return b
     End Function
+
+    ''' <summary>
+    ''' コントロールと子コントロールをビットマップに描画
+    ''' </summary>
+    ''' <remarks>Mono の DrawToBitmap はコントロール自身しか描かないため、子を奥から順に重ねて描く</remarks>
+    Public Shared Sub DrawToBitmap(ctrl As Control, bitmap As Bitmap, targetBounds As Rectangle)
+        ctrl.DrawToBitmap(bitmap, targetBounds)
+        For index As Integer = ctrl.Controls.Count - 1 To 0 Step -1
+            Dim child As Control = ctrl.Controls(index)
+            If child.Visible Then
+                DrawToBitmap(child, bitmap, New Rectangle(targetBounds.X + child.Left, targetBounds.Y + child.Top, child.Width, child.Height))
+            End If
+        Next
+    End Sub
 
     ''' <summary>
     ''' ページ印刷

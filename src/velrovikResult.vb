@@ -398,7 +398,7 @@ Public Class velrovikResult
             ' The bitmap takes its resolution from the panel's Graphics. The Graphics is needed
             ' only for this constructor and is disposed right after drawing.
             Dim bmp As New Bitmap(w, h, g)
-            velrovikPrintResult.pnlPrint.DrawToBitmap(bmp, New Rectangle(0, 0, w, h))
+            clsPrint.DrawToBitmap(velrovikPrintResult.pnlPrint, bmp, New Rectangle(0, 0, w, h))
             g.Dispose()
 
             Dim sfd As New SaveFileDialog()

@@ -69,6 +69,60 @@ Public Class ResultHistoryTests
     End Sub
 
     <Fact>
+    Public Sub HistoryList_OpensAnExamIntoTheResultScreen()
+        Dim startDate As New Date(2026, 3, 4, 15, 30, 0)
+        _WriteExam(4, startDate)
+
+        Dim form As New velrovikHistory()
+        form.Show()
+        Dim result As velrovikResult = Nothing
+        Try
+            _Click(_Row(form, startDate).pbpResult)
+            result = MOS2016.My.MyProject.Forms.velrovikResult
+            Assert.True(result.Visible)
+            Assert.Equal(startDate, MOS2016.My.MyProject.Forms.velrovikStartMenu.Exam.StartDate)
+            Assert.Equal("2026.03.04", result.lblStartDate.Text)
+            Assert.NotNull(result.picRadar.Image)
+        Finally
+            form.Hide()
+            form.Dispose()
+            If result IsNot Nothing Then
+                result.Hide()
+                result.Dispose()
+            End If
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrintReport_CaptureHoldsTheWholeReport()
+        Dim startDate As New Date(2026, 4, 5, 8, 0, 0)
+        _WriteExam(1, startDate)
+        MOS2016.My.MyProject.Forms.velrovikStartMenu.Exam = New clsHistory().ReadExamXml(_Key(startDate))
+
+        ' As the result screen's 印刷 shows the report before it prints it or saves it as a PDF.
+        Dim report As New velrovikPrintResult()
+        report.Opacity = 0
+        report.Show()
+        Try
+            Dim bounds As New Rectangle(Point.Empty, report.pnlPrint.ClientSize)
+            Dim image As New Bitmap(bounds.Width, bounds.Height)
+            clsPrint.DrawToBitmap(report.pnlPrint, image, bounds)
+
+            ' The radar chart and the task list's header are controls inside the panel.
+            Dim chart As Bitmap = CType(report.picRadar.Image, Bitmap)
+            Dim line As Point = (From x In Enumerable.Range(0, chart.Width), y In Enumerable.Range(0, chart.Height)
+                                 Where chart.GetPixel(x, y).ToArgb() = Color.FromArgb(255, 102, 0).ToArgb() Select New Point(x, y)).First()
+            Dim radar As Point = report.pnlPrint.PointToClient(report.picRadar.PointToScreen(line))
+            Assert.Equal(Color.FromArgb(255, 102, 0).ToArgb(), image.GetPixel(radar.X, radar.Y).ToArgb())
+            Dim header As Point = report.pnlPrint.PointToClient(report.pnlQuestListHeader.PointToScreen(New Point(1, 1)))
+            Assert.Equal(report.pnlQuestListHeader.BackColor.ToArgb(), image.GetPixel(header.X, header.Y).ToArgb())
+        Finally
+            report.Hide()
+            report.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub History_KeepsTenPerExam_PruningTheOldestWithItsReviewFile()
         Dim other As New Date(2025, 6, 1, 9, 0, 0)
         _WriteExam(5, other)
