@@ -108,7 +108,7 @@ Partial Class velrovikExam
         Me.lblTitle.Font = New System.Drawing.Font("MS UI Gothic", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.lblTitle.Location = New System.Drawing.Point(12, 10)
         Me.lblTitle.Name = "lblTitle"
-        Me.lblTitle.Size = New System.Drawing.Size(134, 17)
+        Me.lblTitle.Size = New System.Drawing.Size(134, 16)
         Me.lblTitle.TabIndex = 17
         Me.lblTitle.Text = "第0回模擬試験"
         '
