@@ -662,8 +662,8 @@ Public Class velrovikExam
     End Sub
     Private Sub _saveUserReviewFile()
         For contIndex As Integer = 0 To Me._QuestContainerList.Count - 1
-            ' This loop changes _QuestContainerIndex and _ClsQuestCategory. Afterwards _NowQuest
-            ' refers to the last container, not the one on screen.
+            ' This loop changes _QuestContainerIndex, _QuestCategoryList and _ClsQuestCategory.
+            ' Afterwards _NowQuest refers to the last container, not the one on screen.
             _QuestContainerIndex = contIndex
 
             _QuestCategoryList = New clsExamQuestCategoryList
