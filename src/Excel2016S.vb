@@ -259,6 +259,9 @@ Public Class Q2_04
 
         Next
 
+        cResult.AddResult(wasFmt)
+        wasFmt = False
+
         enumerator = docXml.SelectNodes("//xdr:spPr/a:ln", addressmagr)
         For Each node As XmlNode In enumerator
 
@@ -276,6 +279,9 @@ Public Class Q2_04
           End If
 
         Next
+
+        cResult.AddResult(wasFmt)
+        wasFmt = False
 
         enumerator = docXml.SelectNodes("//xdr:spPr/a:effectLst", addressmagr)
         For Each node As XmlNode In enumerator
