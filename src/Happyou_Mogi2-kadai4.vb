@@ -6,8 +6,8 @@ Public Class Q2_19
     Inherits Q2Base
 
     ''' <summary>
-    ''' Copies the practice text file into the study folder before the task. File.Copy does not
-    ''' overwrite, so a copy left from an earlier run makes this throw.
+    ''' Copies the practice text file into the study folder before the task. A copy left from an
+    ''' earlier run is overwritten.
     ''' </summary>
     Public Overrides Sub BeforeProject()
         Dim text_now, targetCatalog, sourceCatalog As String
@@ -17,7 +17,7 @@ Public Class Q2_19
 
         text_now = System.IO.Path.Combine(targetCatalog, "新規会員.txt")
         Dim textPath As String = System.IO.Path.Combine(sourceCatalog, "新規会員.txt")
-        System.IO.File.Copy(textPath, text_now)
+        System.IO.File.Copy(textPath, text_now, True)
     End Sub
 
     ''' <summary>
