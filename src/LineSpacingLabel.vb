@@ -7,6 +7,7 @@ Public Class LineSpacingLabel
 
     Public Sub SetLineSpacing(ByVal lineSpacing As Integer)
         Me.lineSpacing = lineSpacing
+        Me.Invalidate()
     End Sub
 
     ''' <summary>
