@@ -33,6 +33,8 @@ Public Class Q3_01
 				Else
 					clsRet.AddResult(False)
 				End If
+			Else
+				clsRet.AddResult(False)
 			End If
 			sheetnum = findSheetNumber("商品")
 			If sheetnum > 0 Then
