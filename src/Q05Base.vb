@@ -575,6 +575,8 @@ Public Class Q5_39 : Inherits Q5Base
                                 resultAll.AddResult((objShape.Left + objShape.Width <= (CDbl(workSheet.Range("L27").Left) + CDbl(workSheet.Range("L27").Width) + selectColumnTotalWidthTo)))
 
                                 Exit For
+                            Else
+                                resultAll.AddResult(False)
                             End If
                         End If
 
