@@ -23,12 +23,17 @@ Public Class Q1_05
                 ' Checking the Customizations.xml file, Save As Command is added to the Quick Access Toolbar
                 '
                 nodeList = xEle.GetElementsByTagName("mso:documentControls")
+                Dim found As Boolean = False
                 For i As Integer = 0 To nodeList.Item(0).ChildNodes.Count - 1
-                    ' A missing idQ or visible attribute throws and counts as a failure. Values
+                    ' A missing visible attribute on the Save As control throws and counts as a failure. Values
                     ' are compared as exact strings.
-                    ret.AddResult(nodeList.Item(0).ChildNodes(0).Attributes("idQ").Value = "mso:FileSaveAs")
-                    ret.AddResult(nodeList.Item(0).ChildNodes(0).Attributes("visible").Value = "true")
+                    Dim child As Xml.XmlNode = nodeList.Item(0).ChildNodes(i)
+                    If child.Attributes IsNot Nothing AndAlso child.Attributes("idQ") IsNot Nothing AndAlso child.Attributes("idQ").Value = "mso:FileSaveAs" Then
+                        ret.AddResult(child.Attributes("visible").Value = "true")
+                        found = True
+                    End If
                 Next i
+                ret.AddResult(found)
             Else
                 ' Finally still deletes the temp folder before this return.
                 Return False
