@@ -27,8 +27,8 @@ Public Class Q1_26
                     End If
                     Dim cAddress As String = "C" & i.ToString
                     Dim Anser As String = "=日次集計!AI" & (i + n).ToString
-                    ' The cell's Text must equal the formula string exactly.
-                    ret.AddResult(CStr(ws.Range(cAddress).Text) = Anser)
+                    ' The cell's Formula must equal the formula string exactly.
+                    ret.AddResult(CStr(ws.Range(cAddress).Formula) = Anser)
                 Next
             Else
                 ret.AddResult(False)
