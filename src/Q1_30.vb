@@ -77,7 +77,7 @@ Public Class Q1_30
                     ret.AddResult(zoomVal <= BpRelationP2(i))
                     Dim strPrintArea As String
                     strPrintArea = ws.PageSetup.PrintArea
-                    If i = 3 Then
+                    If i = 2 Then
                         ret.AddResult(strPrintArea = "$A$1:$J$26")
                     End If
                 Next i
