@@ -35,6 +35,7 @@ Public Class Q1_33 : Inherits Q1Base
                 Dim address As String
 
                 ' A sixth break overruns baseLine and throws, which the Catch marks as failed.
+                clsR.AddResult(sheet.HPageBreaks.Count >= baseLine.Length)
                 For line = 1 To sheet.HPageBreaks.Count
                     address = sheet.HPageBreaks(line).Location.Address()
                     clsR.AddResult(sheet.HPageBreaks(line).Location.Address = "$A$" & baseLine(line - 1).ToString)
