@@ -34,7 +34,7 @@ Public Class Q2_11
                 ret.AddResult(CStr(sheet.Range("J4:J16").NumberFormat) = "0.0%")
                 ' The total row J17 must keep General.
                 ret.AddResult(CStr(sheet.Range("J17").NumberFormat) = "General")
-                ret.AddResult(CDbl(sheet.Range("J4:J16").Interior.Color) = 0)
+                ret.AddResult(CDbl(sheet.Range("J4:J16").Interior.Color) = 16777215)
                 ' CInt rounds to even, so any size strictly between 10.5 and 11.5 passes, e.g.
                 ' 11.4. Both 10.5 and 11.5 fail.
                 ret.AddResult(CInt(sheet.Range("J4:J16").Font.Size) = 11.0)
