@@ -27,7 +27,7 @@ Public Class Q2_33
                 ' AVERAGEIFS takes the average range first.
                 Dim boolJ5 As Boolean = clsExcelQuest.CompFormula(formulaJ5, "=AVERAGEIF(C4:C258,J3,G4:G258)") Or _
                                  clsExcelQuest.CompFormula(formulaJ5, "=AVERAGEIF($C$4:$C$258,$J$3,$G$4:$G$258)") Or _
-                                 clsExcelQuest.CompFormula(formulaJ5, "=AVERAGEIFS(C4:C258,J3,G4:G258)") Or _
+                                 clsExcelQuest.CompFormula(formulaJ5, "=AVERAGEIFS(G4:G258,C4:C258,J3)") Or _
                                  clsExcelQuest.CompFormula(formulaJ5, "=AVERAGEIFS($G$4:$G$258,$C$4:$C$258,$J$3)") Or _
                                  clsExcelQuest.CompFormula(formulaJ5, "=AVERAGEIFS(G4:G258,C4:C258,J3)") Or _
                                  clsExcelQuest.CompFormula(formulaJ5, "=AVERAGEIF(C4:C258,$J$3,G4:G258)") Or _
