@@ -98,6 +98,8 @@ Public Class Q3_05
                                 (item.Formula1 = "=$K$2" Or item.Formula1 = "=K$2" Or item.Formula1 = "=AVERAGE($K$5:$K$408)" Or item.Formula1 = "=AVERAGE(K$5:K$408)"))
 
                         result.AddResult(CDbl(item.Interior.Color) = RGB(255, 235, 156))
+                    Else
+                        result.AddResult(False)
                     End If
                 ElseIf sheet.Range("K5").FormatConditions.Count > 0 And _
                     sheet.Range("K411").FormatConditions.Count > 0 And _
@@ -119,6 +121,8 @@ Public Class Q3_05
                                 (item.Formula1 = "=$K$2" Or item.Formula1 = "=K$2" Or item.Formula1 = "=AVERAGE($K$5:$K$411)" Or item.Formula1 = "=AVERAGE(K$5:K$411)"))
 
                         result.AddResult(CDbl(item.Interior.Color) = RGB(255, 235, 156))
+                    Else
+                        result.AddResult(False)
                     End If
                 Else
                     result.AddResult(False)
