@@ -30,14 +30,12 @@ Public Class Q3_26
             Dim objElement = objXmlDoc.DocumentElement
             Dim elementList As System.Xml.XmlNodeList = objElement.GetElementsByTagName("pageSetup")
 
-            For i = 0 To elementList.Item(0).ChildNodes.Count - 1
-                If elementList.Item(0).ChildNodes(i).Attributes("scale").Value = "95" Then
-                    bRet = True
-                Else
-                    bRet = False
-                End If
-                res.AddResult(bRet)
-            Next
+            If elementList.Item(0).Attributes("scale").Value = "95" Then
+                bRet = True
+            Else
+                bRet = False
+            End If
+            res.AddResult(bRet)
 
         Catch ex As Exception
             ' A missing pageSetup element or scale attribute lands here as a single False.
