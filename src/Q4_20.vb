@@ -118,8 +118,8 @@ Public Class Q4_20
                         clsr.AddResult(False)
                     End If
                     If xlSheet.Range("G4:G25").FormatConditions.Count > 0 Then
-                        ' The same seven checks as for F, read from the same F4:G25 condition.
-                        ruleG = CType(xlSheet.Range("F4:G25").FormatConditions(1), Excel.ColorScale)
+                        ' The same seven checks as for F, read from the first condition of G4:G25.
+                        ruleG = CType(xlSheet.Range("G4:G25").FormatConditions(1), Excel.ColorScale)
                         '最小値
                         clsr.AddResult(ruleG.ColorScaleCriteria(1).Type = Excel.XlConditionValueTypes.xlConditionValueLowestValue)
                         '中央値
@@ -161,10 +161,15 @@ Public Class Q4_20
 
                         Dim xroot As XmlElement = xdocSheet.DocumentElement
                         Dim xnodelist As XmlNodeList = xroot.GetElementsByTagName("conditionalFormatting")
-                        ' Takes the eighth child of the worksheet root by position, so it depends
-                        ' on the element order of the saved sheet. If the node is missing, the
-                        ' access below throws and is caught.
-                        Dim xnodeConditionalFormatting As XmlNode = xroot.FirstChild.NextSibling.NextSibling.NextSibling.NextSibling.NextSibling.NextSibling.NextSibling
+                        ' Takes the conditionalFormatting block whose sqref is H4:H25. If the node
+                        ' is missing, the access below throws and is caught.
+                        Dim xnodeConditionalFormatting As XmlNode = Nothing
+                        For Each xnode As XmlNode In xnodelist
+                            If xnode.Attributes("sqref").Value = "H4:H25" Then
+                                xnodeConditionalFormatting = xnode
+                                Exit For
+                            End If
+                        Next
                         ' The first child is the rule whose type picks the checks. A type other
                         ' than aboveAverage or cellIs adds no result here.
                         If xnodeConditionalFormatting.FirstChild.Attributes("type").Value = "aboveAverage" Then
