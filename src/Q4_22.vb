@@ -23,18 +23,18 @@ Public Class Q4_22
                 Dim xlSheet As Excel._Worksheet = xlBook.Sheets(SheetNumber)
                 Dim row As Long
 
-                ' Rows 4 to 25 are checked. Besides the relative and column-absolute forms, every
-                ' row also accepts a reference to D4 or F4.
+                ' Rows 4 to 25 are checked. The relative and column-absolute forms are accepted,
+                ' each referring to the row's own D or F cell.
                 For row = 4 To 25
                     clsr.AddResult(CompFormula(xlSheet.Range("E" & row).Formula, "=PROPER(D" & row & ")") Or
                                    CompFormula(xlSheet.Range("E" & row).Formula, "=PROPER($D" & row & ")") Or
-                                   CompFormula(xlSheet.Range("E" & row).Formula, "=PROPER($D" & "4" & ")")
+                                   CompFormula(xlSheet.Range("E" & row).Formula, "=PROPER($D" & row & ")")
                                    )
                     ' Doubled quotes put one quote into the expected text, e.g.
                     ' =CONCATENATE(F4,"@velrovik.xx.xx") for row 4.
                     clsr.AddResult(CompFormula(xlSheet.Range("G" & row).Formula, "=CONCATENATE(F" & row & ",""@velrovik.xx.xx"")") Or
                                    CompFormula(xlSheet.Range("G" & row).Formula, "=CONCATENATE($F" & row & ",""@velrovik.xx.xx"")") Or
-                                   CompFormula(xlSheet.Range("G" & row).Formula, "=CONCATENATE($F" & "4" & ",""@velrovik.xx.xx"")")
+                                   CompFormula(xlSheet.Range("G" & row).Formula, "=CONCATENATE($F" & row & ",""@velrovik.xx.xx"")")
                                    )
                 Next
 
