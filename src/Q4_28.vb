@@ -42,7 +42,8 @@ Public Class Q4_28
                     For i As Integer = 6 To 16
                         ' Rows 6 to 16 are July 21 to 31 (row + 15, e.g. row 6 gives
                         ' 2016/07/21 and displays 7月21日).
-                        objResult.AddResult(CStr(.Range("B" & i).Value) = "2016/07/" & i + 15)
+                        objResult.AddResult(CStr(.Range("B" & i).Value) = "2016/07/" & i + 15 Or
+                                       CStr(.Range("B" & i).Value) = "7/" & i + 15 & "/2016")
                         objResult.AddResult(CStr(.Range("B" & i).Text) = "7月" & i + 15 & "日")
                     Next
                     '8月のデータをチェック（Excel2013以降は「8月01日」になる）
@@ -56,7 +57,8 @@ Public Class Q4_28
                                            CStr(.Range("B" & i).Value) = "8/" & i - 16 & "/2016")
                         ElseIf i > 25 Then
                             ' Rows 26 to 47 are August 10 to 31, always two-digit days.
-                            objResult.AddResult(CStr(.Range("B" & i).Value) = "2016/08/" & i - 16)
+                            objResult.AddResult(CStr(.Range("B" & i).Value) = "2016/08/" & i - 16 Or
+                                           CStr(.Range("B" & i).Value) = "8/" & i - 16 & "/2016")
                         End If
 
                         ' The displayed day may be shown with or without a leading zero, e.g.
