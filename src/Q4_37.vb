@@ -38,8 +38,7 @@ Public Class Q4_37
                             Dim targetChart As Excel.Chart = CType(targetSheet.Shapes.Item(cnt).OLEFormat.Object, Excel.ChartObject).Chart
                             result.AddResult(targetChart.ChartType = Excel.XlChartType.xlColumnClustered)
                             ' Series formula and position are checked only when the chart
-                            ' plots by rows. By columns, only visibility and type are
-                            ' recorded.
+                            ' plots by rows. A chart plotted by columns fails.
                             If targetChart.PlotBy = Excel.XlRowCol.xlRows Then
                                 ' The first series must take its name from B4, categories from
                                 ' C3:H3 and values from C4:H4.
@@ -69,6 +68,8 @@ Public Class Q4_37
 
                                 End With
 
+                            Else
+                                result.AddResult(False)
                             End If
 
                         End If
