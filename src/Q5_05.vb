@@ -30,9 +30,9 @@ Public Class Q5_05 : Inherits Q5Base
                 result.AddResult(CStr(ws.Range("F1:F3").NumberFormat) = "General" Or CStr(ws.Range("F1:F3").NumberFormat) = "")
                 ' Currency variants are accepted the same way, so 1500 shows as "$1,500".
                 result.AddResult(CStr(ws.Range("G4:G15").NumberFormat) = "$#,##0_);[Red]($#,##0)" _
-                                Or CStr(ws.Range("G5:G15").NumberFormat) = "$#,##0_ " _
-                                Or CStr(ws.Range("G5:G15").NumberFormat) = "$#,##0_ ;[Red]-$#,##0 " _
-                                Or CStr(ws.Range("G5:G15").NumberFormat) = "$#,##0_);($#,##0)")
+                                Or CStr(ws.Range("G4:G15").NumberFormat) = "$#,##0_ " _
+                                Or CStr(ws.Range("G4:G15").NumberFormat) = "$#,##0_ ;[Red]-$#,##0 " _
+                                Or CStr(ws.Range("G4:G15").NumberFormat) = "$#,##0_);($#,##0)")
                 result.AddResult(CStr(ws.Range("G1:G3").NumberFormat) = "General" Or CStr(ws.Range("G1:G3").NumberFormat) = "")
             Else
                 result.AddResult(False)
