@@ -171,7 +171,7 @@ Public Class clsCommon
         End If
 
         ' Copy overwrites an existing destination while Move does not. Failures are retried ten
-        ' times, 100 ms apart, and after the last one the sub returns without raising.
+        ' times, 100 ms apart, and the error of the last try is raised to the caller.
         For i As Integer = 1 To 10
             Try
                 If (isCopy) Then
@@ -191,6 +191,7 @@ Public Class clsCommon
                 rtn = False
                 'エラーが発生すればスリープ後にリトライ
                 If (i < 10) Then System.Threading.Thread.Sleep(100)
+                If (i = 10) Then Throw
             End Try
         Next
     End Sub
