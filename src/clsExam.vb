@@ -227,9 +227,10 @@ Public Class clsExam
             End If
         Next
 
-        ' Random exams never call SetExamXml, so Read is cleared here to keep it from carrying
-        ' over text from a previous exam.
+        ' Random exams never call SetExamXml, so Read and ReadHead are cleared here to keep them
+        ' from carrying over text from a previous exam.
         Read = ""
+        ReadHead = ""
 
         If examNo <> clsMosBase.ExamRandomNo Then
 
