@@ -720,7 +720,7 @@ Public MustInherit Class clsExcelQuest
             clsXml.AddNamespace(nm)
             nm.AddNamespace("xl", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
             doc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(excelXmlPath, "xl\workbook.xml")))
-            Dim sheetNode As XmlNode = doc.SelectSingleNode(String.Format("/xl:workbook/xl:sheets/xl:sheet[@name='{0}']", sheetName), nm)
+            Dim sheetNode As XmlNode = doc.SelectSingleNode(String.Format("/xl:workbook/xl:sheets/xl:sheet[@name=concat('{0}', '')]", sheetName.Replace("'", "', ""'"", '")), nm)
 
             If Not IsNothing(sheetNode) Then
                 Dim relId As XmlAttribute = sheetNode.Attributes("r:id")
