@@ -125,10 +125,14 @@ Public Class clsExcelWindow
     ''' <remarks></remarks>
     Public Overrides Function SaveFile(ByVal fileName As String) As Boolean
         Dim ret As Boolean = True
+        Dim backup As String = Nothing
         Try
             ' Deleting first keeps SaveAs from stopping on Excel's overwrite prompt. If the delete
             ' fails, nothing is saved and False is returned.
             If File.Exists(fileName) Then
+                Dim tmp As String = Path.GetTempFileName()
+                File.Copy(fileName, tmp, True)
+                backup = tmp
                 File.Delete(fileName)
             End If
             ' Only the first open workbook is saved, but every workbook is closed next.
@@ -137,6 +141,13 @@ Public Class clsExcelWindow
         Catch ex As Exception
             ret = False
         End Try
+        If backup IsNot Nothing Then
+            Try
+                If Not ret AndAlso Not File.Exists(fileName) Then File.Copy(backup, fileName)
+                File.Delete(backup)
+            Catch ex As Exception
+            End Try
+        End If
         Return ret
     End Function
 
@@ -216,6 +227,7 @@ Public Class clsExcelWindow
         If IsNothing(rk) Then
             Return
         End If
+        rk.Close()
 
         ''レジストリの退避
         _EscRegMaximized = clsCommon.GetRegValue(clsMos.OfficeOptionsKey, "Maximized")
@@ -261,6 +273,7 @@ Public Class clsExcelWindow
         If IsNothing(rk) Then
             Return
         End If
+        rk.Close()
 
         ''レジストリを退避した場合
         If Not IsNothing(_EscRegMaximized) Then
