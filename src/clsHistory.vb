@@ -233,7 +233,7 @@ Public Class clsHistory
             If startDateList.Count >= clsMosBase.HistoryMaxQuestQty Then
                 ' Fixed-width startDates in ascending text order put the oldest at index 0.
                 startDateList.Sort(New IdxAscComparer)
-                _DeleteExamXml(xmlDoc, startDateList.Item(0))
+                ret = _DeleteExamXml(xmlDoc, startDateList.Item(0))
             End If
 
         Catch ex As Exception
