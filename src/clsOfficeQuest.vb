@@ -489,7 +489,7 @@ Public MustInherit Class clsOfficeQuest
             Restore = _RemoveStatus(sourceFileName)
 
             If System.IO.Directory.Exists(_EscapeDirectoryName) Then
-                If System.IO.Directory.GetFiles(_EscapeDirectoryName).Length <= 0 Then
+                If System.IO.Directory.GetFileSystemEntries(_EscapeDirectoryName).Length <= 0 Then
                     Try
                         System.IO.Directory.Delete(_EscapeDirectoryName, True)
                     Catch ex As Exception
@@ -501,7 +501,7 @@ Public MustInherit Class clsOfficeQuest
 
         ''' <summary>
         ''' The record is appended before the move but saved after it. If the move throws, the save
-        ''' is skipped and the error swallowed, so nothing is recorded.
+        ''' is skipped and the error is passed to the caller, so nothing is recorded.
         ''' </summary>
         Private Sub _AddStatus(ByVal sourceFileName As String, ByVal destFileName As String, ByVal isDeleteSourceFile As Boolean)
             Try
@@ -515,13 +515,20 @@ Public MustInherit Class clsOfficeQuest
 
                 _EscapeFile(sourceFileName, destFileName, isDeleteSourceFile)
 
-                xmlDocument.Save(_StatusFileName)
+                Try
+                    xmlDocument.Save(_StatusFileName)
+                Catch
+                    If isDeleteSourceFile AndAlso System.IO.File.Exists(destFileName) AndAlso Not System.IO.File.Exists(sourceFileName) Then
+                        clsCommon.MoveFile(destFileName, sourceFileName)
+                    End If
+                    Throw
+                End Try
 
                 xmlItemNode = Nothing
                 xmlRootNode = Nothing
                 xmlDocument = Nothing
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 
@@ -540,9 +547,12 @@ Public MustInherit Class clsOfficeQuest
                             ' Nothing restores every file record. A path restores only records
                             ' whose source is that exact string.
                             If (IsNothing(sourceFileName)) OrElse (xmlItemNode.Attributes("source").Value = sourceFileName) Then
-                                _RestoreFile(xmlItemNode.Attributes("source").Value, xmlItemNode.Attributes("dest").Value)
-                                xmlRootNode.RemoveChild(xmlItemNode)
-                                ret = ret + 1
+                                Try
+                                    _RestoreFile(xmlItemNode.Attributes("source").Value, xmlItemNode.Attributes("dest").Value)
+                                    xmlRootNode.RemoveChild(xmlItemNode)
+                                    ret = ret + 1
+                                Catch ex As Exception
+                                End Try
                             End If
                         End If
                     End If
@@ -589,7 +599,7 @@ Public MustInherit Class clsOfficeQuest
                     clsCommon.MoveFile(destFileName, sourceFileName)
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 
@@ -630,7 +640,7 @@ Public MustInherit Class clsOfficeQuest
             Restore = _RemoveStatus(sourceDirectoryName)
 
             If System.IO.Directory.Exists(_EscapeDirectoryName) Then
-                If System.IO.Directory.GetFiles(_EscapeDirectoryName).Length <= 0 Then
+                If System.IO.Directory.GetFileSystemEntries(_EscapeDirectoryName).Length <= 0 Then
                     Try
                         System.IO.Directory.Delete(_EscapeDirectoryName, True)
                     Catch ex As Exception
@@ -659,13 +669,20 @@ Public MustInherit Class clsOfficeQuest
 
                 _EscapeDirectory(sourceDirectoryName, destDirectoryName, isDeleteSourceFile)
 
-                xmlDocument.Save(_StatusFileName)
+                Try
+                    xmlDocument.Save(_StatusFileName)
+                Catch
+                    If isDeleteSourceFile AndAlso exist = "1" AndAlso System.IO.Directory.Exists(destDirectoryName) AndAlso Not System.IO.Directory.Exists(sourceDirectoryName) Then
+                        System.IO.Directory.Move(destDirectoryName, sourceDirectoryName)
+                    End If
+                    Throw
+                End Try
 
                 xmlItemNode = Nothing
                 xmlRootNode = Nothing
                 xmlDocument = Nothing
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 
