@@ -485,11 +485,11 @@ Public MustInherit Class clsOfficeWindow
         If size = Nothing Then Exit Sub
 
         If maxSize.Left > size.Left Then
-            size.X = size.Left
+            size.X = maxSize.Left
         End If
 
         If maxSize.Top > size.Top Then
-            size.Y = size.Top
+            size.Y = maxSize.Top
         End If
 
         ' Shrinks the width so the right edge stays inside the max area. With max Right 1912, a
@@ -703,9 +703,9 @@ Public MustInherit Class clsOfficeWindow
                     NativeMethods.PostMessage(windowHandle, NativeMethods.WM_CLOSE, 0, 0)
                 Else
 
-                    NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
+                    Dim titleLen As Integer = NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
 
-                    If wndTitle.IndexOf(innerTitle) >= 0 Then
+                    If wndTitle.Substring(0, titleLen).IndexOf(innerTitle) >= 0 Then
                         NativeMethods.PostMessage(windowHandle, NativeMethods.WM_CLOSE, 0, 0)
                     End If
                 End If
@@ -779,9 +779,9 @@ Public MustInherit Class clsOfficeWindow
                     handleList.Add(windowHandle)
                 Else
 
-                    NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
+                    Dim titleLen As Integer = NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
 
-                    If wndTitle.IndexOf(innerTitle) >= 0 Then
+                    If wndTitle.Substring(0, titleLen).IndexOf(innerTitle) >= 0 Then
                         handleList.Add(windowHandle)
                     End If
                 End If
