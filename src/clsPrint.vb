@@ -58,20 +58,25 @@ Public Class clsPrint
             End If
         Next
 
-        If findPaper Then
-            _MemoryImage = _CaptureForm(printControl)
-            Application.DoEvents()
-            ' A new document is made per call, so the handler is never attached twice.
-            AddHandler prdCtrl.PrintPage, AddressOf prdCtrl_PrintPage
-            ' Print raises PrintPage before returning, so the image is disposed only after it is
-            ' drawn.
-            prdCtrl.Print()
-            _MemoryImage.Dispose()
-        Else
-            dlgMessage.ShowDialog("用紙のサイズにA4が指定できませんでした。", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        End If
-
-        prdCtrl.Dispose()
+        Try
+            If findPaper Then
+                _MemoryImage = _CaptureForm(printControl)
+                Application.DoEvents()
+                ' A new document is made per call, so the handler is never attached twice.
+                AddHandler prdCtrl.PrintPage, AddressOf prdCtrl_PrintPage
+                ' Print raises PrintPage before returning, so the image is disposed only after it is
+                ' drawn.
+                Try
+                    prdCtrl.Print()
+                Finally
+                    _MemoryImage.Dispose()
+                End Try
+            Else
+                dlgMessage.ShowDialog("用紙のサイズにA4が指定できませんでした。", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Finally
+            prdCtrl.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
