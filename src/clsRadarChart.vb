@@ -50,6 +50,12 @@ Public Class clsRadarChart
     Protected _Canvas As PictureBox
 
     ''' <summary>
+    ''' 描画済みビットマップ
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private _ChartImage As Bitmap
+
+    ''' <summary>
     ''' 座標半径
     ''' </summary>
     ''' <remarks></remarks>
@@ -98,7 +104,10 @@ Public Class clsRadarChart
     Public Sub WriteChart(ByVal rateList As Integer())
 
         ' A new bitmap of the canvas size is made on every call.
-        _Canvas.Image = New Bitmap(_Canvas.Width, _Canvas.Height)
+        Dim oldImage As Bitmap = _ChartImage
+        _ChartImage = New Bitmap(_Canvas.Width, _Canvas.Height)
+        _Canvas.Image = _ChartImage
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim g As Graphics = Graphics.FromImage(_Canvas.Image)
         g.SmoothingMode = SmoothingMode.AntiAlias
 
