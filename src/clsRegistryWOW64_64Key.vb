@@ -30,7 +30,7 @@ Public Class clsRegistryWOW64_64Key
                                                  0&, _
                                                  &H13F, _
                                                  Nothing, _
-                                                 resultCode, _
+                                                 handleKey, _
                                                  0&)
 
         ' Zero is the API success code. On any other result nothing is written, no handle is
@@ -90,6 +90,7 @@ Public Class clsRegistryWOW64_64Key
         Dim gch As System.Runtime.InteropServices.GCHandle
         Dim regDataPointer As IntPtr
         Dim regValue As String
+        Dim keyOpened As Boolean = False
 
         Try
             resultCode = NativeMethods.RegOpenKeyEx(hKey, _
@@ -99,6 +100,7 @@ Public Class clsRegistryWOW64_64Key
                                                    handleKey)
 
             If resultCode = 0& Then
+                keyOpened = True
                 Select Case regType
                     Case NativeMethods.RegTypeConstants.REG_DWORD
                         wRegValue = 0
@@ -143,12 +145,17 @@ Public Class clsRegistryWOW64_64Key
                             value = regValue.Substring(0, regValue.IndexOf(ControlChars.NullChar))
                         End If
                 End Select
-
-                resultCode = NativeMethods.RegCloseKey(handleKey)
             End If
 
         Catch ex As Exception
             value = defaultValue
+        Finally
+            If gch.IsAllocated Then
+                gch.Free()
+            End If
+            If keyOpened Then
+                resultCode = NativeMethods.RegCloseKey(handleKey)
+            End If
         End Try
 
         Return value
