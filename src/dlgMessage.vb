@@ -11,8 +11,11 @@ Public Class dlgMessage
 
         ' The one button always returns DialogResult.OK, whatever its caption.
         Dim btns() As Button = {_GetNewButton(buttonText, DialogResult.OK)}
-        ' Clearing first stops buttons from an earlier call on the same instance from staying in
-        ' the footer.
+        ' Buttons from an earlier call on the same instance are disposed and cleared first, so
+        ' they neither stay in the footer nor pile up.
+        For Each oldButton As Control In pnlFooter.Controls.OfType(Of Control).ToArray()
+            oldButton.Dispose()
+        Next
         pnlFooter.Controls.Clear()
         pnlFooter.Controls.AddRange(btns)
 
@@ -48,6 +51,9 @@ Public Class dlgMessage
             Case Else
                 btns = {_GetNewButton("OK", DialogResult.OK)}
         End Select
+        For Each oldButton As Control In pnlFooter.Controls.OfType(Of Control).ToArray()
+            oldButton.Dispose()
+        Next
         pnlFooter.Controls.Clear()
         pnlFooter.Controls.AddRange(btns)
 
