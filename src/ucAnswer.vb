@@ -141,7 +141,9 @@ Public Class ucAnswer
                 ' 画像ファイルをセット
                 Dim imageFilePath As String = _GetImageFilePath()
                 If System.IO.File.Exists(imageFilePath) Then
+                    Dim oldImage As Image = picAnswer.Image
                     picAnswer.Image = Image.FromFile(imageFilePath)
+                    If oldImage IsNot Nothing Then oldImage.Dispose()
 
                     If _IsSound Then
                         ' 音声を再生
