@@ -10,6 +10,7 @@ Public Class ucAnswerExamQuest
     Public Sub SetData(viewIndex As Integer, questIndex As Integer, ByRef examQuest As clsExamQuest, useResult As Boolean, useAnswer As Boolean, Optional examQuestIndex As ucExamQuestIndex = Nothing)
         Me.mark.BackColor = Color.FromArgb(39, 162, 93)
         Me.finmark.BackColor = Color.FromArgb(68, 68, 68)
+        _SetBackColor(viewIndex)
         ' One label per CRLF-separated line, stacked downward; each copies the hidden template
         ' label's size limits and font.
         Dim words() As String = Split(examQuest.Text, vbCrLf)
@@ -21,6 +22,7 @@ Public Class ucAnswerExamQuest
             lbl.AutoSize = lblQuestBase.AutoSize
             lbl.MaximumSize = lblQuestBase.MaximumSize
             lbl.Font = lblQuestBase.Font
+            lbl.UseMnemonic = False
             lbl.Text = words(i)
             lbl.Location = New Point(lblQuestBase.Location.X, y)
 
