@@ -46,10 +46,10 @@ Public Class ucAnswerQuest
         _QuestNoHoverImage = clsCommon.GetImageFromFile("btn_answer_quest_hover.png")
 
         _QuestIndex = index
+        lblQuestNo.Text = String.Format("({0})", examQuest.Task)
         If index + 1 < 10 Then
             lblQuestNo.Text = lblQuestNo.Text + " "
         End If
-        lblQuestNo.Text = String.Format("({0})", examQuest.Task)
         ' Starts unselected, which also sets the image restored after a hover.
         QuestNoChecked = False
 
