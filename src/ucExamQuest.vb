@@ -56,7 +56,7 @@ Public Class ucExamQuest
             If index = 0 Then marginTop = 5
             If index = text.Length - 1 Then marginBottom = 5
             lblNum.Padding = New Padding(10, marginTop, 0, marginBottom)
-            ' Resize tells the two labels apart by empty Text, so lblNum must keep an empty Text.
+            ' lblNum keeps an empty Text; Resize tells the two labels apart by Dock, not by Text.
             If text(index).Trim.Length > 0 Then
                 lblNum.Text = ""
             Else
@@ -167,7 +167,7 @@ Public Class ucExamQuest
                     Dim lblText As Label = Nothing
                     For Each ctrlChild As Control In .Controls
                         If ctrlChild.GetType.Name = GetType(Label).Name Then
-                            If ctrlChild.Text = "" Then
+                            If ctrlChild.Dock = DockStyle.Left Then
                                 lblNum = CType(ctrlChild, Label)
                             Else
                                 lblText = CType(ctrlChild, Label)
@@ -232,6 +232,8 @@ Public Class ucExamQuest
             Me.pbpAnswer.Enabled = _LineEnabled
 
             If _LineEnabled = True Then
+                Me.pcpCheck.SetImageFiles("bg_small_checkbox.png", "bg_small_checkbox_on.png")
+                Me.lblQuestNo.ForeColor = Color.Black
                 Me.lblTitle.ForeColor = Color.Black
                 Me.pnlQuest.ForeColor = Color.Black
                 Me.pbpResult.ForeColor = Color.Black
