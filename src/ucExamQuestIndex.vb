@@ -39,6 +39,7 @@ Public Class ucExamQuestIndex
 
     Private _LinkControl As Control = Nothing
     Private _ExamQuest As clsExamQuest
+    Private _OwnedFonts As New System.Collections.Generic.List(Of Font)
 
 
     Public Sub New()
@@ -91,8 +92,18 @@ Public Class ucExamQuestIndex
         End If
 
         ' MouseEnter makes both labels bold, so the resting look must reset them to regular.
-        lblQuestNo.Font = New Font(lblQuestNo.Font.Name, lblQuestNo.Font.Size, FontStyle.Regular)
-        lblTitle.Font = New Font(lblTitle.Font.Name, lblTitle.Font.Size, FontStyle.Regular)
+        _SetLabelFont(lblQuestNo, FontStyle.Regular)
+        _SetLabelFont(lblTitle, FontStyle.Regular)
+    End Sub
+
+    Private Sub _SetLabelFont(lbl As Label, style As FontStyle)
+        Dim oldFont As Font = lbl.Font
+        Dim newFont As New Font(oldFont.Name, oldFont.Size, style)
+        lbl.Font = newFont
+        _OwnedFonts.Add(newFont)
+        If _OwnedFonts.Remove(oldFont) Then
+            oldFont.Dispose()
+        End If
     End Sub
 
     Private Sub ucExamQuestion_Resize(sender As Object, e As EventArgs) Handles Me.Resize
@@ -122,9 +133,9 @@ Public Class ucExamQuestIndex
         picCheck.BackColor = Color.FromArgb(&HFFFF9326)
         Me.BackColor = Color.FromArgb(&HFFFF9326)
         lblQuestNo.ForeColor = Color.White
-        lblQuestNo.Font = New Font(lblQuestNo.Font.Name, lblQuestNo.Font.Size, FontStyle.Bold)
+        _SetLabelFont(lblQuestNo, FontStyle.Bold)
         lblTitle.ForeColor = Color.White
-        lblTitle.Font = New Font(lblTitle.Font.Name, lblTitle.Font.Size, FontStyle.Bold)
+        _SetLabelFont(lblTitle, FontStyle.Bold)
     End Sub
 
     Private Sub ucExamQuestIndex_MouseLeave(sender As Object, e As EventArgs) Handles Me.MouseLeave, picCheck.MouseLeave, lblQuestNo.MouseLeave, lblTitle.MouseLeave
