@@ -142,8 +142,8 @@ Public Class ucPictureCheckboxPanel
 
     Private Sub pnlButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlButton.MouseLeave
         If Me.Enabled = True Then
-            ' The plain image is restored only when both hover images are set.
-            If Not IsNothing(_imgHoverOn) And Not IsNothing(_imgHoverOff) Then
+            ' The plain image is restored when either hover image is set.
+            If Not IsNothing(_imgHoverOn) Or Not IsNothing(_imgHoverOff) Then
                 _RefreshImg()
             End If
         End If
