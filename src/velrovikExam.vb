@@ -1748,6 +1748,16 @@ Public Class velrovikExam
             dlgResultQuestes.Button1.Left = CInt((dlgResultQuestes.Width / 2) - (dlgResultQuestes.Button1.Width / 2)) - 8
             dlgResultQuestes.TopMost = True
             dlgResultQuestes.ShowDialog()
+            For Each ctlTmp As Control In dlgResultQuestes.Controls
+                If TypeOf ctlTmp Is ucResultQuestDialog Then
+                    Dim rqdTmp = DirectCast(ctlTmp, ucResultQuestDialog)
+                    If rqdTmp.picResult.Image IsNot Nothing Then
+                        rqdTmp.picResult.Image.Dispose()
+                        rqdTmp.picResult.Image = Nothing
+                    End If
+                End If
+            Next
+            dlgResultQuestes.Dispose()
             _setForegroundOfficeWindow()
 
         End If
