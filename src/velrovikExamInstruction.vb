@@ -58,6 +58,22 @@ Public Class velrovikExamInstruction
             End If
         Next
 
+        _QuestHeaderList.Clear()
+        For Each oldImageLine As ucExamImageLine In _ImageLineList.Values
+            pnlExamImage.Controls.Remove(oldImageLine)
+        Next
+        _ImageLineList.Clear()
+        For index As Integer = pnlIndex.Controls.Count - 1 To 0 Step -1
+            If TypeOf pnlIndex.Controls(index) Is ucExamQuestIndex Then
+                pnlIndex.Controls.RemoveAt(index)
+            End If
+        Next
+        For index As Integer = pnlExamImageLinkList.Controls.Count - 1 To 0 Step -1
+            If TypeOf pnlExamImageLinkList.Controls(index) Is ucExamImageLink Then
+                pnlExamImageLinkList.Controls.RemoveAt(index)
+            End If
+        Next
+
         For Each questCategory As clsExamQuestCategory In questCategoryList.CategoryList.Values
             If Not IsNothing(questCategory.ImageFileName) AndAlso questCategory.ImageFileName <> "" Then
                 Dim ImageLine As New ucExamImageLine
@@ -546,9 +562,11 @@ Public Class velrovikExamInstruction
     Private Sub velrovikExamInstruction_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Dim g As Graphics = CreateGraphics()
 
-        g.FillRectangle(New SolidBrush(Color.White), 1, 1, lblSeparator.Left, Height - 2)
-        g.FillRectangle(New SolidBrush(BackColor), lblSeparator.Right + 1, 1, Width - lblSeparator.Right - 2, Height - 2)
-        g.DrawRectangle(New System.Drawing.Pen(clsMos.InstructionFormLineColor), 0, 0, Width - 1, Height - 1)
+        Using whiteBrush As New SolidBrush(Color.White), backBrush As New SolidBrush(BackColor), linePen As New System.Drawing.Pen(clsMos.InstructionFormLineColor)
+            g.FillRectangle(whiteBrush, 1, 1, lblSeparator.Left, Height - 2)
+            g.FillRectangle(backBrush, lblSeparator.Right + 1, 1, Width - lblSeparator.Right - 2, Height - 2)
+            g.DrawRectangle(linePen, 0, 0, Width - 1, Height - 1)
+        End Using
 
         g.Dispose()
     End Sub
