@@ -47,7 +47,12 @@ Public Class velrovikHistory
         Me._Data = New clsHistory()
         Me._Data.ReadListXml()
 
+        Dim oldControls(Me.pnlResultList.Controls.Count - 1) As Control
+        Me.pnlResultList.Controls.CopyTo(oldControls, 0)
         Me.pnlResultList.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
 
         Dim intIndex As Integer
 
@@ -165,13 +170,13 @@ Public Class velrovikHistory
     Private Sub _clearBackupDirectory()
         Dim dirTarget As String = Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
         If Directory.Exists(dirTarget) Then
-            ' Files are removed first because a non-recursive Directory.Delete needs an empty
-            ' directory.
+            ' Files are removed first, then the directory is deleted together with its emptied
+            ' subfolders.
             Dim files = Directory.GetFiles(dirTarget, "*", SearchOption.AllDirectories)
             For Each strFile In files
                 File.Delete(strFile)
             Next
-            Directory.Delete(dirTarget)
+            Directory.Delete(dirTarget, True)
         End If
 
     End Sub
