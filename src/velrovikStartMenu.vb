@@ -526,14 +526,14 @@ Public Class velrovikStartMenu
         '問題集ファイル配置先フォルダ削除処理
         Dim di As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath, "backup")
         Dim sr As String
-        ' Directory.Delete without the recursive flag removes only an empty folder, so the files
-        ' are deleted first.
+        ' The files are deleted first, and the folder is then removed together with its
+        ' subfolders.
         If IO.Directory.Exists(di) Then
             Dim allFilePath As String() = IO.Directory.GetFiles(di, "*", IO.SearchOption.AllDirectories)
             For Each sr In allFilePath
                 IO.File.Delete(sr)
             Next
-            IO.Directory.Delete(di)
+            IO.Directory.Delete(di, True)
         End If
     End Sub
 
