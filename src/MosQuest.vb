@@ -176,9 +176,8 @@ Public Class Q3_31
         Dim resourcesPath As String = clsMosBase.GetResourcesFolderPath(3)
         Dim uriageCsvPath As String = System.IO.Path.Combine(resultPath, "uriage.csv")
         Dim orgCsvPath As String = System.IO.Path.Combine(resourcesPath, "uriage.csv")
-        ' File.Copy without overwrite throws if uriage.csv is already there, so AfterProject has
-        ' to have removed it after the previous run.
-        System.IO.File.Copy(orgCsvPath, uriageCsvPath)
+        ' A uriage.csv left from an earlier run is overwritten.
+        System.IO.File.Copy(orgCsvPath, uriageCsvPath, True)
     End Sub
 
     Public Overrides Sub AfterProject()

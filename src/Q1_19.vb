@@ -8,8 +8,8 @@ Public Class Q1_19
     Inherits Q1Base
 
     ''' <summary>
-    ''' Places 店舗.txt in the study folder for the learner to import. File.Copy does not overwrite,
-    ''' so a copy left by an earlier run makes this throw.
+    ''' Places 店舗.txt in the study folder for the learner to import. A copy left by an earlier
+    ''' run is overwritten.
     ''' </summary>
     Public Overrides Sub BeforeProject()
         Dim targetFolderPath As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
@@ -17,11 +17,11 @@ Public Class Q1_19
         Dim targetFilePath As String = System.IO.Path.Combine(targetFolderPath, "店舗.txt")
         Dim resFilePath As String = System.IO.Path.Combine(resFolderPath, "店舗.txt")
 
-        System.IO.File.Copy(resFilePath, targetFilePath)
+        System.IO.File.Copy(resFilePath, targetFilePath, True)
     End Sub
 
     ''' <summary>
-    ''' Removes the copied file; this must run for the next BeforeProject to succeed.
+    ''' Removes the copied file.
     ''' </summary>
     Public Overrides Sub AfterProject()
         Dim targetFolderPath As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)

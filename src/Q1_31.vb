@@ -6,8 +6,8 @@ Imports System.Runtime.InteropServices.Marshal
 Public Class Q1_31
     Inherits Q1Base
     ''' <summary>
-    ''' Copies logo.png from the resources folder into the study folder. File.Copy throws if the
-    ''' file is already there.
+    ''' Copies logo.png from the resources folder into the study folder. A copy left from an
+    ''' earlier run is overwritten.
     ''' </summary>
     Public Overrides Sub BeforeProject()
         Dim destinationFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
@@ -15,7 +15,7 @@ Public Class Q1_31
         Dim filename As String
         filename = IO.Path.Combine(destinationFolder, "logo.png")
         Dim srcFile As String = IO.Path.Combine(sPath, "logo.png")
-        IO.File.Copy(srcFile, filename)
+        IO.File.Copy(srcFile, filename, True)
     End Sub
 
     ''' <summary>

@@ -2,8 +2,8 @@ Public Class Q3_14
     Inherits Q3Base
 
     ''' <summary>
-    ''' Copies fish.jpg from resource folder 3 into the study folder for the exercise. File.Copy
-    ''' without overwrite throws if the file is already there.
+    ''' Copies fish.jpg from resource folder 3 into the study folder for the exercise. A copy left
+    ''' from an earlier run is overwritten.
     ''' </summary>
     Public Overrides Sub BeforeProject()
         Dim studyFolderPath As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory),
@@ -13,7 +13,7 @@ Public Class Q3_14
         Dim resourceFileName As String = IO.Path.Combine(resourcesFolderPath, "fish.jpg")
 
         ' コピー
-        IO.File.Copy(resourceFileName, imageFileName)
+        IO.File.Copy(resourceFileName, imageFileName, True)
     End Sub
 
     ''' <summary>

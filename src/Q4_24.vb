@@ -9,8 +9,8 @@ Public Class Q4_24
     Inherits Q4Base
 
     ''' <summary>
-    ''' Copies 顧客.txt into the study folder. File.Copy without overwrite throws if the file is
-    ''' already there or the folder is missing.
+    ''' Copies 顧客.txt into the study folder, over a copy left from an earlier run. File.Copy
+    ''' throws if the folder is missing.
     ''' </summary>
     Public Overrides Sub BeforeProject()
         'デスクトップにファイルを用意
@@ -25,7 +25,7 @@ Public Class Q4_24
 
         Dim StudyDestFilePath As String = Path.Combine(StudyFilePath, "顧客.txt")
         Dim StudySrcTextFilePath As String = Path.Combine(StudySrcFilePath, "顧客.txt")
-        File.Copy(StudySrcTextFilePath, StudyDestFilePath)
+        File.Copy(StudySrcTextFilePath, StudyDestFilePath, True)
 
     End Sub
 

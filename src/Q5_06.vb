@@ -160,10 +160,9 @@ Public Class Q5_10
         Dim newFileName2 As String = IO.Path.Combine(newFolder, "料金.csv")
         Dim targetName2 As String = IO.Path.Combine(targetFolder, "料金.csv")
 
-        ' File.Copy is called without overwrite, so it throws if a copy is already in the
-        ' study folder.
-        IO.File.Copy(targetName, newFileName)
-        IO.File.Copy(targetName2, newFileName2)
+        ' Copies left from an earlier run are overwritten.
+        IO.File.Copy(targetName, newFileName, True)
+        IO.File.Copy(targetName2, newFileName2, True)
     End Sub
 
     ''' <summary>
