@@ -53,6 +53,7 @@ Public Class ucResultQuest
             lbl.AutoSize = Me.lblQuestBase.AutoSize
             lbl.MaximumSize = Me.lblQuestBase.MaximumSize
             lbl.Font = Me.lblQuestBase.Font
+            lbl.UseMnemonic = False
 
             ' 一行分を表示するラベルに文字列をコピーし、
             lbl.Text = lines(i)
