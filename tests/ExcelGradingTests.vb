@@ -138,6 +138,47 @@ Public Class ExcelGradingTests
         Assert.NotEqual(clsResult.ResultTypes.Right, _Grade(3, 24, AddressOf _Untouched))
     End Sub
 
+    ''' <summary>Q1_26 reads each linked cell's formula, not the value that the cell shows.</summary>
+    <Fact>
+    Public Sub Q1_26_LinkedCells()
+        Dim link = Sub(book As Excel.Workbook)
+                       Dim sheet As Excel.Worksheet = book.Sheets(2)
+                       For row = 6 To 24
+                           sheet.Range("C" & row).Formula = "=日次集計!AI" & (row + If(row < 14, 0, If(row < 20, 1, 2)))
+                           sheet.Range("C" & row).Value = 1200
+                       Next
+                   End Sub
+
+        Assert.Equal(clsResult.ResultTypes.Right, _Grade(1, 26, link))
+        Assert.NotEqual(clsResult.ResultTypes.Right, _Grade(1, 26, AddressOf _Untouched))
+    End Sub
+
+    ''' <summary>Q2_11 takes the ratio column with no fill, which Excel reads as white.</summary>
+    <Fact>
+    Public Sub Q2_11_RatioColumn()
+        Dim ratio = Sub(book As Excel.Workbook)
+                        Dim sheet As Excel.Worksheet = book.Sheets(2)
+                        For row = 4 To 16
+                            sheet.Range("J" & row).Formula = "=H" & row & "/I" & row
+                        Next
+                        With sheet.Range("J4:J16")
+                            .NumberFormat = "0.0%"
+                            .Interior.Color = 16777215
+                            .Font.Size = 11
+                            .Font.Bold = False
+                        End With
+                        sheet.Range("J17").NumberFormat = "General"
+                        sheet.Range("J4:J15").Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = Excel.XlBorderWeight.xlThin
+                        sheet.Range("J4:J15").Borders(Excel.XlBordersIndex.xlEdgeTop).Color = 0
+                        For Each cell In {"J9", "J15", "J16"}
+                            sheet.Range(cell).Borders(Excel.XlBordersIndex.xlEdgeBottom).Weight = Excel.XlBorderWeight.xlMedium
+                        Next
+                    End Sub
+
+        Assert.Equal(clsResult.ResultTypes.Right, _Grade(2, 11, ratio))
+        Assert.NotEqual(clsResult.ResultTypes.Right, _Grade(2, 11, AddressOf _Untouched))
+    End Sub
+
     Private Shared Sub _Table(book As Excel.Workbook)
         Dim sheet As Excel.Worksheet = book.Sheets(1)
         sheet.ListObjects.Count = 1
