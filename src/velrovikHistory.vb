@@ -164,7 +164,6 @@ Public Class velrovikHistory
     End Sub
 
     ''' <summary>
-    ''' iva-2353 add
     ''' Backup directoryを削除する
     ''' </summary>
     Private Sub _clearBackupDirectory()
