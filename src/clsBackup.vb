@@ -7,7 +7,7 @@ Imports System.Xml
 Public Class clsBackup
 
     ' Static
-    Private Shared _FilePath As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath, "backup.xml")
+    Private Shared _FilePath As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath, "backup.xml")
 
     ' Member
     Private xmlDoc As XmlDocument = Nothing

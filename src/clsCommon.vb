@@ -73,7 +73,7 @@ Public Class clsCommon
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function ClipboadClear() As Boolean
+    Public Shared Function ClipboardClear() As Boolean
         Dim ret As Integer
         Dim para As IntPtr
 

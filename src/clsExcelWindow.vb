@@ -180,7 +180,7 @@ Public Class clsExcelWindow
             ''マクロの終了
             _EndMacro()
             ''クリップボードのクリア
-            clsCommon.ClipboadClear()
+            clsCommon.ClipboardClear()
             ' The count is read once. Each pass closes Workbooks(1) because closing shifts the
             ' remaining workbooks down to index 1.
             For i As Integer = 1 To _Excel.Workbooks.Count

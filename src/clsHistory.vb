@@ -6,7 +6,7 @@ Imports System.Xml
 Public Class clsHistory
 
     ' Static
-    Private Shared _FilePath As String = clsMosBase.GetHistoyFolderPath & "\examhistory.xml"
+    Private Shared _FilePath As String = clsMosBase.GetHistoryFolderPath & "\examhistory.xml"
 
     ''' <summary>
     ''' Ascending text order. Fixed-width digit keys sort the same as their numbers. If the
@@ -273,7 +273,7 @@ Public Class clsHistory
             rootNodeTimeStampStr = StartDate.Substring(0, 4) & StartDate.Substring(5, 2) & StartDate.Substring(8, 2) & StartDate.Substring(11, 2) & StartDate.Substring(14, 2) & StartDate.Substring(17, 2)
 
             ' 該当ファイルを削除
-            Dim targetFilePaths As String() = IO.Directory.GetFiles(clsMosBase.GetHistoyFolderPath, String.Format("{0}-*", rootNodeTimeStampStr), IO.SearchOption.AllDirectories)
+            Dim targetFilePaths As String() = IO.Directory.GetFiles(clsMosBase.GetHistoryFolderPath, String.Format("{0}-*", rootNodeTimeStampStr), IO.SearchOption.AllDirectories)
             For Each targetFilePath As String In targetFilePaths
                 ' The file list is a snapshot, so a file may be gone by the time it is deleted.
                 If IO.File.Exists(targetFilePath) = True Then

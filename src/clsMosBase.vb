@@ -18,7 +18,7 @@ Public MustInherit Class clsMosBase
         Dim icon As New Icon(file)
         Return icon
     End Function
-    Public Shared Function GetHistoyFolderPath() As String
+    Public Shared Function GetHistoryFolderPath() As String
         Dim folderPath As String
         ' This is per-user application data. The folder is created on first use, so callers may
         ' assume it exists.
@@ -54,7 +54,7 @@ Public MustInherit Class clsMosBase
         Return String.Format("{0}-{1}.bk", startDateStr, categoryNo)
     End Function
     Public Shared Function ExamTempFolderPath(ByVal examNo As Short, ByVal questNo As Short) As String
-        Dim tempFolderPath As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath, "temp")
+        Dim tempFolderPath As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath, "temp")
         ' The question number is padded to two digits. Exam 2, question 5 gives "temp\2-05", and
         ' 100 or more keeps all its digits. Only the history folder is created, not this one.
         tempFolderPath = System.IO.Path.Combine(tempFolderPath, String.Format("{0}-{1:D2}", examNo, questNo))

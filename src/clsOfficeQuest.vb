@@ -446,8 +446,8 @@ Public MustInherit Class clsOfficeQuest
         ''' the same "tmp.xml". Each class restores only its own element name, "file" or
         ''' "directory".
         ''' </summary>
-        Private Shared ReadOnly _EscapeDirectoryName As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "tmp")
-        Private Shared ReadOnly _StatusFileName As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "tmp.xml")
+        Private Shared ReadOnly _EscapeDirectoryName As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "tmp")
+        Private Shared ReadOnly _StatusFileName As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "tmp.xml")
 
         ''' <summary>
         ''' ファイルを退避する
@@ -607,8 +607,8 @@ Public MustInherit Class clsOfficeQuest
 
     Public Class EscapeDirectory
 
-        Private Shared ReadOnly _EscapeDirectoryName As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "tmp")
-        Private Shared ReadOnly _StatusFileName As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "tmp.xml")
+        Private Shared ReadOnly _EscapeDirectoryName As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "tmp")
+        Private Shared ReadOnly _StatusFileName As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "tmp.xml")
 
         ''' <summary>
         ''' ディレクトリを退避する

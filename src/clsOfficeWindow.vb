@@ -199,7 +199,7 @@ Public MustInherit Class clsOfficeWindow
         Catch ex As Exception
         End Try
 
-        clsCommon.ClipboadClear()
+        clsCommon.ClipboardClear()
 
         Return True
 

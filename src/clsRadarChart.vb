@@ -41,7 +41,7 @@ Public Class clsRadarChart
     ''' ラージサムネイルの使用
     ''' </summary>
     ''' <remarks></remarks>
-    Public IsLergeThumbnail As Boolean = False
+    Public IsLargeThumbnail As Boolean = False
 
     ''' <summary>
     ''' キャンパス
@@ -70,7 +70,7 @@ Public Class clsRadarChart
     ''' Largeサムネイル
     ''' </summary>
     ''' <remarks></remarks>
-    Protected _ThumbnailLergeImageList() As Image
+    Protected _ThumbnailLargeImageList() As Image
 
 #Region "コンストラクタ"
 
@@ -84,11 +84,11 @@ Public Class clsRadarChart
         ' ReDim with upper bound 7 gives eight slots, filled from img_standard1 to img_standard8;
         ' a missing file leaves its slot Nothing.
         ReDim _ThumbnailImageList(7)
-        ReDim _ThumbnailLergeImageList(7)
+        ReDim _ThumbnailLargeImageList(7)
 
         For i As Integer = 0 To _ThumbnailImageList.Length - 1
             _ThumbnailImageList(i) = clsCommon.GetImageFromFile(String.Format("img_standard{0}.png", i + 1))
-            _ThumbnailLergeImageList(i) = clsCommon.GetImageFromFile(String.Format("img_standard{0}_large.png", i + 1))
+            _ThumbnailLargeImageList(i) = clsCommon.GetImageFromFile(String.Format("img_standard{0}_large.png", i + 1))
         Next
 
     End Sub
@@ -132,8 +132,8 @@ Public Class clsRadarChart
 
         'サムネイル選定
         Dim thumbnailList As Image()
-        If IsLergeThumbnail Then
-            thumbnailList = _ThumbnailLergeImageList
+        If IsLargeThumbnail Then
+            thumbnailList = _ThumbnailLargeImageList
         Else
             thumbnailList = _ThumbnailImageList
         End If

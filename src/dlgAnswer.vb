@@ -52,7 +52,7 @@ Public Class dlgAnswer
     End Sub
 
 
-    Public Function IsQueskCheckExist(questIndex As Integer) As Boolean
+    Public Function IsQuestCheckExist(questIndex As Integer) As Boolean
         Return Me._QuestCheckList.ContainsKey(questIndex)
     End Function
 
@@ -62,7 +62,7 @@ Public Class dlgAnswer
     ''' <param name="questIndex">対象のIndex</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function QuestCecked(questIndex As Integer) As Boolean
+    Public Function QuestChecked(questIndex As Integer) As Boolean
         ' An unknown index returns False instead of throwing.
         Return Me._QuestCheckList.ContainsKey(questIndex) AndAlso Me._QuestCheckList.Item(questIndex).Checked
     End Function

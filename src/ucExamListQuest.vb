@@ -48,7 +48,7 @@ Public Class ucExamListQuest
         upt.BackColor = Color.White
         upt.pnlButtom.Visible = False
 
-        Me.velrovikExam.RefreshNextPriv(index)
+        Me.velrovikExam.RefreshNextPrev(index)
         Me.velrovikExam.pbpExamList.Visible = True
         ' Disposed only after velrovikExam has been updated.
         Me.velrovikExam.ExamListForm.Dispose()

@@ -97,7 +97,7 @@ Public Class ucPictureTabPanel
     End Sub
 
     'マーク表示の切替
-    Public Sub changeMaker()
+    Public Sub changeMarker()
         If Me.mark.Visible = False Then
             Me.mark.Visible = True
         Else
@@ -106,12 +106,12 @@ Public Class ucPictureTabPanel
     End Sub
 
     'マーク非表示
-    Public Sub offMaker()
+    Public Sub offMarker()
         Me.mark.Visible = False
     End Sub
 
     'マーク表示の切替
-    Public Sub changeFinMaker()
+    Public Sub changeFinMarker()
         If Me.finmark.Visible = False Then
             Me.finmark.Visible = True
         Else

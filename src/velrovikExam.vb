@@ -463,7 +463,7 @@ Public Class velrovikExam
         Next
 
         ' _QuestEndNum is the inclusive index of the project's last task. With start 7, Task 1 and
-        ' 5 visible tabs it is 7 - 1 + 5 = 11. RefreshNextPriv and PbpSaiten_Click both rely on it
+        ' 5 visible tabs it is 7 - 1 + 5 = 11. RefreshNextPrev and PbpSaiten_Click both rely on it
         ' being inclusive.
         Me._QuestEndNum = Me._QuestStartNum - container.ExamQuest.Task + _QuestCurrentCnt
         Me.pbpPreTask.Visible = False
@@ -475,7 +475,7 @@ Public Class velrovikExam
         Me.pbpAnime.Visible = False
 
         Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo))
-        Dim backupExamfile As String = IO.Path.Combine(IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup"), clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo, _ClsQuestCategory.CategoryNo))
+        Dim backupExamfile As String = IO.Path.Combine(IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup"), clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo, _ClsQuestCategory.CategoryNo))
         _OfcApp.CloseFile()
 
         If Me.IsReview Then
@@ -495,7 +495,7 @@ Public Class velrovikExam
                     _StartMenu.Exam.FirstBoot = False
                 End If
             End If
-            Dim historyExamfile As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), clsMosBase.ExamReviewFileName(Me._NowQuest.ProjectNo, timeStr))
+            Dim historyExamfile As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), clsMosBase.ExamReviewFileName(Me._NowQuest.ProjectNo, timeStr))
             If Not IO.File.Exists(examfile) Then
                 ' History is copied in only when no backup copy exists. When one does, the backup
                 ' is copied in below instead, so the backup takes precedence over history.
@@ -565,7 +565,7 @@ Public Class velrovikExam
 
     Private Sub _ExamEnd()
         Dim QuestContainerIndexMax As Integer = Me._QuestContainerList.Count - 1
-        _ProgressBarForm.setExamQuentity(QuestContainerIndexMax + 1)
+        _ProgressBarForm.setExamQuantity(QuestContainerIndexMax + 1)
         _ProgressBarForm.Show()
         For qi = 0 To QuestContainerIndexMax
             Dim container = Me._QuestContainerList(qi)
@@ -593,7 +593,7 @@ Public Class velrovikExam
         ' ended.
         clsBackup.DeleteBackupXml()
 
-        Dim tempDir = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "temp")
+        Dim tempDir = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "temp")
         If System.IO.Directory.Exists(tempDir) Then
             ' A failure while deleting the temp folder is discarded so the end of the exam still
             ' completes.
@@ -671,7 +671,7 @@ Public Class velrovikExam
             _ClsQuestCategory = _QuestCategoryList.GetCategory(_NowQuest.QuestNo, False)
 
             ' The name uses StartDate formatted as yyyyMMddHHmmss, not StartDateStr.
-            Dim reviewFilePath As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), clsMosBase.ExamReviewFileName(Me._NowQuest.ProjectNo, Me._StartMenu.Exam.StartDate.ToString("yyyyMMddHHmmss")))
+            Dim reviewFilePath As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), clsMosBase.ExamReviewFileName(Me._NowQuest.ProjectNo, Me._StartMenu.Exam.StartDate.ToString("yyyyMMddHHmmss")))
             Dim examFilePath As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo))
             ' The first saved review file for a project is kept. The study copy is deleted only
             ' when it has just been copied.
@@ -962,7 +962,7 @@ Public Class velrovikExam
         If Not Me.IsReview Then
 
             Dim bkupExamfile As String = clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo)
-            Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
+            Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
             Dim backupfile As String = IO.Path.Combine(backupFolder, bkupExamfile)
             If (IO.File.Exists(backupfile)) Then
                 _OfcApp.CloseFile()
@@ -1060,7 +1060,7 @@ Public Class velrovikExam
         Me.TopMost = False
         Dim dlg As New dlgAnswer(velrovikQuest.QuestIndex, True)
         dlg.ShowDialog()
-        velrovikQuest.pcpCheck.Checked = dlg.QuestCecked(velrovikQuest.QuestIndex)
+        velrovikQuest.pcpCheck.Checked = dlg.QuestChecked(velrovikQuest.QuestIndex)
         dlg.Dispose()
         _OfcApp.Enabled = True
         _setForegroundOfficeWindow()
@@ -1135,7 +1135,7 @@ Public Class velrovikExam
         upt1.BackColor = Color.White
         upt1.pnlButtom.Visible = False
 
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
         Me.pbpPreOverview.Visible = True
         Me.pbpNextOverview.Visible = False
 
@@ -1166,7 +1166,7 @@ Public Class velrovikExam
         upt2.Active = True
         upt2.BackColor = Color.White
         upt2.pnlButtom.Visible = False
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
         Me.pbpPreOverview.Visible = False
         Me.pbpNextOverview.Visible = False
     End Sub
@@ -1197,7 +1197,7 @@ Public Class velrovikExam
         upt3.Active = True
         upt3.BackColor = Color.White
         upt3.pnlButtom.Visible = False
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
         Me.pbpPreOverview.Visible = False
         Me.pbpNextOverview.Visible = False
     End Sub
@@ -1228,7 +1228,7 @@ Public Class velrovikExam
         upt4.Active = True
         upt4.BackColor = Color.White
         upt4.pnlButtom.Visible = False
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
         Me.pbpPreOverview.Visible = False
         Me.pbpNextOverview.Visible = False
     End Sub
@@ -1259,7 +1259,7 @@ Public Class velrovikExam
         upt5.Active = True
         upt5.BackColor = Color.White
         upt5.pnlButtom.Visible = False
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
         Me.pbpPreOverview.Visible = False
         Me.pbpNextOverview.Visible = False
     End Sub
@@ -1290,7 +1290,7 @@ Public Class velrovikExam
         upt6.Active = True
         upt6.BackColor = Color.White
         upt6.pnlButtom.Visible = False
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
         Me.pbpPreOverview.Visible = False
         Me.pbpNextOverview.Visible = False
     End Sub
@@ -1322,7 +1322,7 @@ Public Class velrovikExam
         upt7.Active = True
         upt7.BackColor = Color.White
         upt7.pnlButtom.Visible = False
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
         Me.pbpPreOverview.Visible = False
         Me.pbpNextOverview.Visible = False
     End Sub
@@ -1361,7 +1361,7 @@ Public Class velrovikExam
                     ' Only the active task tab is toggled; the overview tab is skipped. The
                     ' quest's flag then mirrors the tab's marker.
                     If Not upt.Overview Then
-                        upt.changeMaker()
+                        upt.changeMarker()
                         Dim cont = Me._QuestContainerList.Item(Me._QuestCurrentNum)
                         cont.ExamQuest.Mark = upt.mark.Visible
                     End If
@@ -1376,7 +1376,7 @@ Public Class velrovikExam
                 Dim upt = DirectCast(contTmp, ucPictureTabPanel)
                 If upt.Active = True Then
                     If Not upt.Overview Then
-                        upt.changeFinMaker()
+                        upt.changeFinMarker()
                         Dim cont = Me._QuestContainerList.Item(Me._QuestCurrentNum)
                         cont.ExamQuest.FinMark = upt.finmark.Visible
                     End If
@@ -1453,7 +1453,7 @@ Public Class velrovikExam
             For Each ctlTmp In Me.Controls
                 If ctlTmp.GetType Is GetType(ucPictureTabPanel) Then
                     Dim upttab As ucPictureTabPanel = DirectCast(ctlTmp, ucPictureTabPanel)
-                    upttab.offMaker()
+                    upttab.offMarker()
                     upttab.offFinMarker()
                 End If
             Next
@@ -1570,7 +1570,7 @@ Public Class velrovikExam
         Dim cont As clsExamQuestContainer = Me._QuestContainerList.Item(Me._QuestCurrentNum)
         lblExam.Text = cont.ExamQuest.Text
 
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
 
     End Sub
 
@@ -1590,7 +1590,7 @@ Public Class velrovikExam
         Dim cont As clsExamQuestContainer = Me._QuestContainerList.Item(Me._QuestCurrentNum)
         lblExam.Text = cont.ExamQuest.Text
 
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
 
     End Sub
 
@@ -1630,7 +1630,7 @@ Public Class velrovikExam
         upt1.BackColor = Color.White
         upt1.pnlButtom.Visible = False
 
-        RefreshNextPriv(Me._QuestCurrentNum)
+        RefreshNextPrev(Me._QuestCurrentNum)
         Me.pbpNextOverview.Visible = False
     End Sub
 
@@ -1639,7 +1639,7 @@ Public Class velrovikExam
     ''' first. The next-task button is shown before _QuestEndNum. Flag and done buttons are always
     ''' shown; the answer button only when answers are allowed.
     ''' </summary>
-    Public Sub RefreshNextPriv(ByVal currentNum As Integer)
+    Public Sub RefreshNextPrev(ByVal currentNum As Integer)
 
         Me._QuestCurrentNum = currentNum
         '最初のプロジェクトかを確認
@@ -1771,7 +1771,7 @@ Public Class velrovikExam
         Dim bkupExamfile As String = clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo)
         Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, bkupExamfile)
 
-        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
+        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
         If Not IO.Directory.Exists(backupFolder) Then
             IO.Directory.CreateDirectory(backupFolder)
         End If
@@ -1800,7 +1800,7 @@ Public Class velrovikExam
     End Sub
 
     Private Sub _removeUserFile()
-        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
+        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
         If IO.Directory.Exists(backupFolder) Then
             ' Only exam numbers 1 to 5 and project numbers 1 to 7 are tried. A study copy that
             ' already exists is kept, and the backup is dropped either way.
@@ -1829,7 +1829,7 @@ Public Class velrovikExam
     End Sub
 
     Public Sub RefreshUserFile(index As Integer)
-        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
+        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
 
         ' Every study copy in the tried ranges is moved into the backup folder. After that, only
         ' the file for container index is copied back.
@@ -1875,7 +1875,7 @@ Public Class velrovikExam
     ''' backup.
     ''' </summary>
     Private Sub _removeUserFileForReview()
-        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
+        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
 
         If Not IO.Directory.Exists(backupFolder) Then
             IO.Directory.CreateDirectory(backupFolder)
@@ -1937,7 +1937,7 @@ Public Class velrovikExam
     End Sub
 
     Private Sub _removeHistoryFileToBackup()
-        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
+        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
         If Not IO.Directory.Exists(backupFolder) Then
             IO.Directory.CreateDirectory(backupFolder)
         End If
@@ -1955,7 +1955,7 @@ Public Class velrovikExam
             Me._QuestCategoryList = New clsExamQuestCategoryList
             Me._QuestCategoryList.SetCategoryList(container.ExamQuest.ExamNo)
             Dim category As clsExamQuestCategory = Me._QuestCategoryList.GetCategory(container.ExamQuest.QuestNo, False)
-            Dim historyFile As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), clsMosBase.ExamReviewFileName(container.ExamQuest.ProjectNo, timeStr))
+            Dim historyFile As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), clsMosBase.ExamReviewFileName(container.ExamQuest.ProjectNo, timeStr))
             Dim bkupExamfile As String = clsMosBase.ExamFileName(container.ExamQuest.FileName, container.ExamQuest.ExamNo, category.CategoryNo)
             Dim backupfile As String = IO.Path.Combine(backupFolder, bkupExamfile)
             ' An existing backup copy is never replaced by the history file.

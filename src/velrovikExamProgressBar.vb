@@ -9,7 +9,7 @@ Public Class velrovikExamProgressBar
     ''' カウントする問題数
     ''' </summary>
     ''' <remarks></remarks>
-    Private _ExamQuentity As Integer = 0
+    Private _ExamQuantity As Integer = 0
     ''' <summary>
     ''' コンストラクタ
     ''' </summary>
@@ -53,11 +53,11 @@ Public Class velrovikExamProgressBar
     ''' <summary>
     ''' カウントする問題数をセットする
     ''' </summary>
-    ''' <param name="examQuentity">カウントする問題数</param>
+    ''' <param name="examQuantity">カウントする問題数</param>
     ''' <remarks></remarks>
-    Public Sub setExamQuentity(ByVal examQuentity As Integer)
+    Public Sub setExamQuantity(ByVal examQuantity As Integer)
         ' Only the total changes here, and the count already added is kept.
-        Me._ExamQuentity = examQuentity
+        Me._ExamQuantity = examQuantity
     End Sub
     ''' <summary>
     ''' 追加する問題数をセットする
@@ -67,12 +67,12 @@ Public Class velrovikExamProgressBar
     Public Sub countExamNumber(countInt As Integer)
         Me._ExamCount = Me._ExamCount + countInt
         ' Capping the count keeps the bar at 100 or below, however much is added.
-        If Me._ExamCount > Me._ExamQuentity Then
-            Me._ExamCount = Me._ExamQuentity
+        If Me._ExamCount > Me._ExamQuantity Then
+            Me._ExamCount = Me._ExamQuantity
         End If
         ' The count is scaled to a percent of the total. For example, 7 of 20 gives 35.
-        ' setExamQuentity must first be given a positive total.
-        Me._ProgressBar.WriteGraph(Me._ExamCount * 100 / Me._ExamQuentity)
+        ' setExamQuantity must first be given a positive total.
+        Me._ProgressBar.WriteGraph(Me._ExamCount * 100 / Me._ExamQuantity)
     End Sub
 
     Private Sub velrovikExamProgressBar_Resize(sender As Object, e As EventArgs) Handles Me.Resize

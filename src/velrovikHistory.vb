@@ -167,7 +167,7 @@ Public Class velrovikHistory
     ''' Backup directoryを削除する
     ''' </summary>
     Private Sub _clearBackupDirectory()
-        Dim dirTarget As String = Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
+        Dim dirTarget As String = Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
         If Directory.Exists(dirTarget) Then
             ' Files are removed first, then the directory is deleted together with its emptied
             ' subfolders.

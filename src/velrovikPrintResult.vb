@@ -46,7 +46,7 @@ Public Class velrovikPrintResult
 
         ' レーダーチャート
         Dim objRadarChart As New clsRadarChart(Me.picRadar)
-        objRadarChart.IsLergeThumbnail = False
+        objRadarChart.IsLargeThumbnail = False
         objRadarChart.Radius = 80
         objRadarChart.WriteChart(Rates)
 

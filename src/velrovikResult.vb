@@ -516,8 +516,8 @@ Public Class velrovikResult
                 Dim ucq As ucResultQuest = CType(ctl, ucResultQuest)
                 ' Only quests that the dialog reports a check state for are updated. Others keep
                 ' their current check state.
-                If hintAnswer.IsQueskCheckExist(ucq.QuestIndex) Then
-                    ucq.pcpReview.Checked = hintAnswer.QuestCecked(ucq.QuestIndex)
+                If hintAnswer.IsQuestCheckExist(ucq.QuestIndex) Then
+                    ucq.pcpReview.Checked = hintAnswer.QuestChecked(ucq.QuestIndex)
                 End If
             End If
         Next

@@ -524,7 +524,7 @@ Public Class velrovikStartMenu
     '受渡ファイルフォルダクリア処理
     Private Sub _clearBackupDirectory()
         '問題集ファイル配置先フォルダ削除処理
-        Dim di As String = IO.Path.Combine(clsMosBase.GetHistoyFolderPath, "backup")
+        Dim di As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath, "backup")
         Dim sr As String
         ' The files are deleted first, and the folder is then removed together with its
         ' subfolders.

@@ -163,12 +163,12 @@ Public Class ResultHistoryTests
         File.WriteAllText(_ReviewFile(startDate), "")
         clsHistory.WriteDataXml(exam)
         ' The history must be the one these tests set up.
-        Assert.StartsWith(_ConfigFolder, clsMosBase.GetHistoyFolderPath())
-        Assert.True(File.Exists(Path.Combine(clsMosBase.GetHistoyFolderPath(), "examhistory.xml")))
+        Assert.StartsWith(_ConfigFolder, clsMosBase.GetHistoryFolderPath())
+        Assert.True(File.Exists(Path.Combine(clsMosBase.GetHistoryFolderPath(), "examhistory.xml")))
     End Sub
 
     Private Shared Function _ReviewFile(startDate As Date) As String
-        Return Path.Combine(clsMosBase.GetHistoyFolderPath(), clsMosBase.ExamReviewFileName(1, startDate.ToString("yyyyMMddHHmmss")))
+        Return Path.Combine(clsMosBase.GetHistoryFolderPath(), clsMosBase.ExamReviewFileName(1, startDate.ToString("yyyyMMddHHmmss")))
     End Function
 
     Private Shared Function _Key(startDate As Date) As String
