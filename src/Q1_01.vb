@@ -31,17 +31,17 @@ Public Class Q1_01
                 '
                 ' Checking the rotation of the shape
                 '
-                Dim objWorsheet As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNumber)
+                Dim objWorksheet As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNumber)
                 ' Only the first shape on the sheet is checked, and 90 is in degrees.
-                ret.AddResult(objWorsheet.Shapes.Item(1).Rotation = 90)
+                ret.AddResult(objWorksheet.Shapes.Item(1).Rotation = 90)
             Else
                 ret.AddResult(False)
             End If
 
             Dim xDoc As New Xml.XmlDocument
             Dim tbl As Xml.XmlNameTable = xDoc.NameTable
-            Dim xNamespase As New Xml.XmlNamespaceManager(tbl)
-            clsXml.AddNamespace(xNamespase)
+            Dim xNamespace As New Xml.XmlNamespaceManager(tbl)
+            clsXml.AddNamespace(xNamespace)
             Dim nodeList As Xml.XmlNodeList
             Dim xEle As Xml.XmlElement
             tempPath = clsExcelQuest.WriteExcelXML(_Excel.App)
@@ -56,7 +56,7 @@ Public Class Q1_01
                 For i As Integer = 0 To nodeList.Item(0).ChildNodes.Count
                     ' This is an exact string match, so a different attribute order, prefix or
                     ' extra child fails.
-                    ret.AddResult(nodeList.Item(0).InnerXml.ToString = "<a14:artisticTexturizer xmlns:a14=""http://schemas.microsoft.com/office/drawing/2010/main"" />")
+                    ret.AddResult(nodeList.Item(0).InnerXml = "<a14:artisticTexturizer xmlns:a14=""http://schemas.microsoft.com/office/drawing/2010/main"" />")
                 Next i
             Else
                 ' Finally still runs before this return.

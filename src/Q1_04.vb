@@ -3,15 +3,8 @@ Public Class Q1_04
 
     Protected Overrides Function Mark() As Boolean
         Dim ret As New clsResult
-        Dim tempPath As String = ""
 
         Try
-            Dim fixedFormatValue As Object
-
-            fixedFormatValue = clsCommon.GetRegValue("Software\Microsoft\Office\14.0\Common\FixedFormat", "ViewFixedFormat")
-            If IsNothing(fixedFormatValue) Then
-                fixedFormatValue = 1
-            End If
 
             Dim fileInfo As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(IO.Path.Combine(StudyCurrentFolderPath, "英国長期語学研修.pdf"))
             ' Passes on the PDF's existence in the study folder alone, and its contents are not

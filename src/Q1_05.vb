@@ -10,8 +10,8 @@ Public Class Q1_05
         Try
             Dim xDoc As New Xml.XmlDocument
             Dim tbl As Xml.XmlNameTable = xDoc.NameTable
-            Dim xNamespase As New Xml.XmlNamespaceManager(tbl)
-            clsXml.AddNamespace(xNamespase)
+            Dim xNamespace As New Xml.XmlNamespaceManager(tbl)
+            clsXml.AddNamespace(xNamespace)
             Dim nodeList As Xml.XmlNodeList
             Dim xEle As Xml.XmlElement
             tempPath = clsExcelQuest.WriteExcelXML(_Excel.App)
@@ -20,7 +20,7 @@ Public Class Q1_05
                 xDoc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(tempPath, "userCustomization\customUI.xml")))
                 xEle = xDoc.DocumentElement
                 '
-                ' Checking the Customizations.xml file, Save As Command is added to the Quick Access Toolbar
+                ' Checking the customUI.xml part, Save As Command is added to the Quick Access Toolbar
                 '
                 nodeList = xEle.GetElementsByTagName("mso:documentControls")
                 Dim found As Boolean = False

@@ -22,9 +22,9 @@ Public Class Q1_10
                 If rs.IsRight Then
                     Dim xdoc As New XmlDocument
                     Dim lTbl As XmlNameTable = xdoc.NameTable
-                    Dim lNamespaceManeger = New XmlNamespaceManager(lTbl)
-                    clsXml.AddNamespace(lNamespaceManeger)
-                    lNamespaceManeger.AddNamespace("xl", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
+                    Dim lNamespaceManager = New XmlNamespaceManager(lTbl)
+                    clsXml.AddNamespace(lNamespaceManager)
+                    lNamespaceManager.AddNamespace("xl", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
                     Dim bool_sortstate As Boolean = False
                     ' xmlLoc is empty when nothing was exported. xdoc then stays empty, no
                     ' sortState is found, and a failure is recorded at the end.
@@ -44,10 +44,10 @@ Public Class Q1_10
                         End If
                     End If
                     ' The sort must cover exactly E4:G19.
-                    Dim node As System.Xml.XmlNode = xdoc.SelectSingleNode("//xl:sortState[@ref='E4:G19']", lNamespaceManeger)
+                    Dim node As System.Xml.XmlNode = xdoc.SelectSingleNode("//xl:sortState[@ref='E4:G19']", lNamespaceManager)
                     If Not IsNothing(node) Then
                         'sortCondition要素の存在チェック
-                        Dim sortConditionNodes = node.SelectNodes("//xl:sortCondition", lNamespaceManeger)
+                        Dim sortConditionNodes = node.SelectNodes("//xl:sortCondition", lNamespaceManager)
                         If sortConditionNodes.Count = 1 Then
                             Dim ref1 = sortConditionNodes(0).Attributes("ref").Value
                             ' The sort key may be F3:F19, F4:F19 or any single cell from F3 to

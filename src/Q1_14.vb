@@ -57,15 +57,15 @@ Public Class Q1_14
                         result = result Or compret
                     Next
                     ret.AddResult(result)
-                    Dim greenColor As Double = 15917529
-                    Dim blueColor As Double = 16777215
+                    Dim lightBlueColor As Double = 15917529
+                    Dim whiteColor As Double = 16777215
 
-                    ' Even rows 4, 6 and 8 must have greenColor, and odd rows 5, 7 and 9
-                    ' blueColor.
+                    ' Even rows 4, 6 and 8 must have lightBlueColor, and odd rows 5, 7 and 9
+                    ' whiteColor.
                     If row Mod 2 = 0 Then
-                        ret.AddResult(objWorkSheet.Range("D" & row).Interior.Color = greenColor)
+                        ret.AddResult(objWorkSheet.Range("D" & row).Interior.Color = lightBlueColor)
                     ElseIf row Mod 2 = 1 Then
-                        ret.AddResult(objWorkSheet.Range("D" & row).Interior.Color = blueColor)
+                        ret.AddResult(objWorkSheet.Range("D" & row).Interior.Color = whiteColor)
                     End If
                 Next
 
@@ -79,11 +79,10 @@ Public Class Q1_14
                     ret.AddResult(objRange.Interior.Color = 16777215)
                     ret.AddResult(objRange.Font.Size = 11)
                     ret.AddResult(objRange.Font.Bold)
-                    ' LineStyle 1 is xlContinuous and -4119 is xlDouble. Both edges must also
-                    ' match the exact colours.
-                    ret.AddResult(objRange.Borders(XlBordersIndex.xlEdgeTop).LineStyle = 1)
+                    ' Both edges must also match the exact colours.
+                    ret.AddResult(objRange.Borders(XlBordersIndex.xlEdgeTop).LineStyle = XlLineStyle.xlContinuous)
                     ret.AddResult(objRange.Borders(XlBordersIndex.xlEdgeTop).Color = 12874308)
-                    ret.AddResult(objRange.Borders(XlBordersIndex.xlEdgeBottom).LineStyle = -4119)
+                    ret.AddResult(objRange.Borders(XlBordersIndex.xlEdgeBottom).LineStyle = XlLineStyle.xlDouble)
                     ret.AddResult(objRange.Borders(XlBordersIndex.xlEdgeBottom).Color = 13998939)
                 Next
                 ret.AddResult(objWorkSheet.Range("D10").NumberFormat = "General")

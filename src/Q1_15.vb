@@ -38,8 +38,7 @@ Public Class Q1_15
                 If objWorkSheet.Shapes.Count > 0 And cnt = 1 Then
                     For i As Integer = 1 To objWorkSheet.Shapes.Count
                         If objWorkSheet.Shapes.Item(i).Type = MsoShapeType.msoChart Then
-                            ' Visible is an MsoTriState, where msoTrue is -1.
-                            ret.AddResult(objWorkSheet.Shapes.Item(i).Visible = -1)
+                            ret.AddResult(objWorkSheet.Shapes.Item(i).Visible = MsoTriState.msoTrue)
                             ' The shape's OLE object is the ChartObject that holds the Chart.
                             Dim objChart As Chart = CType(objWorkSheet.Shapes.Item(i).OLEFormat.Object, ChartObject).Chart
                             Dim xAxis As Axis = objChart.Axes(XlAxisType.xlCategory, XlAxisGroup.xlPrimary)

@@ -29,11 +29,9 @@ Public Class Q1_17
                 If objPageSetup.Zoom = 65 Then
                     Dim pageBrPos() As Integer = {112, 243, 380}
                     Dim cnt As Integer
-                    Dim strBrPos As String
                     cnt = 0
                     For hp As Integer = 1 To objWorkSheet.HPageBreaks.Count
 
-                        strBrPos = objWorkSheet.HPageBreaks(hp).Location.Address
                         For Each pos As Integer In pageBrPos
                             ' A break's Location is the first cell below it, so the breaks must
                             ' sit above rows 112, 243 and 380. Extra breaks are allowed, and the

@@ -44,22 +44,22 @@ Public Class Q1_19
             _App.OpenFile(xlsFilePath)
             Dim shtNo As Integer = findSheetNumber("売上")
             If 1 <= shtNo Then
-                Dim objWorKSheet As Worksheet
-                Dim objWorKBook As Workbook
-                objWorKBook = _Excel.App.ActiveWorkbook
-                objWorKSheet = objWorKBook.Sheets(shtNo)
+                Dim objWorkSheet As Worksheet
+                Dim objWorkBook As Workbook
+                objWorkBook = _Excel.App.ActiveWorkbook
+                objWorkSheet = objWorkBook.Sheets(shtNo)
                 Dim rowPos As Integer
                 rowPos = 2
                 ' Scans from row 2 and stops at the first blank F, so rows after a gap are not
                 ' checked.
-                While Not CStr(objWorKSheet.Range("F" & rowPos.ToString).Value) = ""
-                    If (CStr(objWorKSheet.Range("C" & rowPos.ToString).Value) = "D05-S-BLU") Then
-                        If CStr(objWorKSheet.Range("B" & rowPos.ToString).Value) = "KJ" Then
+                While Not CStr(objWorkSheet.Range("F" & rowPos.ToString).Value) = ""
+                    If (CStr(objWorkSheet.Range("C" & rowPos.ToString).Value) = "D05-S-BLU") Then
+                        If CStr(objWorkSheet.Range("B" & rowPos.ToString).Value) = "KJ" Then
                             ' For D05-S-BLU, only KJ rows may hold 2 in F. A non-numeric F makes
                             ' CInt throw, which fails the task.
-                            ret.AddResult(CInt(objWorKSheet.Range("F" & rowPos.ToString).Value) = 2)
+                            ret.AddResult(CInt(objWorkSheet.Range("F" & rowPos.ToString).Value) = 2)
                         Else
-                            ret.AddResult(Not CInt(objWorKSheet.Range("F" & rowPos.ToString).Value) = 2)
+                            ret.AddResult(Not CInt(objWorkSheet.Range("F" & rowPos.ToString).Value) = 2)
                         End If
                     End If
                     rowPos += 1

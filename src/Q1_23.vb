@@ -21,13 +21,12 @@ Public Class Q1_23
             Dim index As Integer = findSheetNumber("日次集計")
             If index > 0 Then
                 ' Sheets is 1-based, so a missing sheet (index not positive) fails. Below,
-                ' automatic outline styles must be off and summary columns on the right (-4152 is
-                ' xlSummaryOnRight).
+                ' automatic outline styles must be off and summary columns on the right.
                 Dim ws As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(index)
                 'アウトラインのスタイル解除 
                 ret.AddResult(Not ws.Outline.AutomaticStyles)
                 '集計行の設定 右端
-                ret.AddResult(ws.Outline.SummaryColumn = -4152)
+                ret.AddResult(ws.Outline.SummaryColumn = Excel.XlSummaryColumn.xlSummaryOnRight)
                 Dim rng1 As Excel.Range
                 Dim rng2 As Excel.Range
                 Dim rng3 As Excel.Range

@@ -17,19 +17,19 @@ Public Class Q1_25
                 With ws.PageSetup
                     'ページ設定数値はポイント単位で保持
                     'cm単位をポイントに変換
-                    Dim cmHeader As Double = ws.Application.CentimetersToPoints(3)
-                    Dim cmFooter As Double = ws.Application.CentimetersToPoints(1.5)
+                    Dim marginPt As Double = ws.Application.CentimetersToPoints(3)
+                    Dim headerFooterPt As Double = ws.Application.CentimetersToPoints(1.5)
                     ' Values are in points. 3 cm is about 85.04 pt and 1.5 cm about 42.52 pt, and
                     ' each margin must lie strictly within ±0.00005 pt of its target.
                     Dim Tolerance As Double = 0.00005 '誤差のしきい値
                     ' Order must match pageMargins: top, bottom, left and right at 3 cm, then
                     ' header and footer at 1.5 cm.
-                    margins(0) = cmHeader
-                    margins(1) = cmHeader
-                    margins(2) = cmHeader
-                    margins(3) = cmHeader
-                    margins(4) = cmFooter
-                    margins(5) = cmFooter
+                    margins(0) = marginPt
+                    margins(1) = marginPt
+                    margins(2) = marginPt
+                    margins(3) = marginPt
+                    margins(4) = headerFooterPt
+                    margins(5) = headerFooterPt
                     '上、下、左、右のマージン
                     pageMargins(0) = .TopMargin
                     pageMargins(1) = .BottomMargin

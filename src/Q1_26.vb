@@ -26,9 +26,9 @@ Public Class Q1_26
                         n = 2
                     End If
                     Dim cAddress As String = "C" & i.ToString
-                    Dim Anser As String = "=日次集計!AI" & (i + n).ToString
+                    Dim expectedFormula As String = "=日次集計!AI" & (i + n).ToString
                     ' The cell's Formula must equal the formula string exactly.
-                    ret.AddResult(CStr(ws.Range(cAddress).Formula) = Anser)
+                    ret.AddResult(CStr(ws.Range(cAddress).Formula) = expectedFormula)
                 Next
             Else
                 ret.AddResult(False)

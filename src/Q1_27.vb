@@ -6,15 +6,15 @@ Public Class Q1_27
     Inherits Q1Base
     Protected Overrides Function Mark() As Boolean
         '初期ファイル
-        Dim dSheet As String
+        Dim filePath As String
         Dim destinationFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        dSheet = IO.Path.Combine(destinationFolder, "mogi1-kadai6.xlsx")
+        filePath = IO.Path.Combine(destinationFolder, "mogi1-kadai6.xlsx")
 
         'ファイルが開かれていたら一度閉じる
         _App.CloseFile()
 
         'ファイルを開く
-        _App.OpenFile(dSheet)
+        _App.OpenFile(filePath)
 
         Dim ret As New clsResult
 
@@ -39,11 +39,11 @@ Public Class Q1_27
                     Dim j As Integer
                     For j = 2 To Mx(i)
                         Dim CellDataName As String = "H" & j & ":H" & j
-                        Dim PttenRes As String = ws.Range(CellDataName).Formula.ToString
+                        Dim cellFormula As String = ws.Range(CellDataName).Formula.ToString
                         ' Each H cell must multiply G of its own row by K2 with the row of K
                         ' anchored. Either operand order is accepted, with or without $ on G and
                         ' on K's column.
-                        ret.AddResult(clsExcelQuest.CompFormula(PttenRes, "=G" & j & "*K$2") Or clsExcelQuest.CompFormula(PttenRes, "=G" & j & "*$K$2") Or clsExcelQuest.CompFormula(PttenRes, "=$G" & j & "*K$2") Or clsExcelQuest.CompFormula(PttenRes, "=$G" & j & "*$K$2") Or clsExcelQuest.CompFormula(PttenRes, "=K$2*G" & j) Or clsExcelQuest.CompFormula(PttenRes, "=$K$2*G" & j) Or clsExcelQuest.CompFormula(PttenRes, "=K$2*$G" & j) Or clsExcelQuest.CompFormula(PttenRes, "=$K$2*$G" & j))
+                        ret.AddResult(clsExcelQuest.CompFormula(cellFormula, "=G" & j & "*K$2") Or clsExcelQuest.CompFormula(cellFormula, "=G" & j & "*$K$2") Or clsExcelQuest.CompFormula(cellFormula, "=$G" & j & "*K$2") Or clsExcelQuest.CompFormula(cellFormula, "=$G" & j & "*$K$2") Or clsExcelQuest.CompFormula(cellFormula, "=K$2*G" & j) Or clsExcelQuest.CompFormula(cellFormula, "=$K$2*G" & j) Or clsExcelQuest.CompFormula(cellFormula, "=K$2*$G" & j) Or clsExcelQuest.CompFormula(cellFormula, "=$K$2*$G" & j))
                     Next j
                 End With
                 ' The row just below the data must stay empty, so a formula filled too far fails.

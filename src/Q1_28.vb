@@ -17,10 +17,10 @@ Public Class Q1_28
 
                 ' K5 must average G2:G27 where F2:F27 is ヨット, using AVERAGEIF or AVERAGEIFS. Only
                 ' the all-relative and all-absolute forms of each are listed.
-                Dim AnserText As String = (ws.Range("K5:K5").Formula).ToString
+                Dim cellFormula As String = (ws.Range("K5:K5").Formula).ToString
                 Dim st As Boolean = False
                 For j = 0 To stFormulaEx.Length - 1
-                    st = st Or clsExcelQuest.CompFormula(AnserText, stFormulaEx(j))
+                    st = st Or clsExcelQuest.CompFormula(cellFormula, stFormulaEx(j))
                 Next j
                 ret.AddResult(st)
             Else

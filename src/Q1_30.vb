@@ -8,7 +8,7 @@ Imports System.Runtime.InteropServices.Marshal
 Public Class Q1_30
     Inherits Q1Base
     Protected Overrides Function Mark() As Boolean
-        Dim ShtAy() As String = {"10月", "11月", "会員名簿"} 'シート名の配列
+        Dim sheetNames() As String = {"10月", "11月", "会員名簿"} 'シート名の配列
         Dim ret As New clsResult
         Try
             With _Excel.App.ActiveWorkbook
@@ -16,8 +16,8 @@ Public Class Q1_30
                 ' First pass: each sheet must fit one page tall and wide, and 会員名簿 must have no
                 ' print area. A missing sheet fails outright, so every index in the second pass is
                 ' positive.
-                For i = 0 To ShtAy.Length - 1
-                    Dim index As Integer = findSheetNumber(ShtAy(i))
+                For i = 0 To sheetNames.Length - 1
+                    Dim index As Integer = findSheetNumber(sheetNames(i))
                     If index <= 0 Then
                         Return False
                     End If
@@ -47,11 +47,11 @@ Public Class Q1_30
                 '-4142 = xlnone改ページを解除する
                 '-4105 = Auto改ページを自動にする
                 'Part2 縦方向 = 会員名簿
-                Dim BpRelationP2() As Integer = {81, 81, 80}
+                Dim maxZoom() As Integer = {81, 81, 80}
 
-                For i = 0 To ShtAy.Length - 1
+                For i = 0 To sheetNames.Length - 1
                     Dim j As Integer
-                    Dim index As Integer = findSheetNumber(ShtAy(i))
+                    Dim index As Integer = findSheetNumber(sheetNames(i))
                     Dim ws As Excel._Worksheet = .Sheets(index)
                     For j = 0 To BpRelation1.Length - 1
                         Dim rc As String = ""
@@ -74,7 +74,7 @@ Public Class Q1_30
                     '拡大縮小率が設定値以下になっている事
                     Dim zoomVal As Integer = ws.PageSetup.Zoom
                     ' Zoom must be at most 81% on 10月 and 11月 and at most 80% on 会員名簿.
-                    ret.AddResult(zoomVal <= BpRelationP2(i))
+                    ret.AddResult(zoomVal <= maxZoom(i))
                     Dim strPrintArea As String
                     strPrintArea = ws.PageSetup.PrintArea
                     If i = 2 Then

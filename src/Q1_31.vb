@@ -38,16 +38,16 @@ Public Class Q1_31
 
     Protected Overrides Function Mark() As Boolean
         '初期ファイル
-        Dim dSheet As String
+        Dim filePath As String
 
         Dim destinationFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        dSheet = IO.Path.Combine(destinationFolder, "mogi1-kadai7.xlsx")
+        filePath = IO.Path.Combine(destinationFolder, "mogi1-kadai7.xlsx")
 
         'ファイルが開かれていたら一度閉じる
         _App.CloseFile()
 
         'ファイルを開く
-        _App.OpenFile(dSheet)
+        _App.OpenFile(filePath)
 
         Dim ret As New clsResult
         Try
@@ -73,43 +73,43 @@ Public Class Q1_31
                 Dim L3_5cm As Single = CSng(ws.Application.CentimetersToPoints(3.5))
                 ' 3.5 cm is about 99.21 pt. Width and height may be at most 0.0002 pt smaller but
                 ' up to 3 pt larger.
-                Dim tolerance As Single = 0.0002F   '誤差のしきい値
-                Dim tolerancec As Single = 3.0F '誤差のしきい値
+                Dim lowerTolerance As Single = 0.0002F   '誤差のしきい値
+                Dim upperTolerance As Single = 3.0F '誤差のしきい値
                 '上端が0pt以上である事
                 ret.AddResult(0.0F <= ss.Top)
                 'しきい値
                 '横幅
-                ret.AddResult(L3_5cm - tolerance < ss.Width And ss.Width < L3_5cm + tolerancec)
+                ret.AddResult(L3_5cm - lowerTolerance < ss.Width And ss.Width < L3_5cm + upperTolerance)
                 '高さ
-                ret.AddResult(L3_5cm - tolerance < ss.Height And ss.Height < L3_5cm + tolerancec)
+                ret.AddResult(L3_5cm - lowerTolerance < ss.Height And ss.Height < L3_5cm + upperTolerance)
 
                 '塗りつぶしはパターン
                 ret.AddResult(ss.Fill.Type = MsoFillType.msoFillPatterned)
                 ret.AddResult(ss.Fill.Pattern = MsoPatternType.msoPatternLightUpwardDiagonal)
 
                 '左上セル D1
-                Dim left1, top1 As String
-                left1 = ss.TopLeftCell.Address()
+                Dim topLeftAddress, bottomRightAddress As String
+                topLeftAddress = ss.TopLeftCell.Address()
                 '右下セル E2
-                top1 = ss.BottomRightCell.Address()
+                bottomRightAddress = ss.BottomRightCell.Address()
                 'セル番地を判定
-                If (left1 <> "$D$1" And left1 <> "$E$1") Then
+                If (topLeftAddress <> "$D$1" And topLeftAddress <> "$E$1") Then
                     Return False
                 End If
-                If (top1 <> "$E$1" And top1 <> "$E$2" And top1 <> "$F$1" And top1 <> "$F$2") Then
+                If (bottomRightAddress <> "$E$1" And bottomRightAddress <> "$E$2" And bottomRightAddress <> "$F$1" And bottomRightAddress <> "$F$2") Then
                     Return False
                 End If
 
                 'セルの高さの1/6を誤差として、E1の位置の手前にあれば良いとする
-                Dim topHeight As Double = (CDbl(ws.Range("E2").Height) * 1) / 6
+                Dim topHeight As Double = CDbl(ws.Range("E2").Height) / 6
                 '上下近似
                 Dim ss1_4top As Double = ss.Top
-                Dim A2topAlign As Double = CDbl(ws.Range("E1").Top) + topHeight
-                ret.AddResult(ss1_4top <= A2topAlign)
+                Dim topLimit As Double = CDbl(ws.Range("E1").Top) + topHeight
+                ret.AddResult(ss1_4top <= topLimit)
                 '左右近似
                 Dim ss1_4Left As Double = ss.Left
-                Dim E2Left As Double = CDbl(ws.Range("E1").Left) + topHeight
-                ret.AddResult(ss1_4Left <= E2Left)
+                Dim leftLimit As Double = CDbl(ws.Range("E1").Left) + topHeight
+                ret.AddResult(ss1_4Left <= leftLimit)
             End With
 
             ' Returns inside Try, so the later Return is reached only after an exception.

@@ -16,7 +16,6 @@ Public Class Q1_32
         Dim ret As New clsResult
         Try
             Dim idx As Integer = findSheetNumber("案内フォーマット")
-            Dim ba As Excel.Workbook = _Excel.App.ActiveWorkbook
             Dim bsh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(idx)
 
             '対象シートのアクティベート

@@ -32,12 +32,10 @@ Public Class Q1_33 : Inherits Q1Base
                 ' Each break sits on the row below a total: the J11 total puts the first break at
                 ' row 12, so its Location is "$A$12".
                 Dim baseLine() As Integer = {12, 20, 26, 35, 45}
-                Dim address As String
 
                 ' A sixth break overruns baseLine and throws, which the Catch marks as failed.
                 clsR.AddResult(sheet.HPageBreaks.Count >= baseLine.Length)
                 For line = 1 To sheet.HPageBreaks.Count
-                    address = sheet.HPageBreaks(line).Location.Address()
                     clsR.AddResult(sheet.HPageBreaks(line).Location.Address = "$A$" & baseLine(line - 1).ToString)
                 Next
             Else

@@ -8,7 +8,6 @@ Public Class Q1_45 : Inherits Q1Base
             Dim shIndex As Integer
             shIndex = findChartSheetNumber("提出状況")
             If 0 < shIndex Then
-                Dim book As Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim chart As Excel._Chart = _Excel.App.ActiveWorkbook.Sheets(shIndex)
 
                 'タイトルが「アート課題の提出状況」

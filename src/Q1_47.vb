@@ -8,7 +8,6 @@ Public Class Q1_47 : Inherits Q1Base
             Dim shIndex As Integer
             shIndex = findChartSheetNumber("提出状況")
             If 0 < shIndex Then
-                Dim book As Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim chart As Excel._Chart = _Excel.App.ActiveWorkbook.Sheets(shIndex)
                 Dim s1 As Excel.Series = chart.SeriesCollection(1)
                 Dim datalabels As Excel.DataLabels = s1.DataLabels

@@ -17,7 +17,7 @@ Public Class Q1_48 : Inherits Q1Base
             xmlPath = clsExcelQuest.WriteExcelXML(_Excel.App)
             If 0 = xmlPath.Length Then Return False
 
-            'graphFrame
+            'graphicFrame
             doc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(xmlPath, "xl\drawings\drawing1.xml")))
             ' Chart sheet drawings use absoluteAnchor, and only drawing1.xml is read.
             xmlNodes = doc.SelectNodes("//xdr:absoluteAnchor/xdr:graphicFrame/xdr:nvGraphicFramePr/xdr:cNvPr", ns)
