@@ -10,14 +10,14 @@ Public Class Q2_19
     ''' earlier run is overwritten.
     ''' </summary>
     Public Overrides Sub BeforeProject()
-        Dim text_now, targetCatalog, sourceCatalog As String
-        targetCatalog = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
+        Dim targetTextPath, targetFolder, sourceFolder As String
+        targetFolder = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
                                                 clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        sourceCatalog = clsMosBase.GetResourcesFolderPath(2)
+        sourceFolder = clsMosBase.GetResourcesFolderPath(2)
 
-        text_now = System.IO.Path.Combine(targetCatalog, "新規会員.txt")
-        Dim textPath As String = System.IO.Path.Combine(sourceCatalog, "新規会員.txt")
-        System.IO.File.Copy(textPath, text_now, True)
+        targetTextPath = System.IO.Path.Combine(targetFolder, "新規会員.txt")
+        Dim textPath As String = System.IO.Path.Combine(sourceFolder, "新規会員.txt")
+        System.IO.File.Copy(textPath, targetTextPath, True)
     End Sub
 
     ''' <summary>
@@ -25,21 +25,21 @@ Public Class Q2_19
     ''' already gone.
     ''' </summary>
     Public Overrides Sub AfterProject()
-        Dim text_now, targetCatalog As String
-        targetCatalog = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
+        Dim targetTextPath, targetFolder As String
+        targetFolder = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
                                                 clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        text_now = System.IO.Path.Combine(targetCatalog, "新規会員.txt")
-        System.IO.File.Delete(text_now)
+        targetTextPath = System.IO.Path.Combine(targetFolder, "新規会員.txt")
+        System.IO.File.Delete(targetTextPath)
     End Sub
 
     'Book: mogi2-kadai4
     Protected Overrides Function Mark() As Boolean
         Dim re As New clsResult
         Try
-            Dim tartgetCatalog, fileName As String
-            tartgetCatalog = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
+            Dim targetFolder, fileName As String
+            targetFolder = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
                                                 clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-            fileName = System.IO.Path.Combine(tartgetCatalog, "mogi2-kadai4.xlsx")
+            fileName = System.IO.Path.Combine(targetFolder, "mogi2-kadai4.xlsx")
 
             ' Closes whatever workbook is open and opens the learner's saved file, so the checks
             ' read what was saved. Q2_20 to Q2_22 open nothing and read the active workbook, so
@@ -97,7 +97,6 @@ Public Class Q2_20
     'Book: mogi2-kadai4
     Protected Overrides Function Mark() As Boolean
         Dim re As New clsResult
-        Dim errMsg As String = ""
         Try
             Dim indexOfSheet As Integer = Me.findSheetNumber("上期申込者数")
             If indexOfSheet > 0 Then

@@ -23,27 +23,27 @@ Public Class Q2_21
                 re.AddResult(sheet.Outline.SummaryColumn = XlSummaryColumn.xlSummaryOnRight)
 
                 '列B:Gの集計インデックスが3で、折り畳まれている
-                Dim rang As Excel.Range = sheet.Columns("B:G")
+                Dim cols As Excel.Range = sheet.Columns("B:G")
                 ' Each group is read as one range, so every column in it must share the level and
                 ' the hidden state.
-                re.AddResult(CInt(rang.OutlineLevel) = 3)
-                re.AddResult(CBool(rang.Hidden))
+                re.AddResult(CInt(cols.OutlineLevel) = 3)
+                re.AddResult(CBool(cols.Hidden))
                 '列I:Nも折り畳まれている
-                rang = sheet.Columns("I:N")
-                re.AddResult(CInt(rang.OutlineLevel) = 3)
-                re.AddResult(CBool(rang.Hidden))
+                cols = sheet.Columns("I:N")
+                re.AddResult(CInt(cols.OutlineLevel) = 3)
+                re.AddResult(CBool(cols.Hidden))
                 '列Hは集計インデックス2のアウトラインの一部である
-                rang = sheet.Columns("H")
-                re.AddResult(CInt(rang.OutlineLevel) = 2)
-                re.AddResult(Not CBool(rang.Hidden))
+                cols = sheet.Columns("H")
+                re.AddResult(CInt(cols.OutlineLevel) = 2)
+                re.AddResult(Not CBool(cols.Hidden))
                 '列Oは列H:Nの全体集計で、アウトド他ライン2の一部である
-                rang = sheet.Columns("O")
-                re.AddResult(CInt(rang.OutlineLevel) = 2)
-                re.AddResult(Not CBool(rang.Hidden))
+                cols = sheet.Columns("O")
+                re.AddResult(CInt(cols.OutlineLevel) = 2)
+                re.AddResult(Not CBool(cols.Hidden))
                 '列Pは集計インデックス1である
-                rang = sheet.Columns("P")
-                re.AddResult(CInt(rang.OutlineLevel) = 1)
-                re.AddResult(Not CBool(rang.Hidden))
+                cols = sheet.Columns("P")
+                re.AddResult(CInt(cols.OutlineLevel) = 1)
+                re.AddResult(Not CBool(cols.Hidden))
 
                 'sheet[年間申込者数]
                 '行4:7の集計インデックスが3で、折り畳まれている
@@ -262,10 +262,10 @@ Public Class Q2_27
     Protected Overrides Function Mark() As Boolean
         Dim re As New clsResult
         Try
-            Dim tartgetCatalog, fileName As String
-            tartgetCatalog = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
+            Dim targetFolder, fileName As String
+            targetFolder = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
                                                 clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-            fileName = System.IO.Path.Combine(tartgetCatalog, "mogi2-kadai6.xlsx")
+            fileName = System.IO.Path.Combine(targetFolder, "mogi2-kadai6.xlsx")
 
             _App.CloseFile()
             _App.OpenFile(fileName)
@@ -307,7 +307,7 @@ Public Class Q2_28
 
                 re.AddResult(sheet.Range("G4：G10").FormatConditions.Count = 1)
                 Dim rule As Excel.FormatCondition = sheet.Range("G4：G10").FormatConditions(1)
-                re.AddResult(rule.Type = 1)             'xlCellValue
+                re.AddResult(rule.Type = XlFormatConditionType.xlCellValue)
                 re.AddResult(rule.Operator = 8)         'xlLessEqual
                 re.AddResult(rule.Formula1 = "=5")
                 ' FontStyle returns the localized style name, so this matches 太字 as the bold style
@@ -383,8 +383,8 @@ Public Class Q2_30
                 If CBool(sheet.PageSetup.Zoom) = False Then
                     re.AddResult(CInt(sheet.PageSetup.FitToPagesWide) = 1)
                 Else
-                    Dim wary As Integer = CInt(sheet.PageSetup.Zoom)
-                    re.AddResult(63 <= wary And wary <= 64)
+                    Dim zoomPercent As Integer = CInt(sheet.PageSetup.Zoom)
+                    re.AddResult(63 <= zoomPercent And zoomPercent <= 64)
                 End If
 
             Else

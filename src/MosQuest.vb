@@ -7,8 +7,7 @@ Public Class Q3_29
         Try
             Dim sheetNum As Integer = findSheetNumber("年間")
             If 0 < sheetNum Then
-                Dim workbook As Microsoft.Office.Interop.Excel.Workbook = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook
-                Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook.Sheets(sheetNum)
+                Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNum)
                 Dim ChartCount As Integer = 0
                 If 0 < sheet.Shapes.Count Then
                     For i As Integer = 1 To sheet.Shapes.Count
@@ -86,7 +85,7 @@ Public Class Q3_30
                 ' The loop reuses sheetNum, so the same checks run on the sheets at positions 3, 4
                 ' and 5. The index found for "2Q" serves only as a presence check.
                 For sheetNum = 3 To 5
-                    Dim workbook As Microsoft.Office.Interop.Excel.Workbook = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook
+                    Dim workbook As Microsoft.Office.Interop.Excel.Workbook = _Excel.App.ActiveWorkbook
                     Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = workbook.Sheets(sheetNum)
 
                     ''範囲B3～F11（セル"B3","B4","B5","B6","B7","B8","B9","B10","B11"）選択
@@ -199,10 +198,10 @@ Public Class Q3_31
         _App.OpenFile(orgFilePath)
 
         Try
-            objResult.AddResult(CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook.Name = "mogi3-kadai7.xlsx")
+            objResult.AddResult(_Excel.App.ActiveWorkbook.Name = "mogi3-kadai7.xlsx")
             Dim sheetNum As Integer = findSheetNumber("0701")
             If 0 < sheetNum Then
-                Dim pagesetup As Microsoft.Office.Interop.Excel.PageSetup = CType(CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook.Sheets(sheetNum), Microsoft.Office.Interop.Excel.Worksheet).PageSetup
+                Dim pagesetup As Microsoft.Office.Interop.Excel.PageSetup = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNum), Microsoft.Office.Interop.Excel.Worksheet).PageSetup
                 ' Only row 3 may repeat as the print title; a wider or different range fails.
                 objResult.AddResult(pagesetup.PrintTitleRows = "$3:$3")
             Else
@@ -223,7 +222,7 @@ Public Class Q3_32
         Try
             Dim sheetNum As Integer = findSheetNumber("0701")
             If 0 < sheetNum Then
-                Dim pagesetup As Microsoft.Office.Interop.Excel.PageSetup = CType(CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook.Sheets(sheetNum), Microsoft.Office.Interop.Excel.Worksheet).PageSetup
+                Dim pagesetup As Microsoft.Office.Interop.Excel.PageSetup = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNum), Microsoft.Office.Interop.Excel.Worksheet).PageSetup
                 ' The left header may be empty or &F, the file name code.
                 objResult.AddResult(pagesetup.LeftHeader = "" Or pagesetup.LeftHeader = "&F")
                 objResult.AddResult(pagesetup.CenterHeader = "")
@@ -262,8 +261,7 @@ Public Class Q3_33
         Try
             Dim sheetNum As Integer = findSheetNumber("時間帯別")
             If 0 < sheetNum Then
-                Dim workbook As Microsoft.Office.Interop.Excel.Workbook = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook
-                Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook.Sheets(sheetNum)
+                Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNum)
                 If 0 < sheet.Shapes.Count Then
                     ' The second shape by index is graded. With only one shape, Item(2) throws and
                     ' the task fails through the Catch.
@@ -294,7 +292,7 @@ Public Class Q3_34
         Try
             Dim sheetNum As Integer = findSheetNumber("0702")
             If 0 < sheetNum Then
-                Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook.Sheets(sheetNum)
+                Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNum)
                 objResult.AddResult(CStr(sheet.Range("B3").Value) = "No.")
                 objResult.AddResult(CStr(sheet.Range("C3").Value) = "時間帯")
                 objResult.AddResult(CStr(sheet.Range("D3").Value) = "年代")
@@ -329,8 +327,7 @@ Public Class Q3_35
         Try
             Dim sheetNum As Integer = findSheetNumber("時間帯別")
             If 0 < sheetNum Then
-                Dim workbook As Microsoft.Office.Interop.Excel.Workbook = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook
-                Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook.Sheets(sheetNum)
+                Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNum)
                 If 0 < sheet.Shapes.Count Then
                     ' As in Q3_33, the chart is expected to be the second shape on the sheet.
                     If sheet.Shapes.Item(2).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
@@ -367,7 +364,7 @@ Public Class Q3Base
         ' Only quests numbered 46 and up reformat labels. They require the first shape on sheet 1
         ' to be a chart with at least three series, or an exception leaves this method.
         If 46 <= _ExamQuest.QuestNo Then
-            Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = CType(_Excel.App, Microsoft.Office.Interop.Excel.Application).ActiveWorkbook.Sheets(1)
+            Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             Dim xlChart As Microsoft.Office.Interop.Excel.Chart = CType(sheet.Shapes.Item(1).OLEFormat.Object, Microsoft.Office.Interop.Excel.ChartObject).Chart()
             Dim dataLabels1 As Microsoft.Office.Interop.Excel.DataLabels = DirectCast(CType(xlChart.SeriesCollection(1), Microsoft.Office.Interop.Excel.Series).DataLabels(), Microsoft.Office.Interop.Excel.DataLabels)
             Dim dataLabels2 As Microsoft.Office.Interop.Excel.DataLabels = DirectCast(CType(xlChart.SeriesCollection(2), Microsoft.Office.Interop.Excel.Series).DataLabels(), Microsoft.Office.Interop.Excel.DataLabels)

@@ -126,10 +126,10 @@ Public Class Q2_03
 
         Dim dContentsXml = New XmlDocument()
         Dim mtb = dContentsXml.NameTable
-        Dim addressmagr = New XmlNamespaceManager(mtb)
+        Dim nsManager = New XmlNamespaceManager(mtb)
 
-        clsXml.AddNamespace(addressmagr)
-        addressmagr.AddNamespace("xl", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
+        clsXml.AddNamespace(nsManager)
+        nsManager.AddNamespace("xl", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
 
         fileName = WriteExcelXML(_Excel.App)
         If fileName.Length <= 0 Then
@@ -145,9 +145,9 @@ Public Class Q2_03
           dContentsXml.LoadXml(My.Computer.FileSystem.ReadAllText(Path.Combine(fileName, "xl", sheet)))
         End If
 
-        enumerator = dContentsXml.SelectNodes("//xl:autoFilter/xl:filterColumn/xl:filters", addressmagr)
-        enumeratorColId = dContentsXml.SelectNodes("//xl:autoFilter/xl:filterColumn", addressmagr)
-        enumeratorCustom = dContentsXml.SelectNodes("//xl:autoFilter/xl:filterColumn/xl:customFilters", addressmagr)
+        enumerator = dContentsXml.SelectNodes("//xl:autoFilter/xl:filterColumn/xl:filters", nsManager)
+        enumeratorColId = dContentsXml.SelectNodes("//xl:autoFilter/xl:filterColumn", nsManager)
+        enumeratorCustom = dContentsXml.SelectNodes("//xl:autoFilter/xl:filterColumn/xl:customFilters", nsManager)
 
         If enumerator.Count > 0 Then
 
@@ -223,8 +223,8 @@ Public Class Q2_04
       Dim wasFmt As Boolean
       Dim docXml = New Xml.XmlDocument()
       Dim mtb = docXml.NameTable
-      Dim addressmagr = New Xml.XmlNamespaceManager(mtb)
-      clsXml.AddNamespace(addressmagr)
+      Dim nsManager = New Xml.XmlNamespaceManager(mtb)
+      clsXml.AddNamespace(nsManager)
       fileName = WriteExcelXML(_Excel.App)
       If fileName.Length <= 0 Then
         Return False
@@ -236,19 +236,19 @@ Public Class Q2_04
       Dim enumerator As XmlNodeList
       ' A 3D setting anywhere in the drawing fails the task, and exactly one shape may carry an
       ' effect list.
-      If (docXml.SelectNodes("//xdr:spPr/a:scene3d", addressmagr).Count = 0 And
-          docXml.SelectNodes("//xdr:spPr/a:sp3d", addressmagr).Count = 0 And
-          docXml.SelectNodes("//xdr:spPr/a:effectLst", addressmagr).Count = 1) Then
+      If (docXml.SelectNodes("//xdr:spPr/a:scene3d", nsManager).Count = 0 And
+          docXml.SelectNodes("//xdr:spPr/a:sp3d", nsManager).Count = 0 And
+          docXml.SelectNodes("//xdr:spPr/a:effectLst", nsManager).Count = 1) Then
 
-        enumerator = docXml.SelectNodes("//xdr:spPr/a:prstGeom", addressmagr)
+        enumerator = docXml.SelectNodes("//xdr:spPr/a:prstGeom", nsManager)
         For Each node As XmlNode In enumerator
 
           Dim resultPrs = New clsResult
-          resultPrs.AddResult(Not IsNothing(node.SelectSingleNode("./a:avLst/a:gd[@name='adj1']", addressmagr)))
+          resultPrs.AddResult(Not IsNothing(node.SelectSingleNode("./a:avLst/a:gd[@name='adj1']", nsManager)))
           ' The preset geometry must carry adj1 with value 16667 and adj2 with value 0.
-          resultPrs.AddResult(Not IsNothing(node.SelectSingleNode("./a:avLst/a:gd[@fmla='val 16667']", addressmagr)))
-          resultPrs.AddResult(Not IsNothing(node.SelectSingleNode("./a:avLst/a:gd[@name='adj2']", addressmagr)))
-          resultPrs.AddResult(Not IsNothing(node.SelectSingleNode("./a:avLst/a:gd[@fmla='val 0']", addressmagr)))
+          resultPrs.AddResult(Not IsNothing(node.SelectSingleNode("./a:avLst/a:gd[@fmla='val 16667']", nsManager)))
+          resultPrs.AddResult(Not IsNothing(node.SelectSingleNode("./a:avLst/a:gd[@name='adj2']", nsManager)))
+          resultPrs.AddResult(Not IsNothing(node.SelectSingleNode("./a:avLst/a:gd[@fmla='val 0']", nsManager)))
 
           If resultPrs.IsRight Then
             wasFmt = True
@@ -262,14 +262,14 @@ Public Class Q2_04
         cResult.AddResult(wasFmt)
         wasFmt = False
 
-        enumerator = docXml.SelectNodes("//xdr:spPr/a:ln", addressmagr)
+        enumerator = docXml.SelectNodes("//xdr:spPr/a:ln", nsManager)
         For Each node As XmlNode In enumerator
 
           Dim resultLn = New clsResult
-          resultLn.AddResult(Not IsNothing(node.SelectSingleNode("./a:solidFill/a:srgbClr[@val='FFFFFF']", addressmagr)))
+          resultLn.AddResult(Not IsNothing(node.SelectSingleNode("./a:solidFill/a:srgbClr[@val='FFFFFF']", nsManager)))
           ' The outline must be solid white with an 800000 miter limit (800% in OOXML thousandths
           ' of a percent).
-          resultLn.AddResult(Not IsNothing(node.SelectSingleNode("./a:miter[@lim='800000']", addressmagr)))
+          resultLn.AddResult(Not IsNothing(node.SelectSingleNode("./a:miter[@lim='800000']", nsManager)))
 
           If resultLn.IsRight Then
             wasFmt = True
@@ -283,22 +283,22 @@ Public Class Q2_04
         cResult.AddResult(wasFmt)
         wasFmt = False
 
-        enumerator = docXml.SelectNodes("//xdr:spPr/a:effectLst", addressmagr)
+        enumerator = docXml.SelectNodes("//xdr:spPr/a:effectLst", nsManager)
         For Each node As XmlNode In enumerator
 
           ' An effect list that also has a soft edge, reflection or glow is skipped.
-          If (IsNothing(node.SelectSingleNode("./a:softEdge", addressmagr)) And
-              IsNothing(node.SelectSingleNode("./a:reflection", addressmagr)) And
-              IsNothing(node.SelectSingleNode("./a:glow", addressmagr))) Then
+          If (IsNothing(node.SelectSingleNode("./a:softEdge", nsManager)) And
+              IsNothing(node.SelectSingleNode("./a:reflection", nsManager)) And
+              IsNothing(node.SelectSingleNode("./a:glow", nsManager))) Then
 
             Dim resulteff = New clsResult
             ' 254000 EMU is a 20 pt blur (254000 / 12700). The alpha value of 43000 is 43%
             ' opacity.
-            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw[@blurRad='254000']", addressmagr)))
-            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw[@algn='tl']", addressmagr)))
-            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw[@rotWithShape='0']", addressmagr)))
-            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw/a:srgbClr[@val='000000']", addressmagr)))
-            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw/a:srgbClr/a:alpha[@val='43000']", addressmagr)))
+            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw[@blurRad='254000']", nsManager)))
+            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw[@algn='tl']", nsManager)))
+            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw[@rotWithShape='0']", nsManager)))
+            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw/a:srgbClr[@val='000000']", nsManager)))
+            resulteff.AddResult(Not IsNothing(node.SelectSingleNode("./a:outerShdw/a:srgbClr/a:alpha[@val='43000']", nsManager)))
 
             If resulteff.IsRight Then
               wasFmt = True

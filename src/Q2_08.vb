@@ -10,7 +10,7 @@ Public Class Q2_08
     ''' </summary>
     Protected Overrides Function Mark() As Boolean
         Dim ret As New clsResult
-        Dim buf As String = ""
+        Dim xmlFolder As String = ""
         Dim bookPath As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
         Dim fn As String = System.IO.Path.Combine(bookPath, "mogi2-kadai2.xlsx")
 
@@ -33,11 +33,11 @@ Public Class Q2_08
                     clsXml.AddNamespace(nsMgrIdSheet)
                     nsMgrIdSheet.AddNamespace("xl", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
                     '対象ブックのXmlを全て出力し、読み込む
-                    buf = clsExcelQuest.WriteExcelXML(_Excel.App)
-                    If (buf.Length > 0) Then
+                    xmlFolder = clsExcelQuest.WriteExcelXML(_Excel.App)
+                    If (xmlFolder.Length > 0) Then
                         ' The part is picked as sheetN.xml from the sheet position, so this relies
                         ' on part numbers following sheet order.
-                        xmlDoc.LoadXml(My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(buf, "xl\worksheets\sheet" & SheetNum & ".xml")))
+                        xmlDoc.LoadXml(My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(xmlFolder, "xl\worksheets\sheet" & SheetNum & ".xml")))
                         nodes = xmlDoc.SelectNodes("//xl:conditionalFormatting", nsMgrIdSheet)
                         If (nodes.Count > 0) Then
                             '条件付き書式
@@ -63,7 +63,7 @@ Public Class Q2_08
         Catch ex As Exception
             ret.AddResult(False)
         Finally
-            clsExcelQuest.DeleteExcelXML(buf)
+            clsExcelQuest.DeleteExcelXML(xmlFolder)
         End Try
 
         Try
@@ -82,13 +82,12 @@ Public Class Q2_08
                             ' Only the first rule is inspected; any further rules on the range are
                             ' ignored.
                             Dim cond As Excel.FormatCondition = sh1.Range("G4:G32").FormatConditions(1)
-                            ret.AddResult(cond.Type = 1)
+                            ret.AddResult(cond.Type = Excel.XlFormatConditionType.xlCellValue)
                             ' RGB puts red in the low byte, so RGB(192, 0, 0) is 192.
                             ret.AddResult(CDbl(cond.Font.Color) = RGB(192, 0, 0))
                             ret.AddResult(cond.Font.Italic)
                             ret.AddResult(cond.Formula1 = "=10")
-                            ' Type 1 with Operator 6 are xlCellValue and xlLess in the Excel
-                            ' enums.
+                            ' Operator 6 is xlLess in the Excel enums.
                             ret.AddResult(cond.Operator = 6)
                         Else
                             ret.AddResult(False)

@@ -27,9 +27,9 @@ Public Class Q2_09
                             '商品名			個数
                             ret.AddResult(sheet.Range("A3:G32").ListObject.ListColumns("商品名").TotalsCalculation = 3)
                             '入庫			    平均
-                            ret.AddResult(sheet.Range("A3:G32").ListObject.ListColumns("入庫").TotalsCalculation = 2)
+                            ret.AddResult(sheet.Range("A3:G32").ListObject.ListColumns("入庫").TotalsCalculation = Excel.XlTotalsCalculation.xlTotalsCalculationAverage)
                             '出庫			    平均
-                            ret.AddResult(sheet.Range("A3:G32").ListObject.ListColumns("出庫").TotalsCalculation = 2)
+                            ret.AddResult(sheet.Range("A3:G32").ListObject.ListColumns("出庫").TotalsCalculation = Excel.XlTotalsCalculation.xlTotalsCalculationAverage)
                             '在庫            なし
                             ret.AddResult(sheet.Range("A3:G32").ListObject.ListColumns("在庫").TotalsCalculation = 0)
                         Else

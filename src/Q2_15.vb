@@ -6,7 +6,6 @@ Public Class Q2_15
     Protected Overrides Function Mark() As Boolean
         Const TITLE_SHEET_NAME As String = "集計"
         Dim ret As New clsResult
-        Dim buf As String = ""
 
         Try
             'シートの取得
@@ -19,8 +18,8 @@ Public Class Q2_15
 
                 'A5:A12の項目名の字下げ
                 ret.AddResult(CInt(sheet.Range("A5:A12").IndentLevel) = 1)
-                ' -4131 is xlLeft, which indenting sets. A Null from mixed cells fails.
-                ret.AddResult(CInt(sheet.Range("A5:A12").HorizontalAlignment) = -4131)
+                ' Indenting sets left alignment. A Null from mixed cells fails.
+                ret.AddResult(CInt(sheet.Range("A5:A12").HorizontalAlignment) = Excel.XlHAlign.xlHAlignLeft)
 
                 'セルA4,A13についてはそのまま
                 ret.AddResult(CInt(sheet.Range("A4").IndentLevel) = 0)

@@ -22,7 +22,7 @@ Public Class Q2_16
 
             Dim r As Integer
             For r = 5 To 12
-                Dim tar As String = sheet.Range("G" & r).Formula
+                Dim formula As String = sheet.Range("G" & r).Formula
                 Dim firstCell As String = "E" & r
                 Dim secondCell As String = "F" & r
                 ' Two passes build the accepted formulas. The first uses plain references and the
@@ -33,7 +33,7 @@ Public Class Q2_16
                 Dim marks As String() = New String() {"", "", "", ""}
                 Dim res As Boolean
                 Dim OverAll As Boolean = False
-                Dim buff As Integer
+                Dim bottomWeight As Integer
 
                 Dim i As Integer
                 Dim j As Integer
@@ -50,7 +50,7 @@ Public Class Q2_16
                     marks(3) = "=IF(" & secondCell & ">" & firstCell & ",""" & badCase & """,""" & goodCase & """)"
 
                     For j = 0 To marks.Length - 1
-                        res = clsExcelQuest.CompFormula(tar, marks(j))
+                        res = clsExcelQuest.CompFormula(formula, marks(j))
                         OverAll = OverAll Or res
                     Next
                 Next
@@ -58,12 +58,12 @@ Public Class Q2_16
                 ret.AddResult(OverAll)
 
                 ' Rows 5 to 11 need a thin bottom border and row 12 a medium one.
-                buff = sheet.Range("G" & r).Borders(Excel.XlBordersIndex.xlEdgeBottom).Weight
+                bottomWeight = sheet.Range("G" & r).Borders(Excel.XlBordersIndex.xlEdgeBottom).Weight
                 If r < 12 Then
-                    ret.AddResult(buff = Excel.XlBorderWeight.xlThin)
+                    ret.AddResult(bottomWeight = Excel.XlBorderWeight.xlThin)
                 End If
                 If r = 12 Then
-                    ret.AddResult(buff = Excel.XlBorderWeight.xlMedium)
+                    ret.AddResult(bottomWeight = Excel.XlBorderWeight.xlMedium)
                 End If
             Next
 

@@ -15,15 +15,15 @@ Public Class Q2_18
 
                     '列幅を計算
                     '１文字(全角文字数3)あたりのポイント数ドットで数えた方が確実
-                    Dim bufA As Double = sheet.Range("A:A").ColumnWidth
-                    Dim bufB As Double = sheet.Range("B:B").ColumnWidth
-                    Dim bufC As Double = sheet.Range("C:C").ColumnWidth
+                    Dim widthA As Double = sheet.Range("A:A").ColumnWidth
+                    Dim widthB As Double = sheet.Range("B:B").ColumnWidth
+                    Dim widthC As Double = sheet.Range("C:C").ColumnWidth
 
                     ' Bounds are inclusive and in ColumnWidth units, not points. B has only a 0.5
                     ' margin, so it must be set close to 27, while A and C allow about two units.
-                    ret.AddResult(14.63 <= bufA And bufA <= 16.75) '全角6文字分
-                    ret.AddResult(27 <= bufB And bufB <= 27.5)     '全角10文字分
-                    ret.AddResult(6.88 <= bufC And bufC <= 9.25)   '全角3文字分
+                    ret.AddResult(14.63 <= widthA And widthA <= 16.75) '全角6文字分
+                    ret.AddResult(27 <= widthB And widthB <= 27.5)     '全角10文字分
+                    ret.AddResult(6.88 <= widthC And widthC <= 9.25)   '全角3文字分
                 End With
             Else
                 ret.AddResult(False)

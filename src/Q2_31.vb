@@ -19,7 +19,6 @@ Public Class Q2_31
             Dim num As Integer = Me.findSheetNumber("在庫管理")
 
             If 0 < num Then
-                Dim book As Microsoft.Office.Interop.Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim sheet As Microsoft.Office.Interop.Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(num)
                 Dim shape = sheet.Shapes.Item(1)
                 ' The tolerance is half a cell. The chart's top-left corner must lie within half
@@ -53,7 +52,6 @@ Public Class Q2_31
                 Dim xmlNameTable As XmlNameTable = xmlDoc.NameTable
                 Dim nameSpaceManager As New XmlNamespaceManager(xmlNameTable)
 
-                Dim extLstExist As Boolean = False
                 clsXml.AddNamespace(nameSpaceManager)
 
                 nameSpaceManager.AddNamespace("xl", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
@@ -69,20 +67,20 @@ Public Class Q2_31
                     ' This walks fixed sibling positions from the root to the title element. Any
                     ' other element order gives a Nothing node, and the resulting exception is
                     ' recorded as a failure.
-                    Dim nodeTytle As XmlNode = xmlDoc.FirstChild.NextSibling.FirstChild.NextSibling.FirstChild
-                    Dim nodeFont As XmlNode = nodeTytle.FirstChild.FirstChild.FirstChild
-                    Dim strTytleValue As String = nodeTytle.InnerText
+                    Dim nodeTitle As XmlNode = xmlDoc.FirstChild.NextSibling.FirstChild.NextSibling.FirstChild
+                    Dim nodeFont As XmlNode = nodeTitle.FirstChild.FirstChild.FirstChild
+                    Dim strTitleValue As String = nodeTitle.InnerText
                     ' The title is converted to full-width with locale 1041, so half-width
                     ' katakana input matches the expected full-width title.
-                    strTytleValue = StrConv(strTytleValue, VbStrConv.Wide, 1041)
-                    result.AddResult(strTytleValue = "パキラ")
-                    result.AddResult(nodeTytle.Attributes("pos").Value = "t")
-                    result.AddResult(nodeTytle.Attributes("align").Value = "ctr")
-                    result.AddResult(nodeTytle.Attributes("overlay").Value = "0")
+                    strTitleValue = StrConv(strTitleValue, VbStrConv.Wide, 1041)
+                    result.AddResult(strTitleValue = "パキラ")
+                    result.AddResult(nodeTitle.Attributes("pos").Value = "t")
+                    result.AddResult(nodeTitle.Attributes("align").Value = "ctr")
+                    result.AddResult(nodeTitle.Attributes("overlay").Value = "0")
                     result.AddResult(nodeFont.Attributes("spcFirstLastPara").Value = "1")
                     result.AddResult(nodeFont.Attributes("vertOverflow").Value = "ellipsis")
                     result.AddResult(nodeFont.Attributes("wrap").Value = "square")
-                    Dim nodeEntity As XmlNode = nodeTytle.NextSibling.FirstChild.FirstChild.FirstChild.NextSibling.NextSibling.FirstChild
+                    Dim nodeEntity As XmlNode = nodeTitle.NextSibling.FirstChild.FirstChild.FirstChild.NextSibling.NextSibling.FirstChild
                     result.AddResult(nodeEntity.Attributes("connectorLines").Value = "1")
                     Dim nodePlot As XmlNode = xmlDoc.FirstChild.NextSibling.FirstChild.NextSibling.FirstChild.NextSibling.FirstChild.NextSibling
                     ' gapWidth is compared as the literal attribute text, so only the exact string
@@ -92,7 +90,7 @@ Public Class Q2_31
 
 
                     ' The legend is taken as the second sibling after the title node.
-                    Dim nodeLegend As XmlNode = nodeTytle.NextSibling.NextSibling
+                    Dim nodeLegend As XmlNode = nodeTitle.NextSibling.NextSibling
                     result.AddResult(nodeLegend.Attributes("pos").Value = "b")
                     result.AddResult(nodeLegend.Attributes("align").Value = "ctr")
 

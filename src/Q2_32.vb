@@ -7,14 +7,14 @@ Public Class Q2_32
         Dim result As New clsResult()
 
         Try
-            Dim targetFolder As String
+            Dim bookPath As String
             Dim studyFolder As String
             studyFolder = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-            targetFolder = System.IO.Path.Combine(studyFolder, "mogi2-kadai7.xlsx")
+            bookPath = System.IO.Path.Combine(studyFolder, "mogi2-kadai7.xlsx")
             ' The workbook is closed and reopened from the study folder on the desktop, so the
             ' checks run on the file at that path.
             _App.CloseFile()
-            _App.OpenFile(targetFolder)
+            _App.OpenFile(bookPath)
 
             Dim sheetNum1 As Integer = Me.findSheetNumber("1Q売上")
             Dim sheetNum2nd As Integer = Me.findSheetNumber("上期集計")

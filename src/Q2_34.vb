@@ -10,7 +10,6 @@ Public Class Q2_34
             Dim sheetNum As Integer = findSheetNumber("上期集計")
             If 0 < sheetNum Then
                 Dim rangeName As Excel.Range
-                Dim book As Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim sheet As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNum), Excel.Worksheet)
                 rangeName = sheet.Range("A1:H1")
                 ' Alignment and font are checked only when A1:H1 reports merged. Otherwise a

@@ -10,7 +10,6 @@ Public Class Q2_35
             Dim num = findSheetNumber("商品")
             If 0 < num Then
 
-                Dim book As Microsoft.Office.Interop.Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim sheet As Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(num)
                 ' There must be exactly one table on the sheet. None or several fails without
                 ' checking styles.

@@ -6,12 +6,11 @@ Public Class Q2_36
 
     Protected Overrides Function Mark() As Boolean
         Dim result As New clsResult()
-        Dim m_bool As Boolean = False
+        Dim chartFound As Boolean = False
 
         Try
             Dim sheetNum As Integer = Me.findSheetNumber("優勝回数")
             If 0 < sheetNum Then
-                Dim book As Microsoft.Office.Interop.Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim sheet As Microsoft.Office.Interop.Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNum)
                 ' Only the first chart shape is checked. Exit For skips any later charts.
                 If 0 < sheet.Shapes.Count Then
@@ -31,16 +30,16 @@ Public Class Q2_36
                             ' The style is compared as an integer against the expected style
                             ' number.
                             result.AddResult(CInt(chart.ChartStyle) = 340)
-                            m_bool = True
+                            chartFound = True
                             Exit For
                         End If
                     Next
                 End If
             End If
 
-            ' m_bool stays False when the sheet is missing or has no chart, so the task fails even
+            ' chartFound stays False when the sheet is missing or has no chart, so the task fails even
             ' without an exception.
-            result.AddResult(m_bool)
+            result.AddResult(chartFound)
         Catch ex As Exception
             result.AddResult(False)
 

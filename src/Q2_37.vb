@@ -6,12 +6,11 @@ Public Class Q2_37
 
     Protected Overrides Function Mark() As Boolean
         Dim result As New clsResult()
-        Dim m_bool As Boolean = False
+        Dim labelledChartFound As Boolean = False
 
         Try
             Dim sheetNum As Integer = Me.findSheetNumber("優勝回数")
             If 0 < sheetNum Then
-                Dim book As Microsoft.Office.Interop.Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim sheet As Microsoft.Office.Interop.Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNum)
                 If 0 < sheet.Shapes.Count Then
                     For i = 1 To sheet.Shapes.Count
@@ -33,14 +32,14 @@ Public Class Q2_37
 
                             Dim dLabels As DataLabels = srs.DataLabels
                             ' A chart whose first series has no data labels is passed over for the
-                            ' next chart. If no chart qualifies, m_bool stays False and the task
+                            ' next chart. If no chart qualifies, labelledChartFound stays False and the task
                             ' fails.
                             If srs.HasDataLabels Then
                                 ' Labels must show values and be positioned outside the end of
                                 ' each data point.
                                 result.AddResult(CInt(dLabels.Type) = XlDataLabelsType.xlDataLabelsShowValue)
                                 result.AddResult(dLabels.Position = XlDataLabelPosition.xlLabelPositionOutsideEnd)
-                                m_bool = True
+                                labelledChartFound = True
                                 Exit For
                             End If
                         End If
@@ -48,7 +47,7 @@ Public Class Q2_37
                 End If
             End If
 
-            result.AddResult(m_bool)
+            result.AddResult(labelledChartFound)
         Catch ex As Exception
             result.AddResult(False)
 

@@ -14,7 +14,7 @@ Public Class Q3_01
 		_App.CloseFile()
 		_App.OpenFile(filePath)
 		Try
-			clsRet.AddResult(((CType(_Excel.App.ActiveWorkbook, Excel._Workbook)).Name = "mogi3-kadai1.xlsx"))
+			clsRet.AddResult((_Excel.App.ActiveWorkbook.Name = "mogi3-kadai1.xlsx"))
 			Dim sheetnum As Integer = findSheetNumber("Sheet1")
 			' Sheet1 must have been renamed. If it still exists the answer fails, and the table
 			' checks below then run against Sheet1.
@@ -25,7 +25,7 @@ Public Class Q3_01
 			End If
 			Dim _sheet As Excel._Worksheet
 			If sheetnum > 0 Then
-				_sheet = (CType(_Excel.App.ActiveWorkbook, Excel._Workbook)).Sheets(sheetnum)
+				_sheet = _Excel.App.ActiveWorkbook.Sheets(sheetnum)
 				If Not _sheet.Range("B3:H23").ListObject Is Nothing Then
 					' The table over B3:H23 needs a totals row that averages the 年齢 column.
 					clsRet.AddResult(_sheet.Range("B3:H23").ListObject.ShowTotals)
@@ -38,7 +38,7 @@ Public Class Q3_01
 			End If
 			sheetnum = findSheetNumber("商品")
 			If sheetnum > 0 Then
-				_sheet = CType(_Excel.App.ActiveWorkbook, Excel._Workbook).Sheets(sheetnum)
+				_sheet = _Excel.App.ActiveWorkbook.Sheets(sheetnum)
 				Dim _r As Excel.Range = _sheet.ListObjects(1).Range
 				' The table must span exactly B3:F23: one header row and 20 data rows.
 				clsRet.AddResult(_r.Address = _sheet.Range("B3:F23").Address)

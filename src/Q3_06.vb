@@ -16,17 +16,17 @@ Public Class Q3_06
             'シート取得
             Dim book As Excel.Workbook = _Excel.App.ActiveWorkbook
             Dim sheet = CType(book.Sheets(i), Excel._Worksheet)
-            Dim duplicate As New List(Of String)
+            Dim seenIds As New List(Of String)
 
             ' Rows 5 to 408 must hold distinct IDs in column B. The first repeat, including two
             ' blank cells, returns False at once.
             For p As Long = 5 To 408
                 Dim cCol = "B" & p
                 Dim strID = CStr(sheet.Range(cCol).Text)
-                If duplicate.Contains(strID) Then
+                If seenIds.Contains(strID) Then
                     Return False
                 End If
-                duplicate.Add(strID)
+                seenIds.Add(strID)
             Next
 
             ' B409 must be blank, so no rows remain below the de-duplicated list.

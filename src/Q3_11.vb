@@ -5,10 +5,9 @@ Public Class Q3_11
         Dim result As clsResult = New clsResult
         Dim oChart As Microsoft.Office.Interop.Excel.Chart
         Dim oaxes As Microsoft.Office.Interop.Excel.Axes
-        Dim ShpNumber As Integer = 0
+        Dim chartCount As Integer = 0
         Dim ShpChartNo As Integer = 0
         Dim oDataLabels As Microsoft.Office.Interop.Excel.DataLabels
-        Dim intCnt As Integer
         Dim oSeries As Microsoft.Office.Interop.Excel.Series
 
         Try
@@ -16,26 +15,23 @@ Public Class Q3_11
             ' This and the other early Returns fail the check without adding a result.
             If sheetNum <= 0 Then Return False
 
-            Dim objBook As Microsoft.Office.Interop.Excel.Workbook
-            objBook = _Excel.App.ActiveWorkbook
-
             Dim objSheet As Microsoft.Office.Interop.Excel._Worksheet
             objSheet = _Excel.App.ActiveWorkbook.Sheets(sheetNum)
 
             If objSheet.Shapes.Count <= 0 Then Return False
 
-            ShpNumber = 0
+            chartCount = 0
             ShpChartNo = 0
             ' Counts chart shapes. Exactly one chart is allowed, and ShpChartNo keeps the index of
             ' the last chart seen.
             For c As Integer = 1 To objSheet.Shapes.Count Step 1
                 If objSheet.Shapes.Item(c).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
                     ShpChartNo = c
-                    ShpNumber += 1
+                    chartCount += 1
                 End If
             Next
 
-            If ShpNumber <> 1 Then Return False
+            If chartCount <> 1 Then Return False
 
             oChart = CType(objSheet.Shapes.Item(ShpChartNo).OLEFormat.Object, Microsoft.Office.Interop.Excel.ChartObject).Chart
             oaxes = oChart.Axes()

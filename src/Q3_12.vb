@@ -9,9 +9,6 @@ Public Class Q3_12
             If sheetNum <= 0 Then
                 result.AddResult(False)
             Else
-                Dim objBook As Microsoft.Office.Interop.Excel.Workbook
-                objBook = _Excel.App.ActiveWorkbook
-
                 Dim ws As Microsoft.Office.Interop.Excel._Worksheet
                 ws = _Excel.App.ActiveWorkbook.Sheets(sheetNum)
 

@@ -54,26 +54,19 @@ Public Class Q3_14
                     result.AddResult(False)
                 Else
                     Dim shapeNum As Integer = 0
-                    Dim ShpPictureNo As Integer = 0
+                    Dim pictureCount As Integer = 0
 
                     ' Counts pictures. Exactly one is allowed, and shapeNum keeps the index of the
                     ' last one seen.
                     For c As Integer = 1 To objSheet.Shapes.Count Step 1
                         If objSheet.Shapes.Item(c).Type = Microsoft.Office.Core.MsoShapeType.msoPicture Then
                             shapeNum = c
-                            ShpPictureNo += 1
+                            pictureCount += 1
                         End If
                     Next
 
-                    If shapeNum > 0 And ShpPictureNo = 1 Then
+                    If shapeNum > 0 And pictureCount = 1 Then
                         ' xlsxをzipに解凍してxmlにする
-                        Dim xmlDoc As Xml.XmlDocument
-                        Dim nm As Xml.XmlNamespaceManager
-                        Dim nt As Xml.XmlNameTable
-                        xmlDoc = New Xml.XmlDocument
-                        nt = xmlDoc.NameTable
-                        nm = New Xml.XmlNamespaceManager(nt)
-                        clsXml.AddNamespace(nm)
                         path = clsExcelQuest.WriteExcelXML(_Excel.App)
                         ' The Finally below still runs on this Return.
                         If path.Length <= 0 Then Return False
@@ -89,29 +82,29 @@ Public Class Q3_14
                         End If
 
                         ' 画像の高さと幅をセット
-                        Dim pic_height As Double = (objSheet.Range("E1").Height) / 2
-                        Dim pic_width As Double = (objSheet.Range("D2").Width) / 2
-                        Dim pic_top As Double = (objSheet.Range("E3").Height) / 2
-                        Dim pic_left As Double = (objSheet.Range("F2").Width) / 2
+                        Dim topMargin As Double = (objSheet.Range("E1").Height) / 2
+                        Dim leftMargin As Double = (objSheet.Range("D2").Width) / 2
+                        Dim bottomMargin As Double = (objSheet.Range("E3").Height) / 2
+                        Dim rightMargin As Double = (objSheet.Range("F2").Width) / 2
 
                         ' 画像オブジェクトの設定
                         Dim imgShape As Microsoft.Office.Interop.Excel.Shape = objSheet.Shapes.Item(shapeNum)
 
                         ' 画像のTopのチェック
-                        result.AddResult(imgShape.Top >= (objSheet.Range("E2").Top() - pic_height))
-                        result.AddResult(imgShape.Top <= (objSheet.Range("E2").Top() + pic_height))
+                        result.AddResult(imgShape.Top >= (objSheet.Range("E2").Top() - topMargin))
+                        result.AddResult(imgShape.Top <= (objSheet.Range("E2").Top() + topMargin))
 
                         ' 画像のLeftのチェック
-                        result.AddResult(imgShape.Left >= (objSheet.Range("E2").Left() - pic_width))
-                        result.AddResult(imgShape.Left <= (objSheet.Range("E2").Left() + pic_width))
+                        result.AddResult(imgShape.Left >= (objSheet.Range("E2").Left() - leftMargin))
+                        result.AddResult(imgShape.Left <= (objSheet.Range("E2").Left() + leftMargin))
 
                         ' 画像の下端のチェック
-                        result.AddResult((imgShape.Top + imgShape.Height) >= (objSheet.Range("E2").Top() + objSheet.Range("E2").Height() - pic_top))
-                        result.AddResult((imgShape.Top + imgShape.Height) <= (objSheet.Range("E2").Top() + objSheet.Range("E2").Height() + pic_top))
+                        result.AddResult((imgShape.Top + imgShape.Height) >= (objSheet.Range("E2").Top() + objSheet.Range("E2").Height() - bottomMargin))
+                        result.AddResult((imgShape.Top + imgShape.Height) <= (objSheet.Range("E2").Top() + objSheet.Range("E2").Height() + bottomMargin))
 
                         ' 画像の右チェック
-                        result.AddResult((imgShape.Left + imgShape.Width) >= (objSheet.Range("E2").Left() + objSheet.Range("E2").Width() - pic_left))
-                        result.AddResult((imgShape.Left + imgShape.Width) <= (objSheet.Range("E2").Left() + objSheet.Range("E2").Width() + pic_left))
+                        result.AddResult((imgShape.Left + imgShape.Width) >= (objSheet.Range("E2").Left() + objSheet.Range("E2").Width() - rightMargin))
+                        result.AddResult((imgShape.Left + imgShape.Width) <= (objSheet.Range("E2").Left() + objSheet.Range("E2").Width() + rightMargin))
                     Else
                         result.AddResult(False)
                     End If

@@ -11,7 +11,7 @@ Public Class Q3_15
             Dim sheetNumber As Integer = Me.findSheetNumber("7月")
             If sheetNumber > 0 Then
 
-                With CType(_Excel.App.ActiveWorkbook, Excel.Workbook)
+                With _Excel.App.ActiveWorkbook
                     Dim ws As Excel.Worksheet = CType(.Sheets(sheetNumber), Excel.Worksheet)
 
                     ' C5:C35 passes with any of three one-decimal formats. A multi-cell range

@@ -70,7 +70,7 @@ Public Class Q3_16
             If result.IsRight Then
                 Dim sheetNumber As Integer = Me.findSheetNumber("7月")
                 If sheetNumber > 0 Then
-                    With CType(_Excel.App.ActiveWorkbook, Excel.Workbook)
+                    With _Excel.App.ActiveWorkbook
                         Dim ws As Excel.Worksheet = CType(.Sheets(sheetNumber), Excel.Worksheet)
                         ' The rule must reach both ends, C5 and C35, and must not spill onto
                         ' C4, C36, B5 or D35.
@@ -85,7 +85,7 @@ Public Class Q3_16
                                 ' Together with the operator below, this means a cell value of
                                 ' 30 or more, shown in font colour RGB(198, 89, 17).
                                 result.AddResult(.Formula1 = "=30")
-                                result.AddResult(.Operator = CType(Excel.XlFormatConditionOperator.xlGreaterEqual, Excel.XlFormatConditionOperator))
+                                result.AddResult(.Operator = Excel.XlFormatConditionOperator.xlGreaterEqual)
                             End With
 
                         Else

@@ -16,7 +16,7 @@ Public Class Q3_17
             Dim foundCriteria As Boolean = False ' 最終的に３つの条件設定を行うのでフラグを用意する
             Dim sheetNumber As Integer = Me.findSheetNumber("7月")
             If sheetNumber > 0 Then
-                With CType(_Excel.App.ActiveWorkbook, Excel.Workbook)
+                With _Excel.App.ActiveWorkbook
                     Dim ws As Excel.Worksheet = CType(.Sheets(sheetNumber), Excel.Worksheet)
                     If ws.Range("E5:E35").FormatConditions.Count > 0 Then
 
@@ -27,21 +27,21 @@ Public Class Q3_17
                                 ' Expected: red down arrow from 0 percent, yellow side arrow
                                 ' from the number 250, green up arrow from the number 300,
                                 ' each with >=.
-                                result.AddResult(.IconCriteria(1).Type = CType(Excel.XlConditionValueTypes.xlConditionValuePercent, Excel.XlConditionValueTypes))
-                                result.AddResult(.IconCriteria(2).Type = CType(Excel.XlConditionValueTypes.xlConditionValueNumber, Excel.XlConditionValueTypes))
-                                result.AddResult(.IconCriteria(3).Type = CType(Excel.XlConditionValueTypes.xlConditionValueNumber, Excel.XlConditionValueTypes))
+                                result.AddResult(.IconCriteria(1).Type = Excel.XlConditionValueTypes.xlConditionValuePercent)
+                                result.AddResult(.IconCriteria(2).Type = Excel.XlConditionValueTypes.xlConditionValueNumber)
+                                result.AddResult(.IconCriteria(3).Type = Excel.XlConditionValueTypes.xlConditionValueNumber)
 
                                 result.AddResult(.IconCriteria(1).Value = 0)
                                 result.AddResult(.IconCriteria(2).Value = 250)
                                 result.AddResult(.IconCriteria(3).Value = 300)
 
-                                result.AddResult(.IconCriteria(1).Operator = CType(Excel.XlFormatConditionOperator.xlGreaterEqual, Excel.XlFormatConditionOperator))
-                                result.AddResult(.IconCriteria(2).Operator = CType(Excel.XlFormatConditionOperator.xlGreaterEqual, Excel.XlFormatConditionOperator))
-                                result.AddResult(.IconCriteria(3).Operator = CType(Excel.XlFormatConditionOperator.xlGreaterEqual, Excel.XlFormatConditionOperator))
+                                result.AddResult(.IconCriteria(1).Operator = Excel.XlFormatConditionOperator.xlGreaterEqual)
+                                result.AddResult(.IconCriteria(2).Operator = Excel.XlFormatConditionOperator.xlGreaterEqual)
+                                result.AddResult(.IconCriteria(3).Operator = Excel.XlFormatConditionOperator.xlGreaterEqual)
 
-                                result.AddResult(.IconCriteria(1).Icon = CType(Excel.XlIcon.xlIconRedDownArrow, Excel.XlIcon))
-                                result.AddResult(.IconCriteria(2).Icon = CType(Excel.XlIcon.xlIconYellowSideArrow, Excel.XlIcon))
-                                result.AddResult(.IconCriteria(3).Icon = CType(Excel.XlIcon.xlIconGreenUpArrow, Excel.XlIcon))
+                                result.AddResult(.IconCriteria(1).Icon = Excel.XlIcon.xlIconRedDownArrow)
+                                result.AddResult(.IconCriteria(2).Icon = Excel.XlIcon.xlIconYellowSideArrow)
+                                result.AddResult(.IconCriteria(3).Icon = Excel.XlIcon.xlIconGreenUpArrow)
                                 ' The icons must appear next to the values, not replace them.
                                 result.AddResult(.ShowIconOnly = False)
 

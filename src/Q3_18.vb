@@ -61,7 +61,7 @@ Public Class Q3_18
         Try
             ' Exactly two sheets are required. With any other count the layout checks are
             ' skipped and the result stays false.
-            result.AddResult(CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets.Count = 2)
+            result.AddResult(_Excel.App.ActiveWorkbook.Sheets.Count = 2)
             If result.IsRight Then
                 Dim sheetNumber_7 As Integer = findSheetNumber("7月")
                 Dim sheetNumber_8 As Integer = findSheetNumber("8月")
@@ -69,7 +69,7 @@ Public Class Q3_18
                 ' 8月 must come after 7月 and not before it.
                 result.AddResult(sheetNumber_7 > 0 And sheetNumber_8 > sheetNumber_7)
 
-                With CType(_Excel.App.ActiveWorkbook, Excel.Workbook)
+                With _Excel.App.ActiveWorkbook
                     Dim ws As Excel.Worksheet = CType(.Sheets(sheetNumber_8), Excel.Worksheet)
 
                     For X As Integer = 5 To 35

@@ -31,14 +31,14 @@ Public Class Q3_19
             '-----------------------------
             ' Book Name
             '-----------------------------
-            result.AddResult(CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Name = "mogi3-kadai4.xlsx")
+            result.AddResult(_Excel.App.ActiveWorkbook.Name = "mogi3-kadai4.xlsx")
 
             '-----------------------------
             ' 計算式の確認
             '-----------------------------
             Dim sheetNumber As Integer = findSheetNumber("生徒")
             If sheetNumber > 0 Then
-                With CType(_Excel.App.ActiveWorkbook, Excel.Workbook)
+                With _Excel.App.ActiveWorkbook
                     Dim ws As Excel.Worksheet = CType(.Sheets(sheetNumber), Excel.Worksheet)
 
                     ' Rows 4 to 43: each E cell must apply UPPER to the D cell of its own row.

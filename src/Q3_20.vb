@@ -17,7 +17,7 @@ Public Class Q3_20
         Try
             Dim sheetNumber As Integer = findSheetNumber("試験結果")
             If sheetNumber > 0 Then
-                With CType(_Excel.App.ActiveWorkbook, Excel.Workbook)
+                With _Excel.App.ActiveWorkbook
                     ' I2 must count the entries in H5:H44 that are 280 or more. COUNTIF or
                     ' COUNTIFS with relative or absolute references, or COUNTIF with a
                     ' sheet-qualified reference, is accepted.

@@ -24,7 +24,7 @@ Public Class Q3_21
             Dim sheetNumber As Integer = Me.findSheetNumber("試験結果")
             If sheetNumber > 0 Then
 
-                With CType(_Excel.App.ActiveWorkbook, Excel.Workbook)
+                With _Excel.App.ActiveWorkbook
                     Dim ws As Excel.Worksheet = CType(.Sheets(sheetNumber), Excel.Worksheet)
                     result.AddResult(clsExcelQuest.CompFormula(ws.Range("D46").Formula, "=MAX(試験結果!D5:D44)") Or clsExcelQuest.CompFormula(ws.Range("D46").Formula, "=MAX(D5:D44)") Or
                                      clsExcelQuest.CompFormula(ws.Range("D46").Formula, "=MAX($D$5:$D$44)"))

@@ -41,9 +41,8 @@ Public Class Q3_22
                     For i = 1 To targetWorksheet.Shapes.Count
                         If targetWorksheet.Shapes.Item(i).Type = Office.MsoShapeType.msoChart Then
 
-                            ' Visible is an MsoTriState, and -1 is msoTrue. A hidden chart fails
-                            ' this result, but the checks below still run.
-                            res.AddResult(targetWorksheet.Shapes.Item(i).Visible = -1)
+                            ' A hidden chart fails this result, but the checks below still run.
+                            res.AddResult(targetWorksheet.Shapes.Item(i).Visible = Office.MsoTriState.msoTrue)
 
                             Dim objChartObject As Excel.ChartObject
                             Dim objChart As Excel.Chart
@@ -55,10 +54,8 @@ Public Class Q3_22
                             If objChart.HasLegend = True Then
 
                                 res.AddResult(objChart.Legend.IncludeInLayout = True)
-                                ' -4152 is xlLegendPositionRight, and -4105 is
-                                ' xlChartElementPositionAutomatic for the plot area.
-                                res.AddResult(objChart.Legend.Position = -4152)
-                                res.AddResult(objChart.PlotArea.Position = -4105)
+                                res.AddResult(objChart.Legend.Position = Excel.XlLegendPosition.xlLegendPositionRight)
+                                res.AddResult(objChart.PlotArea.Position = Excel.XlChartElementPosition.xlChartElementPositionAutomatic)
                             Else
                                 ' A chart with no legend adds one False instead of the three
                                 ' legend results.

@@ -23,10 +23,6 @@ Public Class Q3_23
 
             'xmlデータの読み込み
             Dim objXmlDoc = New System.Xml.XmlDocument
-            Dim xmlNT = objXmlDoc.NameTable
-            Dim xmlNS = New System.Xml.XmlNamespaceManager(xmlNT)
-
-            clsXml.AddNamespace(xmlNS)
 
             'xmlファイルへの書き込みとキャプション
             pathDir = clsExcelQuest.WriteExcelXML(_Excel.App)
@@ -36,12 +32,12 @@ Public Class Q3_23
             If pathDir.Length <= 0 Then Return False
             objXmlDoc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(pathDir, "xl\theme\theme1.xml")))
 
-            Dim bRet As Boolean = False
+            Dim themeMatches As Boolean = False
 
             ' The theme name is read by attribute position (the second attribute of the theme
             ' root), so it depends on attribute order in theme1.xml.
             If objXmlDoc.GetElementsByTagName("a:theme")(0).Attributes(1).InnerText = "ウィスプ" Then
-                bRet = True
+                themeMatches = True
             End If
 
             Dim targetSheet As Integer
@@ -58,15 +54,15 @@ Public Class Q3_23
                 res.AddResult(targetWorksheet.Range("1:1").RowHeight <> 35)
                 res.AddResult(targetWorksheet.Range("3:3").RowHeight <> 35)
 
-                ' -4108 is xlCenter. A merge area of 5 columns from B2 means B2:F2 is merged.
-                res.AddResult(targetWorksheet.Range("B2:F2").HorizontalAlignment = -4108)
+                ' A merge area of 5 columns from B2 means B2:F2 is merged.
+                res.AddResult(targetWorksheet.Range("B2:F2").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter)
                 res.AddResult(targetWorksheet.Range("B2").MergeArea.Columns.Count = 5)
             Else
                 res.AddResult(False)
             End If
 
             ' The theme result is added even when Sheet1 is missing.
-            res.AddResult(bRet)
+            res.AddResult(themeMatches)
 
         Catch ex As Exception
             res.AddResult(False)

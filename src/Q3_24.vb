@@ -32,10 +32,10 @@ Public Class Q3_24
                 res.AddResult(targetWorksheet.Range("B32:C34").Style.Name = "Normal")
                 res.AddResult(targetWorksheet.Range("B24:F24").Style.Name = "Normal")
 
-                ' -4142 is xlColorIndexNone: rows 27, 29 and 31 must have no fill.
-                res.AddResult(targetWorksheet.Range("B27:F27").Interior.ColorIndex = -4142)
-                res.AddResult(targetWorksheet.Range("B29:F29").Interior.ColorIndex = -4142)
-                res.AddResult(targetWorksheet.Range("B31:F31").Interior.ColorIndex = -4142)
+                ' Rows 27, 29 and 31 must have no fill.
+                res.AddResult(targetWorksheet.Range("B27:F27").Interior.ColorIndex = Excel.XlColorIndex.xlColorIndexNone)
+                res.AddResult(targetWorksheet.Range("B29:F29").Interior.ColorIndex = Excel.XlColorIndex.xlColorIndexNone)
+                res.AddResult(targetWorksheet.Range("B31:F31").Interior.ColorIndex = Excel.XlColorIndex.xlColorIndexNone)
 
             Else
                 res.AddResult(False)

@@ -19,29 +19,29 @@ Public Class Q3_25
 
                 Dim targetRange As Excel.Range
                 Dim i As Integer
-                Dim columnName As String
+                Dim cellAddress As String
 
                 ' Each of C25 to C31 must be merged across exactly three columns (C:E) within its
-                ' own row. Header row 25 must be centred (-4108), and the other rows must stay at
-                ' xlGeneral (1).
+                ' own row. Header row 25 must be centred, and the other rows must stay at
+                ' xlGeneral.
                 For i = 25 To 31
-                    columnName = "C" & i.ToString
-                    targetRange = targetWorksheet.Range(columnName)
+                    cellAddress = "C" & i.ToString
+                    targetRange = targetWorksheet.Range(cellAddress)
                     res.AddResult(targetRange.MergeArea.Columns.Count = 3)
                     res.AddResult(targetRange.MergeArea.Rows.Count = 1)
                     If i = 25 Then
-                        res.AddResult(targetRange.HorizontalAlignment = -4108)
+                        res.AddResult(targetRange.HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter)
                     Else
-                        res.AddResult(targetRange.HorizontalAlignment = 1)
+                        res.AddResult(targetRange.HorizontalAlignment = Excel.XlHAlign.xlHAlignGeneral)
                     End If
                 Next
 
                 'BとF列の２５～31行目
                 For i = 25 To 31
-                    columnName = "B" & i.ToString
-                    res.AddResult(targetWorksheet.Range(columnName).MergeArea.Columns.Count = 1)
-                    columnName = "F" & i.ToString
-                    res.AddResult(targetWorksheet.Range(columnName).MergeArea.Columns.Count = 1)
+                    cellAddress = "B" & i.ToString
+                    res.AddResult(targetWorksheet.Range(cellAddress).MergeArea.Columns.Count = 1)
+                    cellAddress = "F" & i.ToString
+                    res.AddResult(targetWorksheet.Range(cellAddress).MergeArea.Columns.Count = 1)
                 Next
 
                 ' Rows 24 and 32 bound the block: merging past rows 25 to 31 fails.

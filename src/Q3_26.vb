@@ -7,17 +7,13 @@ Public Class Q3_26
 
         Dim res As New clsResult
         Dim pathDir = ""
-        Dim bRet As Boolean
+        Dim scaleMatches As Boolean
 
         Try
 
             Dim objXmlDoc = New System.Xml.XmlDocument
-            Dim xmlNT = objXmlDoc.NameTable
-            Dim xmlNS = New System.Xml.XmlNamespaceManager(xmlNT)
 
-            clsXml.AddNamespace(xmlNS)
-
-            bRet = False
+            scaleMatches = False
 
             pathDir = clsExcelQuest.WriteExcelXML(_Excel.App)
 
@@ -31,11 +27,11 @@ Public Class Q3_26
             Dim elementList As System.Xml.XmlNodeList = objElement.GetElementsByTagName("pageSetup")
 
             If elementList.Item(0).Attributes("scale").Value = "95" Then
-                bRet = True
+                scaleMatches = True
             Else
-                bRet = False
+                scaleMatches = False
             End If
-            res.AddResult(bRet)
+            res.AddResult(scaleMatches)
 
         Catch ex As Exception
             ' A missing pageSetup element or scale attribute lands here as a single False.
