@@ -18,14 +18,14 @@ Public Class Q4Base : Inherits clsExcelQuest
         ' Only the first sheet is searched, and when it has several charts the last one in shape
         ' order is used.
         Dim ws As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Microsoft.Office.Interop.Excel.Worksheet)
-        Dim chartPoint As Integer = 0
+        Dim chartIndex As Integer = 0
         For i As Integer = 1 To ws.Shapes.Count
             If ws.Shapes.Item(i).Type = MsoShapeType.msoChart Then
-                chartPoint = i
+                chartIndex = i
             End If
         Next
-        If chartPoint > 0 Then
-            With CType(ws.Shapes.Item(chartPoint).OLEFormat.Object, Excel.ChartObject).Chart
+        If chartIndex > 0 Then
+            With CType(ws.Shapes.Item(chartIndex).OLEFormat.Object, Excel.ChartObject).Chart
                 ' The chart must have at least six series, because fewer makes SeriesCollection
                 ' throw and nothing here catches it.
                 Dim series1 As Excel.Series = .SeriesCollection(1)

@@ -11,14 +11,14 @@ Public Class Q4_01
     ''' one more failure.
     ''' </summary>
     Protected Overrides Function Mark() As Boolean
-        Dim tempf As String
+        Dim filePath As String
         Dim result As clsResult = New clsResult()
         Dim folder As String = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        tempf = System.IO.Path.Combine(folder, "mogi4-kadai1.xlsx")
+        filePath = System.IO.Path.Combine(folder, "mogi4-kadai1.xlsx")
         ' The file is closed before it is reopened, so the active workbook is the one from the
         ' study folder.
         _App.CloseFile()
-        _App.OpenFile(tempf)
+        _App.OpenFile(filePath)
 
         '--- 開始
 
@@ -42,7 +42,6 @@ Public Class Q4_01
                 result.AddResult(False)
             End If
 
-            Dim objWb As Microsoft.Office.Interop.Excel.Workbook = _Excel.App.ActiveWorkbook
             Dim objWs As Microsoft.Office.Interop.Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNo)
             cntChart = 0
             If objWs.Shapes.Count > 0 Then
@@ -202,11 +201,6 @@ Public Class Q4_03
             Dim doc As System.Xml.XmlDocument
             doc = New System.Xml.XmlDocument()
 
-            '名前空間マネージャーの生成 
-            Dim nt As System.Xml.XmlNameTable = doc.NameTable
-            Dim nsMgr As System.Xml.XmlNamespaceManager = New System.Xml.XmlNamespaceManager(nt)
-            clsXml.AddNamespace(nsMgr)
-
             'シート情報ファイル(sheet*.xml)の表示設定を取得する
             strWk = clsExcelQuest.WriteExcelXML(_Excel.App)
             ' An empty path means the workbook could not be written out as XML, so the task fails
@@ -219,18 +213,18 @@ Public Class Q4_03
             doc.LoadXml(My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(strWk, "xl\worksheets\sheet" & sNo & ".xml")))
             Dim root As System.Xml.XmlElement = doc.DocumentElement
             Dim sheetViews As System.Xml.XmlNodeList = root.GetElementsByTagName("sheetViews")
-            Dim ItemFlg = False
+            Dim zoomFound = False
             For x As Integer = 0 To sheetViews.Item(0).ChildNodes.Count - 1
                 ' Any sheetView child with zoomScaleNormal equal to "70" is enough. A child
                 ' without that attribute makes Attributes return Nothing, and the exception is
                 ' caught below as a failure.
                 If sheetViews.Item(0).ChildNodes(x).Attributes("zoomScaleNormal").Value = "70" Then
-                    ItemFlg = True
+                    zoomFound = True
                     Exit For
                 End If
             Next
 
-            result.AddResult(ItemFlg)
+            result.AddResult(zoomFound)
         Catch ex As Exception
             result.AddResult(False)
         Finally

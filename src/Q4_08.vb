@@ -7,7 +7,6 @@ Public Class Q4_08
         Dim filename As String
         Dim stPath As String
         Dim ret As New clsResult()
-        Dim bCorrect As Boolean = False
 
         stPath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
         filename = System.IO.Path.Combine(stPath, "mogi4-kadai2.xlsx")
@@ -44,7 +43,7 @@ Public Class Q4_08
             Dim dWidth(1) As Single
             Dim iRGB(1) As Integer
 
-            Dim iRow As Integer
+            Dim iShape As Integer
             Dim oShp As Excel.Shape
             sText(0) = ""
             sText(1) = ""
@@ -59,15 +58,15 @@ Public Class Q4_08
             iRGB(0) = -1
             iRGB(1) = -1
 
-            For iRow = 0 To targetSheet.Shapes.Count - 1
-                ' Shapes.Item is 1-based, hence iRow + 1.
-                oShp = targetSheet.Shapes.Item(iRow + 1)
-                sText(iRow) = oShp.TextFrame2.TextRange.Text
-                iStyle(iRow) = oShp.ShapeStyle
-                iType(iRow) = oShp.Type
-                dHeight(iRow) = oShp.Height
-                dWidth(iRow) = oShp.Width
-                iRGB(iRow) = oShp.Fill.ForeColor.RGB
+            For iShape = 0 To targetSheet.Shapes.Count - 1
+                ' Shapes.Item is 1-based, hence iShape + 1.
+                oShp = targetSheet.Shapes.Item(iShape + 1)
+                sText(iShape) = oShp.TextFrame2.TextRange.Text
+                iStyle(iShape) = oShp.ShapeStyle
+                iType(iShape) = oShp.Type
+                dHeight(iShape) = oShp.Height
+                dWidth(iShape) = oShp.Width
+                iRGB(iShape) = oShp.Fill.ForeColor.RGB
             Next
 
             ' Item(1) must carry the first text and Item(2) the second. Swapped collection order
@@ -84,38 +83,38 @@ Public Class Q4_08
             ret.AddResult(dWidth(0) = dWidth(1))
             ret.AddResult(iRGB(0) = iRGB(1))
 
-            Dim TopFrom1st As String
-            Dim BottomFrom1st As String
+            Dim topLeftAddress As String
+            Dim bottomRightAddress As String
 
-            TopFrom1st = targetSheet.Shapes.Item(2).TopLeftCell.Address
-            BottomFrom1st = targetSheet.Shapes.Item(2).BottomRightCell.Address
+            topLeftAddress = targetSheet.Shapes.Item(2).TopLeftCell.Address
+            bottomRightAddress = targetSheet.Shapes.Item(2).BottomRightCell.Address
 
             ' Item(2) must start in row 2 or 3 of column F and end in row 4 or 5 of column H.
-            If Not (TopFrom1st = "$F$3" Or TopFrom1st = "$F$2") Then
+            If Not (topLeftAddress = "$F$3" Or topLeftAddress = "$F$2") Then
                 Return False
             End If
 
-            If Not (BottomFrom1st = "$H$4" Or BottomFrom1st = "$H$5") Then
+            If Not (bottomRightAddress = "$H$4" Or bottomRightAddress = "$H$5") Then
                 Return False
             End If
 
-            Dim isHeight As Double
+            Dim tolerance As Double
             ' The allowed band is a quarter of row 3's height on either side of its top edge. For
-            ' example, F3.Top 30 and height 20 give isHeight 5, so the shape's Top must lie from
+            ' example, F3.Top 30 and height 20 give tolerance 5, so the shape's Top must lie from
             ' 25 to 35.
-            isHeight = (CType(targetSheet.Range("F3").Height, Double) * 1 / 4)
+            tolerance = (CType(targetSheet.Range("F3").Height, Double) * 1 / 4)
 
-            Dim FromShapeCenter As Double
-            Dim FromCellCenterP As Double
-            Dim FromCellCenterM As Double
+            Dim shapeTop As Double
+            Dim maxTop As Double
+            Dim minTop As Double
 
-            FromShapeCenter = targetSheet.Shapes.Item(2).Top
+            shapeTop = targetSheet.Shapes.Item(2).Top
 
-            FromCellCenterM = CType(targetSheet.Range("F3").Top, Double) - isHeight
-            FromCellCenterP = CType(targetSheet.Range("F3").Top, Double) + isHeight
+            minTop = CType(targetSheet.Range("F3").Top, Double) - tolerance
+            maxTop = CType(targetSheet.Range("F3").Top, Double) + tolerance
 
-            ret.AddResult(FromCellCenterM <= FromShapeCenter)
-            ret.AddResult(FromShapeCenter <= FromCellCenterP)
+            ret.AddResult(minTop <= shapeTop)
+            ret.AddResult(shapeTop <= maxTop)
         Catch ex As Exception
             ret.AddResult(False)
         End Try

@@ -28,8 +28,7 @@ Public Class Q4_10
                 result.AddResult((CStr(sheet.Range("A9").Text) = "さつまいも"))
                 result.AddResult((CStr(sheet.Range("A10").Text) = "大豆"))
                 result.AddResult((CStr(sheet.Range("F10").Text) = "さんま"))
-                ' 1 is a continuous line style.
-                result.AddResult((CInt(sheet.Range("F7:H10").Borders.LineStyle) = 1))
+                result.AddResult((CInt(sheet.Range("F7:H10").Borders.LineStyle) = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous))
                 result.AddResult((CInt(sheet.Range("F7:H10").Font.Size) = 11))
                 result.AddResult(CBool(sheet.Range("F7:H7").Font.Bold))
                 result.AddResult((CDbl(sheet.Range("F7:H7").Interior.Color) = RGB(189, 215, 238)))

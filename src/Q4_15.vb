@@ -13,7 +13,7 @@ Public Class Q4_15
             Dim book As Microsoft.Office.Interop.Excel.Workbook = _Excel.App.ActiveWorkbook
             Dim sheet As Microsoft.Office.Interop.Excel._Worksheet = book.Sheets(sheetNumber)
 
-            Dim styles As Microsoft.Office.Interop.Excel.XlBordersIndex() = {
+            Dim edges As Microsoft.Office.Interop.Excel.XlBordersIndex() = {
              Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeTop,
              Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeLeft,
              Microsoft.Office.Interop.Excel.XlBordersIndex.xlEdgeBottom,
@@ -50,9 +50,9 @@ Public Class Q4_15
                 Dim borders As Microsoft.Office.Interop.Excel.Borders = range.Borders
                 ' Only the four outer edges of each row range are checked, not the borders between
                 ' B, C and D.
-                For index As Integer = 0 To styles.Length - 1
-                    result.AddResult(CInt(borders.Item(styles(index)).Color) = RGB(155, 194, 230))
-                    result.AddResult(CInt(borders.Item(styles(index)).LineStyle) = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous)
+                For index As Integer = 0 To edges.Length - 1
+                    result.AddResult(CInt(borders.Item(edges(index)).Color) = RGB(155, 194, 230))
+                    result.AddResult(CInt(borders.Item(edges(index)).LineStyle) = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous)
                 Next
                 Dim inter As Microsoft.Office.Interop.Excel.Interior = range.Interior
 

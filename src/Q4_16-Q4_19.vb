@@ -14,24 +14,22 @@ Public Class Q4_16
         Dim res As New clsResult
         Dim emNo As Integer = 0
         Dim emBuffer As String = ""
-        Dim wb As Excel.Workbook
         Dim ws As Excel.Worksheet
         Dim sh As Integer
         Dim Axis1 As Excel.Axis
         Dim Axis2 As Excel.Axis
         Dim Axis3 As Excel.Axis
         Dim myChart As Excel.Chart
-        Dim left As Double
-        Dim right As Double
-        Dim top As Double
-        Dim bottom As Double
+        Dim topTolerance As Double
+        Dim leftTolerance As Double
+        Dim bottomTolerance As Double
+        Dim rightTolerance As Double
         Dim shape As Excel.Shape
 
         Try
 
             emNo = findSheetNumber("商品別集計")
             If emNo > 0 Then
-                wb = _Excel.App.ActiveWorkbook
                 ws = CType(_Excel.App.ActiveWorkbook.Sheets(emNo), Excel.Worksheet)
                 'ベースとなるシートに貼り付けられているグラフが1つであることを確認する。
                 emNo = 0
@@ -62,11 +60,11 @@ Public Class Q4_16
                             '3.   商品別集計データから作成されたグラフにグラフタイトルが設定されていない。
                             res.AddResult(Not myChart.HasTitle)
 
-                            Axis1 = CType(myChart.Axes(Excel.XlAxisType.xlCategory, 1), Excel.Axis)
-                            Axis2 = CType(myChart.Axes(Excel.XlAxisType.xlValue, 1), Excel.Axis)
+                            Axis1 = CType(myChart.Axes(Excel.XlAxisType.xlCategory, Excel.XlAxisGroup.xlPrimary), Excel.Axis)
+                            Axis2 = CType(myChart.Axes(Excel.XlAxisType.xlValue, Excel.XlAxisGroup.xlPrimary), Excel.Axis)
                             ' The secondary value axis must exist. If it does not, Axes throws and
                             ' the catch records False.
-                            Axis3 = CType(myChart.Axes(Excel.XlAxisType.xlValue, 2), Excel.Axis)
+                            Axis3 = CType(myChart.Axes(Excel.XlAxisType.xlValue, Excel.XlAxisGroup.xlSecondary), Excel.Axis)
 
                             '4.   左目盛線の最大値が9000万に設定されている。
                             res.AddResult(Axis2.MaximumScale = 90000000)
@@ -77,24 +75,24 @@ Public Class Q4_16
 
 
                             '6.   グラフのサイズや配置が適切である。
-                            left = CDbl(ws.Range("B16").Height) / 2
-                            right = CDbl(ws.Range("A17").Width) / 2
-                            top = CDbl(ws.Range("H33").Height) / 2
-                            bottom = CDbl(ws.Range("I32").Width) / 2
+                            topTolerance = CDbl(ws.Range("B16").Height) / 2
+                            leftTolerance = CDbl(ws.Range("A17").Width) / 2
+                            bottomTolerance = CDbl(ws.Range("H33").Height) / 2
+                            rightTolerance = CDbl(ws.Range("I32").Width) / 2
 
                             shape = ws.Shapes.Item(sh)
 
                             '6.   グラフのサイズや配置が適切である。
-                            res.AddResult(shape.Top >= CDbl(ws.Range("B17").Top) - left)
-                            res.AddResult(shape.Top <= CDbl(ws.Range("B17").Top) + left)
-                            res.AddResult(shape.Left >= CDbl(ws.Range("B17").Left) - right)
-                            res.AddResult(shape.Left <= CDbl(ws.Range("B17").Left) + right)
+                            res.AddResult(shape.Top >= CDbl(ws.Range("B17").Top) - topTolerance)
+                            res.AddResult(shape.Top <= CDbl(ws.Range("B17").Top) + topTolerance)
+                            res.AddResult(shape.Left >= CDbl(ws.Range("B17").Left) - leftTolerance)
+                            res.AddResult(shape.Left <= CDbl(ws.Range("B17").Left) + leftTolerance)
                             ' The chart's bottom edge must fall within half the height of row 33
                             ' of H32's bottom edge (H32.Top + H32.Height).
-                            res.AddResult(shape.Top + shape.Height >= CDbl(ws.Range("H32").Top) + CDbl(ws.Range("H32").Height) - top)
-                            res.AddResult(shape.Top + shape.Height <= CDbl(ws.Range("H32").Top) + CDbl(ws.Range("H32").Height) + top)
-                            res.AddResult(shape.Left + shape.Width >= CDbl(ws.Range("H32").Left) + CDbl(ws.Range("H32").Width) - bottom)
-                            res.AddResult(shape.Left + shape.Width <= CDbl(ws.Range("H32").Left) + CDbl(ws.Range("H32").Width) + bottom)
+                            res.AddResult(shape.Top + shape.Height >= CDbl(ws.Range("H32").Top) + CDbl(ws.Range("H32").Height) - bottomTolerance)
+                            res.AddResult(shape.Top + shape.Height <= CDbl(ws.Range("H32").Top) + CDbl(ws.Range("H32").Height) + bottomTolerance)
+                            res.AddResult(shape.Left + shape.Width >= CDbl(ws.Range("H32").Left) + CDbl(ws.Range("H32").Width) - rightTolerance)
+                            res.AddResult(shape.Left + shape.Width <= CDbl(ws.Range("H32").Left) + CDbl(ws.Range("H32").Width) + rightTolerance)
 
                             ' Only the first chart shape is graded.
                             Exit For
@@ -130,30 +128,28 @@ Public Class Q4_17
 
     Protected Overrides Function Mark() As Boolean
         Dim res As New clsResult
-        Dim emNo As Integer 'as Integer
-        Dim bdNo As Integer = 0
-        Dim wb As Excel.Workbook
+        Dim sheetNo As Integer 'as Integer
+        Dim chartCount As Integer = 0
         Dim ws As Excel.Worksheet
         Dim sh As Integer
         Dim myChart As Excel.Chart
         Try
 
-            emNo = findSheetNumber("地区別集計")
-            If emNo > 0 Then
-                wb = _Excel.App.ActiveWorkbook
-                ws = CType(_Excel.App.ActiveWorkbook.Sheets(emNo), Excel.Worksheet)
+            sheetNo = findSheetNumber("地区別集計")
+            If sheetNo > 0 Then
+                ws = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNo), Excel.Worksheet)
                 'ベースとなるシートに貼り付けられているグラフが1つであることを確認する。
-                bdNo = 0
+                chartCount = 0
                 If ws.Shapes.Count > 0 Then
                     For sh = 1 To ws.Shapes.Count
                         If ws.Shapes.Item(sh).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
-                            bdNo = bdNo + 1
+                            chartCount = chartCount + 1
                         End If
                     Next
 
                 End If
 
-                If ws.Shapes.Count > 0 And bdNo = 1 Then
+                If ws.Shapes.Count > 0 And chartCount = 1 Then
                     For sh = 1 To ws.Shapes.Count
                         If ws.Shapes.Item(sh).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
                             res.AddResult(ws.Shapes.Item(sh).Visible = MsoTriState.msoTrue)
@@ -188,39 +184,36 @@ Public Class Q4_18
 
     Protected Overrides Function Mark() As Boolean
         Dim res As New clsResult
-        Dim emBuffer As String = ""
-        Dim emNo As Integer 'as Integer
-        Dim bdNo As Integer = 0
-        Dim wb As Excel.Workbook
+        Dim sheetNo As Integer 'as Integer
+        Dim chartCount As Integer = 0
         Dim ws As Excel.Worksheet
         Dim sh As Integer
         Dim Axis As Excel.Axis
         Dim myChart As Excel.Chart
         Try
 
-            emNo = findSheetNumber("地区別集計")
-            If emNo > 0 Then
-                wb = _Excel.App.ActiveWorkbook
-                ws = CType(_Excel.App.ActiveWorkbook.Sheets(emNo), Excel.Worksheet)
+            sheetNo = findSheetNumber("地区別集計")
+            If sheetNo > 0 Then
+                ws = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNo), Excel.Worksheet)
                 'ベースとなるシートに貼り付けられているグラフが1つであることを確認する。
-                bdNo = 0
+                chartCount = 0
                 If ws.Shapes.Count > 0 Then
                     For sh = 1 To ws.Shapes.Count
                         If ws.Shapes.Item(sh).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
-                            bdNo = bdNo + 1
+                            chartCount = chartCount + 1
                         End If
                     Next
 
                 End If
 
 
-                If ws.Shapes.Count > 0 And bdNo = 1 Then
+                If ws.Shapes.Count > 0 And chartCount = 1 Then
                     For sh = 1 To ws.Shapes.Count
                         If ws.Shapes.Item(sh).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
                             res.AddResult(ws.Shapes.Item(sh).Visible = MsoTriState.msoTrue)
 
                             myChart = CType(ws.Shapes.Item(sh).OLEFormat.Object, Excel.ChartObject).Chart
-                            Axis = CType(myChart.Axes(Excel.XlAxisType.xlValue, 1), Excel.Axis)
+                            Axis = CType(myChart.Axes(Excel.XlAxisType.xlValue, Excel.XlAxisGroup.xlPrimary), Excel.Axis)
 
                             ' A missing value axis records one False instead of the four item
                             ' results.
@@ -274,9 +267,9 @@ Public Class Q4_19
     Protected Overrides Function Mark() As Boolean
         Dim filePath As String
         Dim res As New clsResult
-        Dim middlePath As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        filePath = IO.Path.Combine(middlePath, "mogi4-kadai4.xlsx")
-        Dim emNo As Integer 'as Integer
+        Dim studyFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
+        filePath = IO.Path.Combine(studyFolder, "mogi4-kadai4.xlsx")
+        Dim sheetNo As Integer 'as Integer
 
         ' The learner's saved file is graded, not the workbook in the current session. The file is
         ' reopened from the study folder on the desktop.
@@ -286,12 +279,12 @@ Public Class Q4_19
             'ブック名称を確認
             res.AddResult(_Excel.App.ActiveWorkbook.Name = "mogi4-kadai4.xlsx")
 
-            emNo = findSheetNumber("評価ポイント")
-            If emNo > 0 Then
+            sheetNo = findSheetNumber("評価ポイント")
+            If sheetNo > 0 Then
                 Dim wb As Excel.Workbook
                 Dim ws As Excel.Worksheet
                 wb = _Excel.App.ActiveWorkbook
-                ws = CType(wb.Sheets(emNo), Excel.Worksheet)
+                ws = CType(wb.Sheets(sheetNo), Excel.Worksheet)
                 ' Rows 4 to 25 must each hold the grading formula for their own row, e.g. row 4:
                 ' =IF(H4>=7,"A",IF(H4>=4,"B","C")). The accepted forms allow H or $H and any mix
                 ' of half-width or full-width A, B and C. The reversed comparison 7<=H is accepted

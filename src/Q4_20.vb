@@ -144,13 +144,8 @@ Public Class Q4_20
                     If xlSheet.Range("H4:H25").FormatConditions.Count > 0 Then
 
                         Dim xdocSheet As New XmlDocument
-                        Dim xmlnm As XmlNamespaceManager = New XmlNamespaceManager(xdocSheet.NameTable)
-
-                        '名前空間を定義
-                        clsXml.AddNamespace(xmlnm)
 
                         'Xmlファイル作成
-                        Dim ConditionalFormatFind As Boolean = False
                         ' Exported again because the first export was already deleted.
                         strTempFolder = clsExcelQuest.WriteExcelXML(_Excel.App)
                         ' Finally still runs on this Return.

@@ -11,7 +11,6 @@ Public Class Q4_23
 
     Protected Overrides Function Mark() As Boolean
         Dim clsr As New clsResult
-        Dim strTempFolder As String = ""
 
         Try
             Dim MemberListSheetNo As Integer = findSheetNumber("社員リスト")

@@ -15,16 +15,16 @@ Public Class Q4_24
     Public Overrides Sub BeforeProject()
         'デスクトップにファイルを用意
 
-        Dim StudyFilePath As String = ""
-        Dim StudySrcFilePath As String = ""
+        Dim StudyFolderPath As String = ""
+        Dim ResourcesFolderPath As String = ""
 
-        StudyFilePath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
+        StudyFolderPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
 
-        StudySrcFilePath = clsMosBase.GetResourcesFolderPath(4)
+        ResourcesFolderPath = clsMosBase.GetResourcesFolderPath(4)
         '学習用にファイルをコピー
 
-        Dim StudyDestFilePath As String = Path.Combine(StudyFilePath, "顧客.txt")
-        Dim StudySrcTextFilePath As String = Path.Combine(StudySrcFilePath, "顧客.txt")
+        Dim StudyDestFilePath As String = Path.Combine(StudyFolderPath, "顧客.txt")
+        Dim StudySrcTextFilePath As String = Path.Combine(ResourcesFolderPath, "顧客.txt")
         File.Copy(StudySrcTextFilePath, StudyDestFilePath, True)
 
     End Sub
@@ -35,24 +35,24 @@ Public Class Q4_24
     ''' </summary>
     Public Overrides Sub AfterProject()
         '学習用ファイルを削除
-        Dim StudyFilePath As String = ""
-        Dim StudySrcFilePath As String = ""
+        Dim StudyFolderPath As String = ""
+        Dim StudyTextFilePath As String = ""
 
-        StudyFilePath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        StudySrcFilePath = Path.Combine(StudyFilePath, "顧客.txt")
-        File.Delete(StudySrcFilePath)
+        StudyFolderPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
+        StudyTextFilePath = Path.Combine(StudyFolderPath, "顧客.txt")
+        File.Delete(StudyTextFilePath)
     End Sub
 
     Protected Overrides Function Mark() As Boolean
         Dim clsr As New clsResult
         Dim strTempFolder As String = ""
         Dim StudyDestXlsxFilePath As String = ""
-        Dim StudyFilePath As String = ""
+        Dim StudyFolderPath As String = ""
 
 
-        StudyFilePath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
+        StudyFolderPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
 
-        StudyDestXlsxFilePath = Path.Combine(StudyFilePath, "mogi4-kadai5.xlsx")
+        StudyDestXlsxFilePath = Path.Combine(StudyFolderPath, "mogi4-kadai5.xlsx")
 
         ' Reopens the saved mogi4-kadai5.xlsx so that grading reads the saved file. This runs
         ' outside Try, so failures here reach the caller.
@@ -66,10 +66,6 @@ Public Class Q4_24
 
             '/* 新テーマ"インテグラル"が設定されていることを確認*/
             Dim xmlDocumentTheme As New XmlDocument
-            Dim nmNSM As XmlNamespaceManager = New XmlNamespaceManager(xmlDocumentTheme.NameTable)
-
-            '名前空間を追加
-            clsXml.AddNamespace(nmNSM)
 
             'テーマファイルを取得
             strTempFolder = clsExcelQuest.WriteExcelXML(_Excel.App)
@@ -81,13 +77,13 @@ Public Class Q4_24
 
             ' Holds the theme result until the end, so results come in the order: file opened,
             ' table stripes, theme.
-            Dim linesSettingForYes As Boolean = False
+            Dim isIntegralTheme As Boolean = False
 
 
             ' Takes the second attribute of a:theme by position, so it depends on the attribute
             ' order in theme1.xml.
             If xmlDocumentTheme.GetElementsByTagName("a:theme")(0).Attributes(1).InnerText = "インテグラル" Then
-                linesSettingForYes = True
+                isIntegralTheme = True
             End If
 
 
@@ -114,7 +110,7 @@ Public Class Q4_24
             End If
 
             '/* テーマ"インテグラル"が設定されていることを確認 */
-            clsr.AddResult(linesSettingForYes)
+            clsr.AddResult(isIntegralTheme)
 
         Catch ex As Exception
             clsr.AddResult(False)

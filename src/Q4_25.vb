@@ -29,7 +29,7 @@ Public Class Q4_25
                     Targetcolumn = 66
                     Do Until Targetcolumn > 67
                         Dim Targetrange As String = Chr(Targetcolumn) & Targetrow
-                        Dim Targetrangeobject As Excel.Range = CType(xlSheet.Range(Targetrange), Excel.Range)
+                        Dim Targetrangeobject As Excel.Range = xlSheet.Range(Targetrange)
                         clsr.AddResult(CInt(Targetrangeobject.IndentLevel) = 1)
                         clsr.AddResult(CInt(Targetrangeobject.HorizontalAlignment) = XlHAlign.xlHAlignLeft)
                         Targetcolumn = Targetcolumn + 1

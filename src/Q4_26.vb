@@ -12,7 +12,7 @@ Public Class Q4_26
             'シート「顧客」が存在するか確認
             Dim shtNumber As Integer = findSheetNumber("顧客")
             If shtNumber > 0 Then
-                With DirectCast(DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(shtNumber), Excel.Worksheet)
+                With DirectCast(_Excel.App.ActiveWorkbook.Sheets(shtNumber), Excel.Worksheet)
                     '見出し行
                     objResult.AddResult(CStr(.Range("B3").Value) = "顧客番号")
                     objResult.AddResult(CStr(.Range("C3").Value) = "顧客名")

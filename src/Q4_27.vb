@@ -11,8 +11,7 @@ Public Class Q4_27
             'シート「商品」が存在するか確認
             Dim shtNumber As Integer = findSheetNumber("商品")
             If shtNumber > 0 Then
-                Dim wbk As Excel.Workbook = _Excel.App.ActiveWorkbook
-                With DirectCast(DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(shtNumber), Excel.Worksheet)
+                With DirectCast(_Excel.App.ActiveWorkbook.Sheets(shtNumber), Excel.Worksheet)
                     ' A sheet with no table fails here instead of throwing on ListObjects(1).
                     If .ListObjects.Count > 0 Then
                         ' Only the first table on the sheet is checked. Its alt text must

@@ -18,7 +18,7 @@ Public Class Q4_28
         _App.OpenFile(strFileName)
 
         Try
-            With DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook)
+            With _Excel.App.ActiveWorkbook
                 ' Confirms the expected file actually became the active workbook.
                 objResult.AddResult(.Name = "mogi4-kadai6.xlsx")
             End With
@@ -26,7 +26,7 @@ Public Class Q4_28
             'シート「2016年」を確認
             Dim sn2016 As Integer = findSheetNumber("2016年")
             If sn2016 > 0 Then
-                With DirectCast(DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sn2016), Excel.Worksheet)
+                With DirectCast(_Excel.App.ActiveWorkbook.Sheets(sn2016), Excel.Worksheet)
                     'フォント等々をチェック
                     objResult.AddResult(CInt(.Range("B1").Font.Size) = 14)
                     objResult.AddResult(CBool(.Range("B1").Font.Bold))

@@ -55,7 +55,7 @@ Public Class Q4_29
                 Dim sn2016 As Integer = findSheetNumber("2016年")
                 If sn2016 > 0 Then
                     Dim wbk As Excel.Workbook = _Excel.App.ActiveWorkbook
-                    With DirectCast(DirectCast(wbk, Excel.Workbook).Sheets(sn2016), Excel.Worksheet)
+                    With DirectCast(wbk.Sheets(sn2016), Excel.Worksheet)
                         '2016年のシート
                         If .Range("F6:F47").FormatConditions.Count > 0 Then
                             'データバーの設定を一通り書く

@@ -7,14 +7,13 @@ Public Class Q4_30
     'Excelファイルを採点する
     Protected Overrides Function Mark() As Boolean
         Dim objResult As New clsResult
-        Dim sheetPath As String = ""
 
         Try
             Dim sn2016 As Integer = findSheetNumber("2016年")
 
             If sn2016 > 0 Then
                 Dim wbk As Excel.Workbook = _Excel.App.ActiveWorkbook
-                With DirectCast(DirectCast(wbk, Excel.Workbook).Sheets(sn2016), Excel.Worksheet)
+                With DirectCast(wbk.Sheets(sn2016), Excel.Worksheet)
                     For i As Integer = 6 To 47
                         objResult.AddResult(CStr(.Range("G" & i).Formula) = "=$I$2*D" & i _
                                        Or CStr(.Range("G" & i).Formula) = "=I$2*D" & i _

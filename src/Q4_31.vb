@@ -10,7 +10,7 @@ Public Class Q4_31
         Try
             ' The workbook must hold exactly two sheets; the remaining checks run only when it
             ' does.
-            objResult.AddResult(DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets.Count = 2)
+            objResult.AddResult(_Excel.App.ActiveWorkbook.Sheets.Count = 2)
             If objResult.IsRight Then
                 Dim sn2016 As Integer = findSheetNumber("2016年")
                 Dim sn2017 As Integer = findSheetNumber("2017年")
@@ -20,7 +20,7 @@ Public Class Q4_31
                 Dim wbk As Excel.Workbook = _Excel.App.ActiveWorkbook
                 ' If 2017年 is missing, indexing Sheets with a non-positive number throws and
                 ' the catch records a failure.
-                With DirectCast(DirectCast(wbk, Excel.Workbook).Sheets(sn2017), Excel.Worksheet)
+                With DirectCast(wbk.Sheets(sn2017), Excel.Worksheet)
                     '数式を確認
                     objResult.AddResult(BeginWith(CStr(.Range("C6").Formula), "=IF"))
 
@@ -35,13 +35,13 @@ Public Class Q4_31
                 End With
 
                 If sn2016 > 0 And sn2017 > 0 Then
-                    With DirectCast(DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sn2016), Excel.Worksheet).Tab
+                    With DirectCast(_Excel.App.ActiveWorkbook.Sheets(sn2016), Excel.Worksheet).Tab
                         ' Each tab must match both the palette index and the theme colour.
                         objResult.AddResult(.ColorIndex = 42)        'シートの見出し色
                         objResult.AddResult(.ThemeColor = Excel.XlThemeColor.xlThemeColorAccent1)         'テーマの色
                     End With
 
-                    With DirectCast(DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sn2017), Excel.Worksheet).Tab
+                    With DirectCast(_Excel.App.ActiveWorkbook.Sheets(sn2017), Excel.Worksheet).Tab
                         objResult.AddResult(.ColorIndex = 46)        'シートの見出し色
                         objResult.AddResult(.ThemeColor = Excel.XlThemeColor.xlThemeColorAccent2)         'テーマの色
                     End With

@@ -19,31 +19,30 @@ Public Class Q4_32
         _App.OpenFile(strFileName)
 
         Try
-            With DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook)
+            With _Excel.App.ActiveWorkbook
                 objResult.AddResult(.Name = "mogi4-kadai7.xlsx")
             End With
 
             'シート「集計」を確認
             Dim sn集計 As Integer = findSheetNumber("集計")
             If sn集計 > 0 Then
-                With DirectCast(DirectCast(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sn集計), Excel.Worksheet)
+                With DirectCast(_Excel.App.ActiveWorkbook.Sheets(sn集計), Excel.Worksheet)
                     ' Counts only chart shapes; pictures and other shapes are ignored.
-                    Dim ctImage As Integer = 0  '対象のグラフの数を数える
+                    Dim chartCount As Integer = 0  '対象のグラフの数を数える
                     If .Shapes.Count > 0 Then
                         For i As Integer = 1 To .Shapes.Count
                             If .Shapes.Item(i).Type = Core.MsoShapeType.msoChart Then
-                                ctImage += 1
+                                chartCount += 1
                             End If
                         Next i
                     End If
 
                     'グラフが2つ存在しなければチェックしない
-                    If .Shapes.Count > 0 And ctImage = 2 Then
+                    If .Shapes.Count > 0 And chartCount = 2 Then
                         For i As Integer = 1 To .Shapes.Count
-                            ' Visible is an MsoTriState, where msoTrue is -1 as an integer.
                             If .Shapes.Item(i).Type = Core.MsoShapeType.msoChart Then
                                 '表示の状態
-                                objResult.AddResult(CInt(.Shapes.Item(i).Visible) = -1)
+                                objResult.AddResult(CInt(.Shapes.Item(i).Visible) = Core.MsoTriState.msoTrue)
 
                                 'SERIES関数を取得
                                 Dim cht As Excel.Chart = DirectCast(.Shapes.Item(i).OLEFormat.Object, Excel.ChartObject).Chart

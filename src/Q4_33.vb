@@ -16,9 +16,9 @@ Public Class Q4_33
             If shtNumber <= 0 Then Return False
 
             Dim wbk As Excel.Workbook = _Excel.App.ActiveWorkbook
-            With DirectCast(DirectCast(wbk, Excel.Workbook).Sheets(shtNumber), Excel.Worksheet)
+            With DirectCast(wbk.Sheets(shtNumber), Excel.Worksheet)
                 '結果を取得
-                Dim val As String = CStr(.Range("E2").Formula)
+                Dim formulaText As String = CStr(.Range("E2").Formula)
 
                 '関数を組むのであればCOUNTA
                 '数式がCOUNTAであること
@@ -31,7 +31,7 @@ Public Class Q4_33
                         Dim rangeAddress As String = (strDollar(j) & "B" & strDollar(i) & "5:" _
                                 & strDollar(j) & "B" & strDollar(i) & "23")
                         Dim formulaCounta As String = "=COUNTA(" & rangeAddress & ")"
-                        bolResult = bolResult Or (val = formulaCounta)
+                        bolResult = bolResult Or (formulaText = formulaCounta)
                         If bolResult = True Then
                             ' The first match passes at once, bypassing objResult.
                             Return True

@@ -11,7 +11,7 @@ Public Class Q4_34
             ' Sheet names and expected visibility are paired by index, so both arrays must
             ' keep the same length and order.
             Dim renamedSheetList = New String() {"集計", "下期", "商品"}
-            Dim originalVisiblelList = New Boolean() {True, False, True}
+            Dim originalVisibleList = New Boolean() {True, False, True}
 
             For idx = 0 To renamedSheetList.Length - 1
                 Dim sheetNumber As Integer = findSheetNumber(renamedSheetList(idx))
@@ -23,7 +23,7 @@ Public Class Q4_34
                 ' Visible is an XlSheetVisibility. CBool makes xlSheetVisible (-1) and
                 ' xlSheetVeryHidden (2) True, and only xlSheetHidden (0) False.
                 Dim result1 = CBool(targetSheet.Visible)
-                result.AddResult(result1 = originalVisiblelList(idx))
+                result.AddResult(result1 = originalVisibleList(idx))
             Next
 
         Catch ex As Exception

@@ -7,7 +7,7 @@ Public Class Q4_36
     Protected Overrides Function Mark() As Boolean
 
         Dim result As New clsResult()
-        Dim exceedsUnit = ""
+        Dim xmlFolder = ""
         Try
             Dim xmlDoc As New XmlDocument
             Dim nt = xmlDoc.NameTable
@@ -16,13 +16,13 @@ Public Class Q4_36
 
             ' Returns the folder holding the workbook's XML parts, and an empty string means
             ' nothing was written. Finally still calls DeleteExcelXML after the early Return.
-            exceedsUnit = clsExcelQuest.WriteExcelXML(_Excel.App)
+            xmlFolder = clsExcelQuest.WriteExcelXML(_Excel.App)
 
-            If exceedsUnit.Length <= 0 Then Return False
+            If xmlFolder.Length <= 0 Then Return False
 
             ' Only the first drawing part is read, so the shape must be in drawing1.xml.
             xmlDoc.LoadXml(My.Computer.FileSystem.ReadAllText(
-                           System.IO.Path.Combine(exceedsUnit, "xl\drawings\drawing1.xml")))
+                           System.IO.Path.Combine(xmlFolder, "xl\drawings\drawing1.xml")))
 
             Dim result1 = False
             ' Any 3-D scene or 3-D shape property anywhere fails. Exactly one effect list may
@@ -69,7 +69,7 @@ Public Class Q4_36
         Catch ex As Exception
             result.AddResult(False)
         Finally
-            clsExcelQuest.DeleteExcelXML(exceedsUnit)
+            clsExcelQuest.DeleteExcelXML(xmlFolder)
         End Try
 
         Return result.IsRight

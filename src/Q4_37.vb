@@ -13,8 +13,7 @@ Public Class Q4_37
             Dim sheetNumber As Integer = findSheetNumber("団体総合")
             If 0 < sheetNumber Then
 
-                Dim targetBook As Excel.Workbook = _Excel.App.ActiveWorkbook
-                Dim targetSheet As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber)
+                Dim targetSheet As Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNumber)
 
                 ' Counting first lets the second pass assume there is a single chart.
                 Dim chartCounter As Integer = 0

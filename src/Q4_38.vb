@@ -10,8 +10,7 @@ Public Class Q4_38
             Dim sheetNumber As Integer = findSheetNumber("団体総合")
             If 0 < sheetNumber Then
 
-                Dim targetBook As Excel.Workbook = _Excel.App.ActiveWorkbook
-                Dim targetSheet As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber)
+                Dim targetSheet As Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNumber)
 
 
                 If 0 < targetSheet.Shapes.Count Then

@@ -10,8 +10,7 @@ Public Class Q4_42
             Dim sheetNumber As Integer = findSheetNumber("団体総合")
             If 0 < sheetNumber Then
 
-                Dim targetBook As Excel.Workbook = _Excel.App.ActiveWorkbook
-                Dim targetSheet As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber)
+                Dim targetSheet As Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNumber)
 
 
                 If 0 < targetSheet.Shapes.Count Then
@@ -32,8 +31,7 @@ Public Class Q4_42
 
                             'データラベル
                             If targetSeries.HasDataLabels Then
-                                ' Type is compared as Integer, and 2 is xlDataLabelsShowValue.
-                                result.AddResult(CInt(targetLabel.Type) = 2) '値
+                                result.AddResult(CInt(targetLabel.Type) = Excel.XlDataLabelsType.xlDataLabelsShowValue) '値
                                 ' Labels must sit at the inside end of each column.
                                 result.AddResult(targetLabel.Position = Excel.XlDataLabelPosition.xlLabelPositionInsideEnd)
                             Else

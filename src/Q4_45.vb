@@ -10,7 +10,7 @@ Public Class Q4_45
             Dim sheetNumber1 As Integer = findSheetNumber("団体総合")
             If 0 < sheetNumber1 Then
 
-                Dim targetPageSetup As Excel.PageSetup = CType(CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber1), Excel.Worksheet).PageSetup
+                Dim targetPageSetup As Excel.PageSetup = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNumber1), Excel.Worksheet).PageSetup
                 ' PrintArea is compared as exact text: absolute references with no sheet name.
                 result.AddResult(targetPageSetup.PrintArea = "$A$1:$I$10")
             Else
@@ -21,7 +21,7 @@ Public Class Q4_45
             Dim sheetNumber2 As Integer = findSheetNumber("個人総合")
             If 0 < sheetNumber2 Then
 
-                Dim targetPageSetup As Excel.PageSetup = CType(CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber2), Excel.Worksheet).PageSetup
+                Dim targetPageSetup As Excel.PageSetup = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNumber2), Excel.Worksheet).PageSetup
                 ' Both sheets must carry their own print area for the question to pass.
                 result.AddResult(targetPageSetup.PrintArea = "$A$1:$L$49")
             Else

@@ -10,7 +10,7 @@ Public Class Q4_46
             Dim sheetNumber As Integer = findSheetNumber("団体総合")
             If 0 < sheetNumber Then
 
-                Dim targetPageSetup As Excel.PageSetup = CType(CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber), Excel.Worksheet).PageSetup
+                Dim targetPageSetup As Excel.PageSetup = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNumber), Excel.Worksheet).PageSetup
                 ' Paper size and orientation are checked on 団体総合 only, and both must match.
                 result.AddResult(targetPageSetup.PaperSize = Microsoft.Office.Interop.Excel.XlPaperSize.xlPaperB5)
                 result.AddResult(targetPageSetup.Orientation = Microsoft.Office.Interop.Excel.XlPageOrientation.xlLandscape)

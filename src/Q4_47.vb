@@ -10,7 +10,7 @@ Public Class Q4_47
             Dim sheetNumber As Integer = findSheetNumber("団体総合")
             If 0 < sheetNumber Then
 
-                Dim targetPageSetup As Excel.PageSetup = CType(CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber), Excel.Worksheet).PageSetup
+                Dim targetPageSetup As Excel.PageSetup = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNumber), Excel.Worksheet).PageSetup
                 ' Horizontal centering must be on and vertical centering off. Both conditions
                 ' are required.
                 result.AddResult(targetPageSetup.CenterHorizontally)

@@ -7,7 +7,6 @@ Public Class Q4_48
         Try
             Dim index As Integer = findSheetNumber("個人総合")
             If index > 0 Then
-                Dim ws As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(index), Excel.Worksheet)
                 With CType(_Excel.App.ActiveWorkbook.Sheets(index), Excel.Worksheet).PageSetup
                     ' The sheet must fit on exactly one page wide and one page tall.
                     result.AddResult(CInt(.FitToPagesWide) = 1)

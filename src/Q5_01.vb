@@ -4,9 +4,9 @@ Public Class Q5_01 : Inherits Q5Base
     Protected Overrides Function Mark() As Boolean
         Dim result As New clsResult
 
-        Dim desktopPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
+        Dim studyFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), _
                                                      clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        Dim filePath As String = Path.Combine(desktopPath, "mogi5-kadai1.xlsx")
+        Dim filePath As String = Path.Combine(studyFolder, "mogi5-kadai1.xlsx")
 
         ' ファイルを開く
         _App.CloseFile()

@@ -62,7 +62,7 @@ Public Class Q5_03 : Inherits Q5Base
                         Dim fc As Excel.FormatCondition = ws.Range("E5:E55").FormatConditions(1)
                         ' The type, operator, both colours and the formula must all match these
                         ' fixed values exactly.
-                        result.AddResult(fc.Type = 1)
+                        result.AddResult(fc.Type = Excel.XlFormatConditionType.xlCellValue)
                         result.AddResult(CDbl(fc.Interior.Color) = 13551615)
                         result.AddResult(CDbl(fc.Font.Color) = 393372)
                         result.AddResult(fc.Formula1 = "=42638")
@@ -73,7 +73,7 @@ Public Class Q5_03 : Inherits Q5Base
                         ' This branch accepts the rule extended one row to E56, bordered by E57
                         ' and F56.
                         Dim fc As Excel.FormatCondition = ws.Range("E5:E55").FormatConditions(1)
-                        result.AddResult(fc.Type = 1)
+                        result.AddResult(fc.Type = Excel.XlFormatConditionType.xlCellValue)
                         result.AddResult(CDbl(fc.Interior.Color) = 13551615)
                         result.AddResult(CDbl(fc.Font.Color) = 393372)
                         result.AddResult(fc.Formula1 = "=42638")

@@ -45,8 +45,8 @@ Public Class Q5_06
                       clsExcelQuest.CompFormula(CStr(sheet.Range("H" & row).Formula), "=IF(50000000>G" & row & " ,"""",""○"")") Or
                       clsExcelQuest.CompFormula(CStr(sheet.Range("H" & row).Formula), "=IF(50000000>$G" & row & " ,"""",""○"")") Or
                       clsExcelQuest.CompFormula(CStr(sheet.Range("H" & row).Formula), "=IF(50000000>$G" & row & " ,"""",""〇"")"))
-                    ' A weight of 2 is xlThin, so each cell's bottom border must be thin.
-                    result.AddResult(CInt(sheet.Range("H" & row).Borders(EX.XlBordersIndex.xlEdgeBottom).Weight) = 2)
+                    ' Each cell's bottom border must be thin.
+                    result.AddResult(CInt(sheet.Range("H" & row).Borders(EX.XlBordersIndex.xlEdgeBottom).Weight) = EX.XlBorderWeight.xlThin)
                 Next row
             Else
                 result.AddResult(False)
@@ -153,16 +153,16 @@ Public Class Q5_10
     Public Overrides Sub BeforeProject()
         ' Both files are copied from resources folder 5 into the desktop study folder.
         Dim newFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), clsMos._StudyDocumentsFolderName, clsMos._StudyFolderName)
-        Dim targetFolder As String = clsMosBase.GetResourcesFolderPath(5)
+        Dim sourceFolder As String = clsMosBase.GetResourcesFolderPath(5)
         Dim newFileName As String = IO.Path.Combine(newFolder, "間取り図.png")
-        Dim targetName As String = IO.Path.Combine(targetFolder, "間取り図.png")
+        Dim sourceName As String = IO.Path.Combine(sourceFolder, "間取り図.png")
 
         Dim newFileName2 As String = IO.Path.Combine(newFolder, "料金.csv")
-        Dim targetName2 As String = IO.Path.Combine(targetFolder, "料金.csv")
+        Dim sourceName2 As String = IO.Path.Combine(sourceFolder, "料金.csv")
 
         ' Copies left from an earlier run are overwritten.
-        IO.File.Copy(targetName, newFileName, True)
-        IO.File.Copy(targetName2, newFileName2, True)
+        IO.File.Copy(sourceName, newFileName, True)
+        IO.File.Copy(sourceName2, newFileName2, True)
     End Sub
 
     ''' <summary>
@@ -192,38 +192,38 @@ Public Class Q5_10
         Try
             Try
                 ' This confirms the active workbook is the reopened file.
-                result.AddResult(CType(_Excel.App.ActiveWorkbook, EX.Workbook).Name = "mogi5-kadai3.xlsx")
+                result.AddResult(_Excel.App.ActiveWorkbook.Name = "mogi5-kadai3.xlsx")
                 Dim sheetNumber As Integer
                 sheetNumber = Me.findSheetNumber("概要")
                 If sheetNumber > 0 Then
                     Dim sheet As EX.Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNumber), EX.Worksheet)
-                    Dim databarNo As Integer
-                    Dim databar As EX.Shape
+                    Dim pictureNo As Integer
+                    Dim picture As EX.Shape
 
                     If sheet.Shapes.Count > 0 Then
-                        databarNo = 0
-                        Dim databarCount As Integer = 0
+                        pictureNo = 0
+                        Dim pictureCount As Integer = 0
                         For idx As Integer = 1 To sheet.Shapes.Count
                             If sheet.Shapes.Item(idx).Type = MsoShapeType.msoPicture Then
-                                databarNo = idx
-                                databarCount += 1
+                                pictureNo = idx
+                                pictureCount += 1
                             End If
                         Next
 
-                        ' Exactly one picture must be on the sheet. With several, databarNo
+                        ' Exactly one picture must be on the sheet. With several, pictureNo
                         ' holds the last one, but the check fails anyway.
-                        If (databarNo > 0) And (databarCount = 1) Then
+                        If (pictureNo > 0) And (pictureCount = 1) Then
                             ' The position tolerance is two thirds of a row height vertically
                             ' and two thirds of a column width horizontally, around C8's
                             ' top-left corner. Example: if C7 is 18 pt high, the picture's top
                             ' must lie within 12 pt of C8's top.
-                            Dim hegiht As Double = CDbl(sheet.Range("C7").Height) * 2 / 3
+                            Dim height As Double = CDbl(sheet.Range("C7").Height) * 2 / 3
                             Dim width As Double = CDbl(sheet.Range("B8").Width) * 2 / 3
-                            databar = sheet.Shapes.Item(databarNo)
-                            result.AddResult(databar.Top >= CDbl(sheet.Range("C8").Top) - hegiht)
-                            result.AddResult(databar.Top <= CDbl(sheet.Range("C8").Top) + hegiht)
-                            result.AddResult(databar.Left >= CDbl(sheet.Range("C8").Left) - width)
-                            result.AddResult(databar.Left <= CDbl(sheet.Range("C8").Left) + width)
+                            picture = sheet.Shapes.Item(pictureNo)
+                            result.AddResult(picture.Top >= CDbl(sheet.Range("C8").Top) - height)
+                            result.AddResult(picture.Top <= CDbl(sheet.Range("C8").Top) + height)
+                            result.AddResult(picture.Left >= CDbl(sheet.Range("C8").Left) - width)
+                            result.AddResult(picture.Left <= CDbl(sheet.Range("C8").Left) + width)
                         Else
                             result.AddResult(False)
                         End If
@@ -252,18 +252,18 @@ Public Class Q5_10
                             (xmlDoc.SelectNodes("//xdr:spPr/a:sp3d", namespaceManager).Count = 0) And
                             (xmlDoc.SelectNodes("//xdr:spPr/a:effectLst", namespaceManager).Count = 1) Then
 
-                            Dim spPr As Xml.XmlNode = xmlDoc.SelectNodes("//xdr:spPr/a:effectLst", namespaceManager).Item(0)
-                            If (spPr.ChildNodes.Count = 1) Then
-                                Dim spPr_effectLst As Xml.XmlNode = spPr.FirstChild
-                                result.AddResult(spPr_effectLst.Name = "a:outerShdw")
+                            Dim effectLst As Xml.XmlNode = xmlDoc.SelectNodes("//xdr:spPr/a:effectLst", namespaceManager).Item(0)
+                            If (effectLst.ChildNodes.Count = 1) Then
+                                Dim effect As Xml.XmlNode = effectLst.FirstChild
+                                result.AddResult(effect.Name = "a:outerShdw")
                                 ' These are DrawingML units. 50800 EMU is a 4 pt blur and
                                 ' 38100 EMU a 3 pt distance, at 12700 EMU per point. A dir of
                                 ' 2700000 is 45 degrees, at 60000 per degree.
-                                result.AddResult(spPr_effectLst.Attributes("blurRad").Value = "50800")
-                                result.AddResult(spPr_effectLst.Attributes("dist").Value = "38100")
-                                result.AddResult(spPr_effectLst.Attributes("dir").Value = "2700000")
-                                result.AddResult(spPr_effectLst.Attributes("algn").Value = "tl")
-                                result.AddResult(spPr_effectLst.Attributes("rotWithShape").Value = "0")
+                                result.AddResult(effect.Attributes("blurRad").Value = "50800")
+                                result.AddResult(effect.Attributes("dist").Value = "38100")
+                                result.AddResult(effect.Attributes("dir").Value = "2700000")
+                                result.AddResult(effect.Attributes("algn").Value = "tl")
+                                result.AddResult(effect.Attributes("rotWithShape").Value = "0")
 
 
                             Else
@@ -374,37 +374,37 @@ Public Class Q5_13
             If sheetNumber <= 0 Then Return False
 
             Dim sheet As EX.Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNumber), EX.Worksheet)
-            Dim formlaX As String
+            Dim formula As String
             Dim cellX As String
 
             ' The second form makes only the rows absolute, as in C$6:C$36. The column letter
             ' is never prefixed with $.
-            Dim formlaParts As String() = {"", "$"}
+            Dim formulaParts As String() = {"", "$"}
             ' Row 38 of every column from C to K must hold one of five blank-count formulas
             ' over rows 6 to 36 of the same column. Example for E: =COUNTBLANK(E6:E36) or
             ' =COUNTIF(E$6:E$36,"<>×").
             For idx As Integer = Asc("C") To Asc("K")
                 cellX = CStr(Chr(idx)) & "38"
-                formlaX = CStr(sheet.Range(cellX).Formula)
-                Dim rightFormla As Boolean = False
-                For myPart As Integer = 0 To formlaParts.Length - 1
-                    If rightFormla Then Exit For
-                    Dim rangeBegin As String = CStr(Chr(idx)) + formlaParts(myPart) + "6"
-                    Dim rangeEnd As String = CStr(Chr(idx)) + formlaParts(myPart) + "36"
+                formula = CStr(sheet.Range(cellX).Formula)
+                Dim rightFormula As Boolean = False
+                For myPart As Integer = 0 To formulaParts.Length - 1
+                    If rightFormula Then Exit For
+                    Dim rangeBegin As String = CStr(Chr(idx)) + formulaParts(myPart) + "6"
+                    Dim rangeEnd As String = CStr(Chr(idx)) + formulaParts(myPart) + "36"
                     Dim rangeX As String = rangeBegin & ":" & rangeEnd
-                    Dim mayFomla As String() = {"", "", "", "", ""}
-                    mayFomla(0) = "=COUNTBLANK(" & rangeX & ")"
-                    mayFomla(1) = "=COUNTIF(" & rangeX & ",""""" & ")"
-                    mayFomla(2) = "=COUNTIFS(" & rangeX & ",""""" & ")"
-                    mayFomla(3) = "=COUNTIF(" & rangeX & ",""<>×""" & ")"
-                    mayFomla(4) = "=COUNTIFS(" & rangeX & ",""<>×""" & ")"
-                    For myFomla As Integer = 0 To mayFomla.Length - 1
-                        If rightFormla Then Exit For
-                        rightFormla = rightFormla Or (formlaX = mayFomla(myFomla))
+                    Dim mayFormula As String() = {"", "", "", "", ""}
+                    mayFormula(0) = "=COUNTBLANK(" & rangeX & ")"
+                    mayFormula(1) = "=COUNTIF(" & rangeX & ",""""" & ")"
+                    mayFormula(2) = "=COUNTIFS(" & rangeX & ",""""" & ")"
+                    mayFormula(3) = "=COUNTIF(" & rangeX & ",""<>×""" & ")"
+                    mayFormula(4) = "=COUNTIFS(" & rangeX & ",""<>×""" & ")"
+                    For myFormula As Integer = 0 To mayFormula.Length - 1
+                        If rightFormula Then Exit For
+                        rightFormula = rightFormula Or (formula = mayFormula(myFormula))
                     Next
                 Next
                 ' One wrong column fails the task at once, before any border is checked.
-                If Not rightFormla Then Return False
+                If Not rightFormula Then Return False
             Next
 
             ' Dotted borders must remain on both sides of D, G and J, and K's right edge must

@@ -16,7 +16,6 @@ Public Class Q5_20
                 objRes.AddResult(False)
             End If
 
-            Dim wb As Excel.Workbook = _Excel.App.ActiveWorkbook
             Dim ws As Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(shtNo)
             Dim chartCount As Integer = 0
             If ws.Shapes.Count > 0 Then

@@ -7,20 +7,18 @@ Public Class Q5_23
     Protected Overrides Function Mark() As Boolean
         Dim result As New clsResult
         Try
-            Dim sheetNum, charCount As Integer
-            Dim book As Excel.Workbook
+            Dim sheetNum, chartCount As Integer
             Dim sheet As Excel._Worksheet
             Dim chartObj As Excel.ChartObject
             Dim chart As Excel.Chart
             sheetNum = findSheetNumber("カード申込者数")
             If sheetNum > 0 Then
-                book = _Excel.App.ActiveWorkbook
-                sheet = CType(CType(_Excel.App.ActiveWorkbook, Excel._Workbook).Sheets(sheetNum), Excel._Worksheet)
-                charCount = 0
+                sheet = CType(_Excel.App.ActiveWorkbook.Sheets(sheetNum), Excel._Worksheet)
+                chartCount = 0
                 If sheet.Shapes.Count > 0 Then
                     For cnt = 1 To sheet.Shapes.Count
                         If sheet.Shapes.Item(cnt).Type = MsoShapeType.msoChart Then
-                            charCount = charCount + 1
+                            chartCount = chartCount + 1
                         End If
                     Next
                 End If

@@ -21,7 +21,7 @@ Public Class Q5_26
 
             ' This fails if the file did not open, because some other workbook would then be
             ' active.
-            result.AddResult(CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Name = "mogi5-kadai6.xlsx")
+            result.AddResult(_Excel.App.ActiveWorkbook.Name = "mogi5-kadai6.xlsx")
 
             Dim sheetNum As Integer
             sheetNum = findSheetNumber("年間")
@@ -36,17 +36,17 @@ Public Class Q5_26
                 'D4:G15
 
                 For cnt = 4 To 15
-                    result.AddResult((CType(sheet.Range("D" & cnt), Excel.Range).Formula = "='1～3月号'!I" & cnt))
-                    result.AddResult((CType(sheet.Range("E" & cnt), Excel.Range).Formula = "='4～6月号'!I" & cnt))
-                    result.AddResult((CType(sheet.Range("F" & cnt), Excel.Range).Formula = "='7～9月号'!I" & cnt))
-                    result.AddResult((CType(sheet.Range("G" & cnt), Excel.Range).Formula = "='10～12月号'!I" & cnt))
+                    result.AddResult((sheet.Range("D" & cnt).Formula = "='1～3月号'!I" & cnt))
+                    result.AddResult((sheet.Range("E" & cnt).Formula = "='4～6月号'!I" & cnt))
+                    result.AddResult((sheet.Range("F" & cnt).Formula = "='7～9月号'!I" & cnt))
+                    result.AddResult((sheet.Range("G" & cnt).Formula = "='10～12月号'!I" & cnt))
                 Next
 
                 ' Row 16 must stay empty, so formulas filled one row too far fail.
-                result.AddResult(CType(sheet.Range("D16"), Excel.Range).Formula = "")
-                result.AddResult(CType(sheet.Range("E16"), Excel.Range).Formula = "")
-                result.AddResult(CType(sheet.Range("F16"), Excel.Range).Formula = "")
-                result.AddResult(CType(sheet.Range("G16"), Excel.Range).Formula = "")
+                result.AddResult(sheet.Range("D16").Formula = "")
+                result.AddResult(sheet.Range("E16").Formula = "")
+                result.AddResult(sheet.Range("F16").Formula = "")
+                result.AddResult(sheet.Range("G16").Formula = "")
 
             Else
                 result.AddResult(False)

@@ -20,18 +20,18 @@ Public Class Q5_27
 
                 ' The link must be added without changing the cell's visible text.
                 result.AddResult(CType(sheet.Range("D3").Text, String) = "1～3月号")
-                If CType(sheet.Range("D3").Hyperlinks.Count, Integer) <> 0 Then
+                If sheet.Range("D3").Hyperlinks.Count <> 0 Then
                     ' SubAddress is the in-workbook target. It must point to A1 of the quarter
                     ' sheet, with the sheet name quoted.
-                    result.AddResult(CType(sheet.Range("D3").Hyperlinks(1).SubAddress, String) = "'1～3月号'!A1")
+                    result.AddResult(sheet.Range("D3").Hyperlinks(1).SubAddress = "'1～3月号'!A1")
                 Else
                     result.AddResult(False)
                 End If
                 ' Neighbouring cells must have no link, so a link applied to a wider range
                 ' fails.
-                result.AddResult(CType(sheet.Range("C3").Hyperlinks.Count, Integer) = 0)
-                result.AddResult(CType(sheet.Range("E3").Hyperlinks.Count, Integer) = 0)
-                result.AddResult(CType(sheet.Range("D2").Hyperlinks.Count, Integer) = 0)
+                result.AddResult(sheet.Range("C3").Hyperlinks.Count = 0)
+                result.AddResult(sheet.Range("E3").Hyperlinks.Count = 0)
+                result.AddResult(sheet.Range("D2").Hyperlinks.Count = 0)
 
             Else
                 result.AddResult(False)

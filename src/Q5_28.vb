@@ -21,7 +21,7 @@ Public Class Q5_28
                 book = _Excel.App.ActiveWorkbook
                 sheet = CType(book.Worksheets(sheetNum), Excel._Worksheet)
 
-                rng = CType(sheet.Range("A1:J15"), Excel.Range)
+                rng = sheet.Range("A1:J15")
                 ' This takes the first sparkline group found in A1:J15. Other groups are not
                 ' inspected.
                 spark = rng.SparklineGroups(1)
@@ -29,8 +29,8 @@ Public Class Q5_28
                     ' Location is compared as an absolute address and SourceData in relative
                     ' form. The result is twelve sparklines in J4:J15, each drawn from columns
                     ' E–G of its own row.
-                    result.AddResult(CType(spark.Location.Address, String) = "$J$4:$J$15")
-                    result.AddResult(CType(spark.SourceData, String) = "E4:G15")
+                    result.AddResult(spark.Location.Address = "$J$4:$J$15")
+                    result.AddResult(spark.SourceData = "E4:G15")
                     result.AddResult(spark.Type = Excel.XlSparkType.xlSparkLine)
                 Else
                     result.AddResult(False)

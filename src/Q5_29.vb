@@ -7,7 +7,7 @@ Public Class Q5_29
 
     Protected Overrides Function Mark() As Boolean
         Dim result As New clsResult
-        Dim fname As String = ""
+        Dim xmlFolder As String = ""
 
         Try
             Dim sheetNum As Integer
@@ -33,8 +33,8 @@ Public Class Q5_29
                     Next
                 End If
 
-                Dim top10to12 As Double
-                Dim left10to12 As Double
+                Dim bottomTolerance As Double
+                Dim rightTolerance As Double
 
                 ' Exactly one chart must exist on the sheet. With a single chart,
                 ' ChartObjects(1) below is the same chart as shape cnt.
@@ -59,22 +59,17 @@ Public Class Q5_29
                             result.AddResult(axisSub2.MaximumScale = 1.0)
 
                             Dim objXmlDocument As New XmlDocument
-                            Dim objNameTable As XmlNameTable = objXmlDocument.NameTable
-                            Dim objXmlNameSpaceManager As New XmlNamespaceManager(objNameTable)
-                            clsXml.AddNamespace(objXmlNameSpaceManager)
-
-                            Dim exist As Boolean = False
 
                             ' WriteExcelXML returns a folder name. An empty name ends marking
                             ' with False, and the Finally block still runs with that name.
-                            fname = clsExcelQuest.WriteExcelXML(_Excel.App)
-                            If fname.Length <= 0 Then
+                            xmlFolder = clsExcelQuest.WriteExcelXML(_Excel.App)
+                            If xmlFolder.Length <= 0 Then
                                 Return False
                             End If
 
                             ' The Pareto chart is read from chartEx1.xml. If that part is
                             ' missing, the read throws and the catch records a failure.
-                            objXmlDocument.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(fname, "xl\charts\chartEx1.xml")))
+                            objXmlDocument.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(xmlFolder, "xl\charts\chartEx1.xml")))
 
                             Dim offsetV, offsetH As Double
 
@@ -83,8 +78,8 @@ Public Class Q5_29
                             ' below A17's top.
                             offsetV = CType(sheet.Range("A16").Height, Double) / 2.0
                             offsetH = CType(sheet.Range("A17").Width, Double) / 2.0
-                            top10to12 = CType(sheet.Range("I28").Height, Double) / 2.0
-                            left10to12 = CType(sheet.Range("J28").Width, Double) / 2.0
+                            bottomTolerance = CType(sheet.Range("I28").Height, Double) / 2.0
+                            rightTolerance = CType(sheet.Range("J28").Width, Double) / 2.0
 
                             Dim shape As Excel.Shape = sheet.Shapes.Item(cnt)
                             result.AddResult(shape.Top >= CType(sheet.Range("A17").Top, Double) - offsetV)
@@ -95,10 +90,10 @@ Public Class Q5_29
                             result.AddResult(shape.Left <= CType(sheet.Range("A17").Left, Double) + offsetH)
                             ' The bottom-right corner must lie within half of I28's height and
                             ' half of J28's width of I28's bottom-right corner.
-                            result.AddResult(shape.Top + shape.Height >= CType(sheet.Range("I28").Top, Double) + CType(sheet.Range("I28").Height, Double) - top10to12)
-                            result.AddResult(shape.Top + shape.Height <= CType(sheet.Range("I28").Top, Double) + CType(sheet.Range("I28").Height, Double) + top10to12)
-                            result.AddResult(shape.Left + shape.Width >= CType(sheet.Range("I28").Left, Double) + CType(sheet.Range("I28").Width, Double) - left10to12)
-                            result.AddResult(shape.Left + shape.Width <= CType(sheet.Range("I28").Left, Double) + CType(sheet.Range("I28").Width, Double) + left10to12)
+                            result.AddResult(shape.Top + shape.Height >= CType(sheet.Range("I28").Top, Double) + CType(sheet.Range("I28").Height, Double) - bottomTolerance)
+                            result.AddResult(shape.Top + shape.Height <= CType(sheet.Range("I28").Top, Double) + CType(sheet.Range("I28").Height, Double) + bottomTolerance)
+                            result.AddResult(shape.Left + shape.Width >= CType(sheet.Range("I28").Left, Double) + CType(sheet.Range("I28").Width, Double) - rightTolerance)
+                            result.AddResult(shape.Left + shape.Width <= CType(sheet.Range("I28").Left, Double) + CType(sheet.Range("I28").Width, Double) + rightTolerance)
 
                             ' Only the first chart found is measured.
                             Exit For
@@ -117,7 +112,7 @@ Public Class Q5_29
         Finally
             ' This runs even after the early Return, so the exported folder is removed on
             ' every path.
-            clsExcelQuest.DeleteExcelXML(fname)
+            clsExcelQuest.DeleteExcelXML(xmlFolder)
         End Try
 
         Return result.IsRight

@@ -18,7 +18,7 @@ Public Class Q5_30
 
         Try
 
-            result.AddResult(CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Name = "mogi5-kadai7.xlsx")
+            result.AddResult(_Excel.App.ActiveWorkbook.Name = "mogi5-kadai7.xlsx")
 
             Dim sheetNum As Integer
             sheetNum = findSheetNumber("11月")
@@ -31,7 +31,7 @@ Public Class Q5_30
                 book = _Excel.App.ActiveWorkbook
                 sheet = CType(book.Worksheets(sheetNum), Excel._Worksheet)
 
-                rng = CType(sheet.Range("A3:I107"), Excel.Range)
+                rng = sheet.Range("A3:I107")
 
                 ' Count > 0 only shows that some table exists on the sheet, not that it covers
                 ' A3:I107.

@@ -30,19 +30,19 @@ Public Class Q5_31
                     ' table-column reference, a plain D reference, or a column-absolute D
                     ' reference. Each may have or omit the count 1, which LEFT uses by
                     ' default.
-                    result.AddResult(CompFormula(CType(sheet.Range("E" & cnt), Excel.Range).Formula, "=LEFT([@商品コード],1)") _
-                                     Or CompFormula(CType(sheet.Range("E" & cnt), Excel.Range).Formula, "=LEFT(D" & cnt & ",1)") _
-                                     Or CompFormula(CType(sheet.Range("E" & cnt), Excel.Range).Formula, "=LEFT($D" & cnt & ",1)") _
-                                     Or CompFormula(CType(sheet.Range("E" & cnt), Excel.Range).Formula, "=LEFT([@商品コード])") _
-                                     Or CompFormula(CType(sheet.Range("E" & cnt), Excel.Range).Formula, "=LEFT(D" & cnt & ")") _
-                                     Or CompFormula(CType(sheet.Range("E" & cnt), Excel.Range).Formula, "=LEFT($D" & cnt & ")"))
+                    result.AddResult(CompFormula(sheet.Range("E" & cnt).Formula, "=LEFT([@商品コード],1)") _
+                                     Or CompFormula(sheet.Range("E" & cnt).Formula, "=LEFT(D" & cnt & ",1)") _
+                                     Or CompFormula(sheet.Range("E" & cnt).Formula, "=LEFT($D" & cnt & ",1)") _
+                                     Or CompFormula(sheet.Range("E" & cnt).Formula, "=LEFT([@商品コード])") _
+                                     Or CompFormula(sheet.Range("E" & cnt).Formula, "=LEFT(D" & cnt & ")") _
+                                     Or CompFormula(sheet.Range("E" & cnt).Formula, "=LEFT($D" & cnt & ")"))
                 Next
 
 
                 ' The header E3 and the row below the table, E108, must not start with LEFT,
                 ' so formulas spread beyond the table rows fail.
-                result.AddResult(Not BeginWith(CType(sheet.Range("E3"), Excel.Range).Formula, "=LEFT"))
-                result.AddResult(Not BeginWith(CType(sheet.Range("E108"), Excel.Range).Formula, "=LEFT"))
+                result.AddResult(Not BeginWith(sheet.Range("E3").Formula, "=LEFT"))
+                result.AddResult(Not BeginWith(sheet.Range("E108").Formula, "=LEFT"))
 
             Else
                 result.AddResult(False)

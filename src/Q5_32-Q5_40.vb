@@ -48,7 +48,6 @@ Public Class Q5_32 : Inherits Q5Base
                 Dim filtersNodes As System.Xml.XmlNodeList = xmlDoc.SelectNodes("//xl:autoFilter/xl:filterColumn/xl:filters", namespaceManager)
                 Dim filterColumnNodes As System.Xml.XmlNodeList = xmlDoc.SelectNodes("//xl:autoFilter/xl:filterColumn", namespaceManager)
 
-                Dim customFiltersNodes As System.Xml.XmlNodeList = xmlDoc.SelectNodes("//xl:autoFilter/xl:filterColumn/xl:customFilters", namespaceManager)
                 If filtersNodes.Count > 0 Then
                     Dim filterStoreNode As System.Xml.XmlNode = filtersNodes(0)
                     ' With only one filters element, this is Nothing. Reading its ChildNodes then
@@ -317,24 +316,20 @@ Public Class Q5_37 : Inherits Q5Base
                 If workSheet.Shapes.Count > 0 Then
 
                     Dim shapeIndex As Integer = 0
-                    Dim pictureIndex As Integer = 0
+                    Dim pictureCount As Integer = 0
 
                     ' shapeIndex keeps the last picture found. Because the next check requires
                     ' exactly one picture, that is the only picture on the sheet.
                     For i As Integer = 1 To workSheet.Shapes.Count
                         If workSheet.Shapes.Item(i).Type = Microsoft.Office.Core.MsoShapeType.msoPicture Then
                             shapeIndex = i
-                            pictureIndex += 1
+                            pictureCount += 1
                         End If
                     Next i
 
 
                     'カウントが1:1こだったら
-                    If (shapeIndex > 0) And (pictureIndex = 1) Then
-                        Dim xmlDoc As New System.Xml.XmlDocument()
-                        Dim xmlNameTable As System.Xml.XmlNameTable = xmlDoc.NameTable
-                        Dim namespaceManager As New System.Xml.XmlNamespaceManager(xmlNameTable)
-                        clsXml.AddNamespace(namespaceManager)
+                    If (shapeIndex > 0) And (pictureCount = 1) Then
 
                         dstFolder = clsExcelQuest.WriteExcelXML(_Excel.App)
                         If dstFolder.Length > 0 Then
@@ -517,7 +512,6 @@ Public Class Q5_39 : Inherits Q5Base
         Try
             Dim sheetIndex As Integer = Me.findSheetNumber("2014年度7月")
             If sheetIndex > 0 Then
-                Dim bk As Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim workSheet As Excel._Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(sheetIndex), Excel._Worksheet)
 
                 Dim chartCount As Integer = 0
@@ -536,9 +530,7 @@ Public Class Q5_39 : Inherits Q5Base
                     Dim chart As Excel.Chart
                     For i As Integer = 1 To workSheet.Shapes.Count
                         If workSheet.Shapes.Item(i).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
-                            ' Visible is an MsoTriState, and msoTrue is -1, so a visible chart
-                            ' must read as -1 here.
-                            resultAll.AddResult(CInt(workSheet.Shapes.Item(i).Visible) = -1)
+                            resultAll.AddResult(CInt(workSheet.Shapes.Item(i).Visible) = Microsoft.Office.Core.MsoTriState.msoTrue)
                             ' An embedded chart is reached through its ChartObject. The Shape
                             ' itself does not expose ChartType or PlotBy.
                             chart = CType(workSheet.Shapes.Item(i).OLEFormat.Object, Microsoft.Office.Interop.Excel.ChartObject).Chart
@@ -614,7 +606,6 @@ Public Class Q5_40 : Inherits Q5Base
         Try
             Dim sheetIndex As Integer = Me.findSheetNumber("2014年度7月")
             If sheetIndex > 0 Then
-                Dim bk As Excel.Workbook = _Excel.App.ActiveWorkbook
                 Dim workSheet As Excel._Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(sheetIndex), Excel._Worksheet)
 
                 If workSheet.Shapes.Count > 0 Then
@@ -625,7 +616,7 @@ Public Class Q5_40 : Inherits Q5Base
                     For i As Integer = 1 To workSheet.Shapes.Count
 
                         If workSheet.Shapes.Item(i).Type = Microsoft.Office.Core.MsoShapeType.msoChart Then
-                            resultAll.AddResult(CInt(workSheet.Shapes.Item(i).Visible) = -1)
+                            resultAll.AddResult(CInt(workSheet.Shapes.Item(i).Visible) = Microsoft.Office.Core.MsoTriState.msoTrue)
                             chart = CType(workSheet.Shapes.Item(i).OLEFormat.Object, Microsoft.Office.Interop.Excel.ChartObject).Chart
                             ' ChartTitle throws when the chart has no title, and the Catch then
                             ' records a fail.

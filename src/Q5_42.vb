@@ -27,7 +27,7 @@ Public Class Q5_42
                                 ' A chart without labels fails here, and its label type and
                                 ' position are never read.
                                 If ser.HasDataLabels Then
-                                    result.AddResult(CInt(label.Type) = 2)
+                                    result.AddResult(CInt(label.Type) = Excel.XlDataLabelsType.xlDataLabelsShowValue)
                                     result.AddResult(label.Position = Excel.XlDataLabelPosition.xlLabelPositionAbove)
                                 Else
                                     result.AddResult(False)
