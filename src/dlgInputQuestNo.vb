@@ -6,7 +6,7 @@ Public Class dlgInputQuestNo
         End Get
     End Property
 
-    Private Sub dlgInputName_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub dlgInputQuestNo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = clsMos.AppConstName
         clsCommon.DisableCloseButton(Me.Handle)
     End Sub
@@ -19,7 +19,7 @@ Public Class dlgInputQuestNo
         Return MyBase.ShowDialog()
     End Function
 
-    Private Sub dlgInputExamNo_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub dlgInputQuestNo_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Me.DialogResult = System.Windows.Forms.DialogResult.Yes Then
             ' Only Yes is validated, so No closes freely. Full-width digits are narrowed first.
             ' OrElse skips conversion for non-digits, and MaxLength 4 keeps the value within

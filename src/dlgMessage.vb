@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class dlgMessage
 
-    Private Sub dlgStop_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub dlgMessage_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.Text = clsMos.AppConstName
     End Sub
 

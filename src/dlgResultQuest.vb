@@ -1,6 +1,6 @@
 Public Class dlgResultQuest
 
-    Private Sub dlgInputName_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub dlgResultQuest_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = clsMos.AppConstName
     End Sub
     ''' <summary>

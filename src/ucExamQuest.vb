@@ -157,7 +157,7 @@ Public Class ucExamQuest
         Me.pnlAnswer.BackColor = backColor
     End Sub
 
-    Private Sub ucExamQuestion_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub ucExamQuest_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         Dim newHeight As Integer
         Dim questHeight As Integer = 0
         For Each ctrlWork As Control In Me.pnlQuest.Controls

@@ -106,7 +106,7 @@ Public Class ucExamQuestIndex
         End If
     End Sub
 
-    Private Sub ucExamQuestion_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub ucExamQuestIndex_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         Dim panelHeight As Integer = lblTitle.Height
         ' The bottom line is 1 pixel high. With a 22-pixel title this gives 23, and MinimumSize
         ' raises that to 25; a wrapped title makes the row taller.

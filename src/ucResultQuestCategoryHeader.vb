@@ -38,7 +38,7 @@ Public Class ucResultQuestCategoryHeader
         RaiseEvent UserResultClick(sender, e)
     End Sub
 
-    Private Sub ucResultQuest_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub ucResultQuestCategoryHeader_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 
     End Sub
 
