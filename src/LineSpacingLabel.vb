@@ -16,12 +16,12 @@ Public Class LineSpacingLabel
     ''' </summary>
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
 
-        Dim sa() As String = Split(Me.Text, vbNewLine)
-        Dim setHeight As Integer = 0
+        Dim lines() As String = Split(Me.Text, vbNewLine)
+        Dim lineTop As Integer = 0
 
-        For count As Integer = 0 To sa.Length - 1
-            e.Graphics.DrawString(sa(count), Me.Font, System.Drawing.Brushes.Black, New Point(0, setHeight))
-            setHeight += Me.Font.GetHeight + Me.lineSpacing
+        For count As Integer = 0 To lines.Length - 1
+            e.Graphics.DrawString(lines(count), Me.Font, System.Drawing.Brushes.Black, New Point(0, lineTop))
+            lineTop += Me.Font.GetHeight + Me.lineSpacing
         Next
 
     End Sub

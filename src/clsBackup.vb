@@ -163,7 +163,7 @@ Public Class clsBackup
             Return False
         End If
 
-        Dim roandomMode As Boolean
+        Dim randomMode As Boolean
 
         Try
             ' Rootノード取得
@@ -174,13 +174,13 @@ Public Class clsBackup
             Dim questContainerNode As XmlNode
             questContainerNode = rootNode.Item("questContainer")
 
-            roandomMode = CBool(questContainerNode.Attributes("randomMode").Value)
+            randomMode = CBool(questContainerNode.Attributes("randomMode").Value)
         Catch ex As XmlException
             Console.WriteLine(ex.Message)
             Return Nothing
         End Try
 
-        Return roandomMode
+        Return randomMode
     End Function
 
     Public Function ReadBackupQuestContainerIndexXml() As Integer

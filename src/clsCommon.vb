@@ -156,7 +156,6 @@ Public Class clsCommon
     ''' <param name="isCopy"></param>
     ''' <remarks></remarks>
     Private Shared Sub _CopyMoveFile(ByVal sourceFileName As String, ByVal destFileName As String, ByVal isCopy As Boolean)
-        Dim rtn As Boolean = True
 
         ' A missing source is not an error; nothing happens.
         If Not System.IO.File.Exists(sourceFileName) Then
@@ -185,10 +184,8 @@ Public Class clsCommon
                 'ZoneIdentifier削除
                 ClearZoneIdentifier(destFileName)
 
-                rtn = True              'コピー・移動成功
                 Exit For                'コピー・移動成功でループを抜ける
             Catch ex As Exception
-                rtn = False
                 'エラーが発生すればスリープ後にリトライ
                 If (i < 10) Then System.Threading.Thread.Sleep(100)
                 If (i = 10) Then Throw
@@ -358,10 +355,10 @@ Public Class clsCommon
                     showCmd = NativeMethods.ShowWindowStatuses.SW_SHOWMINIMIZED
             End Select
 
-            Dim beforeSate As FormWindowState = GetWindowState(hWnd)
+            Dim beforeState As FormWindowState = GetWindowState(hWnd)
             ' ShowWindow is skipped when the window is already in the wanted state, so an
             ' unchanged window is not shown again.
-            If (Not state = beforeSate) Then
+            If (Not state = beforeState) Then
                 NativeMethods.ShowWindow(hWnd, showCmd)
             End If
         End If
@@ -453,8 +450,8 @@ Public Class clsCommon
     Public Shared Sub DisableCloseButton(ByVal handle As IntPtr)
         Try
             ' GetSystemMenu with FALSE returns the window's own menu, so the item with command
-            ' 61536 is removed for this window only; errors are ignored.
-            NativeMethods.RemoveMenu(NativeMethods.GetSystemMenu(handle, NativeMethods.APIBool.FALSE), 61536, NativeMethods.enmSelectMenuMethod.MF_BYCOMMAND)
+            ' SC_CLOSE is removed for this window only; errors are ignored.
+            NativeMethods.RemoveMenu(NativeMethods.GetSystemMenu(handle, NativeMethods.APIBool.FALSE), NativeMethods.SC_CLOSE, NativeMethods.enmSelectMenuMethod.MF_BYCOMMAND)
         Catch ex As Exception
 
         End Try

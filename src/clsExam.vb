@@ -674,10 +674,10 @@ Public Class clsExam
                     _QuestElement.Task = _ChildElement.Attributes("task").Value
                     _QuestElement.Standard = _ChildElement.Attributes("standard").Value
 
-                    Dim _ChildAtter As Xml.XmlAttribute = _ChildElement.Attributes("project")
+                    Dim _ProjectAttr As Xml.XmlAttribute = _ChildElement.Attributes("project")
 
-                    If Not IsNothing(_ChildAtter) Then
-                        _ProjectNo = _ChildAtter.Value
+                    If Not IsNothing(_ProjectAttr) Then
+                        _ProjectNo = _ProjectAttr.Value
 
                         _AllList(_ExamNo - 1)(_ProjectNo - 1).Add(_QuestElement)
                     End If

@@ -38,14 +38,14 @@ Public Class clsExamQuestContainer
     ''' Writes the element and attribute names SetQuestXml reads; ExamQuest must be set.
     ''' </summary>
     Public Function GetResultXml(ByVal document As XmlDocument) As XmlElement
-        Dim answerxml As XmlElement = document.CreateElement("container")
-        answerxml.SetAttribute("questIndex", CStr(QuestIndex + 1))
+        Dim containerXml As XmlElement = document.CreateElement("container")
+        containerXml.SetAttribute("questIndex", CStr(QuestIndex + 1))
 
         Dim questxml As XmlElement = document.CreateElement("quest")
-        questxml.SetAttribute("examNo", CStr(CInt(ExamQuest.ExamNo)))
-        questxml.SetAttribute("questNo", CStr(CInt(ExamQuest.QuestNo)))
-        answerxml.AppendChild(questxml)
-        Return answerxml
+        questxml.SetAttribute("examNo", CStr(ExamQuest.ExamNo))
+        questxml.SetAttribute("questNo", CStr(ExamQuest.QuestNo))
+        containerXml.AppendChild(questxml)
+        Return containerXml
 
     End Function
 

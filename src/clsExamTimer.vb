@@ -83,9 +83,9 @@ Public Class clsExamTimer
             If Not IsOverMaxViewTime Then
                 ' One tick is 100 ns, so seconds times 10^7 gives a time of day; 125 s becomes
                 ' 00:02:05.
-                Return New DateTime(CLng(Math.Floor(_GetPassedSecond())) * 1000 * 1000 * 10)
+                Return New DateTime(CLng(Math.Floor(_GetPassedSecond())) * TimeSpan.TicksPerSecond)
             End If
-            Return New DateTime(_MaxViewTime * 1000 * 1000 * 10)
+            Return New DateTime(_MaxViewTime * TimeSpan.TicksPerSecond)
         End Get
         Set(ByVal value As Date)
             ' Stores a start offset in seconds; a time-only value like the getter's converts back,

@@ -526,9 +526,9 @@ Public MustInherit Class clsExcelQuest
 
         ' Strips everything up to the first colon of object1 only, such as an "Author:" prefix.
         ' object2 is compared whole after trimming.
-        Dim smithIndex As Integer = object1.IndexOf(":")
-        If smithIndex < 0 Then Return CompStr(object1.Trim(), object2.Trim())
-        Return CompStr(object1.Substring(smithIndex + 1).Trim(), object2.Trim())
+        Dim colonIndex As Integer = object1.IndexOf(":")
+        If colonIndex < 0 Then Return CompStr(object1.Trim(), object2.Trim())
+        Return CompStr(object1.Substring(colonIndex + 1).Trim(), object2.Trim())
 
     End Function
 

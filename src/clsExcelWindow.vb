@@ -81,10 +81,10 @@ Public Class clsExcelWindow
             ' The window must be visible before the handle search below, which looks it up by
             ' class and title.
             _Excel.Visible = True
-            Dim uids As New List(Of IntPtr)
-            _RefreshWindowHandleList(uids, clsMos.WindowClassName, clsMos.InnerWindowTitle)
-            If uids.Count > 0 Then
-                _Hwnd = uids(0)
+            Dim windowHandles As New List(Of IntPtr)
+            _RefreshWindowHandleList(windowHandles, clsMos.WindowClassName, clsMos.InnerWindowTitle)
+            If windowHandles.Count > 0 Then
+                _Hwnd = windowHandles(0)
             End If
 
 

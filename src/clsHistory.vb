@@ -56,8 +56,8 @@ Public Class clsHistory
     Public ExamList As New clsExamDictionary
 
     ' Function
-    Public Function ReadExamXml(xmlIndex As String) As clsExam
-        ' xmlIndex must be a startDate of at least 19 characters. Only XmlException is turned into
+    Public Function ReadExamXml(startDate As String) As clsExam
+        ' startDate must be at least 19 characters long. Only XmlException is turned into
         ' Nothing.
         Dim exam As clsExam = Nothing
 
@@ -79,12 +79,12 @@ Public Class clsHistory
             Dim examNode As XmlNode
             ' The value is put inside single quotes in the XPath, so it must not contain an
             ' apostrophe.
-            examNode = rootNode.SelectSingleNode(String.Format("./exam[@startDate='{0}']", xmlIndex))
+            examNode = rootNode.SelectSingleNode(String.Format("./exam[@startDate='{0}']", startDate))
 
             exam = New clsExam()
             ' Takes the digits at fixed positions and skips the separators at 4, 7, 10, 13 and 16.
             ' A 19-character value becomes 14 characters.
-            exam.StartDateStr = xmlIndex.Substring(0, 4) & xmlIndex.Substring(5, 2) & xmlIndex.Substring(8, 2) & xmlIndex.Substring(11, 2) & xmlIndex.Substring(14, 2) & xmlIndex.Substring(17, 2)
+            exam.StartDateStr = startDate.Substring(0, 4) & startDate.Substring(5, 2) & startDate.Substring(8, 2) & startDate.Substring(11, 2) & startDate.Substring(14, 2) & startDate.Substring(17, 2)
 
             If exam.SetResultQuestList(examNode) = False Then
                 Return Nothing
@@ -123,22 +123,22 @@ Public Class clsHistory
 
             Dim examNo As String
             Dim startDate As String
-            Dim samplingExamData As clsData
+            Dim examData As clsData
             For Each examNode As XmlNode In rootNode.SelectNodes("./exam")
                 ' For example, "3" becomes "03", so text order matches numeric order up to 99.
                 examNo = String.Format("{0:D2}", CInt(examNode.Attributes("examNo").Value))
                 startDate = examNode.Attributes("startDate").Value
 
-                samplingExamData = New clsData
-                samplingExamData.StartDate = startDate
-                samplingExamData.Rate = CInt(examNode.Item("rate").InnerText)
+                examData = New clsData
+                examData.StartDate = startDate
+                examData.Rate = CInt(examNode.Item("rate").InnerText)
 
                 If ExamList.Items.ContainsKey(examNo) = False Then
                     ExamList.Items.Add(examNo, New Dictionary(Of String, clsData))
                 End If
 
                 If ExamList.Items(examNo).ContainsKey(startDate) = False Then
-                    ExamList.Items(examNo).Add(startDate, samplingExamData)
+                    ExamList.Items(examNo).Add(startDate, examData)
                 End If
             Next
 
@@ -268,12 +268,12 @@ Public Class clsHistory
                 rootNode.RemoveChild(examNode)
             End If
 
-            Dim rootNodeTimeStampStr As String
+            Dim timeStampStr As String
             ' Same conversion as in ReadExamXml: 19 characters in, a 14-digit stamp out.
-            rootNodeTimeStampStr = StartDate.Substring(0, 4) & StartDate.Substring(5, 2) & StartDate.Substring(8, 2) & StartDate.Substring(11, 2) & StartDate.Substring(14, 2) & StartDate.Substring(17, 2)
+            timeStampStr = StartDate.Substring(0, 4) & StartDate.Substring(5, 2) & StartDate.Substring(8, 2) & StartDate.Substring(11, 2) & StartDate.Substring(14, 2) & StartDate.Substring(17, 2)
 
             ' 該当ファイルを削除
-            Dim targetFilePaths As String() = IO.Directory.GetFiles(clsMosBase.GetHistoryFolderPath, String.Format("{0}-*", rootNodeTimeStampStr), IO.SearchOption.AllDirectories)
+            Dim targetFilePaths As String() = IO.Directory.GetFiles(clsMosBase.GetHistoryFolderPath, String.Format("{0}-*", timeStampStr), IO.SearchOption.AllDirectories)
             For Each targetFilePath As String In targetFilePaths
                 ' The file list is a snapshot, so a file may be gone by the time it is deleted.
                 If IO.File.Exists(targetFilePath) = True Then

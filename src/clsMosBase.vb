@@ -15,8 +15,7 @@ Public MustInherit Class clsMosBase
         ' The icon name must match an embedded resource name exactly. Otherwise the stream is
         ' Nothing and the Icon constructor throws.
         Dim file As System.IO.Stream = thisExe.GetManifestResourceStream(clsMos._IconName)
-        Dim icon As New Icon(file)
-        Return icon
+        Return New Icon(file)
     End Function
     Public Shared Function GetHistoryFolderPath() As String
         Dim folderPath As String

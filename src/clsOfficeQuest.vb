@@ -139,8 +139,8 @@ Public MustInherit Class clsOfficeQuest
     Public Shared Function TrimStr(ByVal value As String) As String
         ' Trims only the ends; inner characters stay. Example: "  'Total'" followed by CR LF
         ' becomes "Total".
-        Dim split As Char() = New Char() {ChrW(Keys.Return), ChrW(&HA), ChrW(Keys.Tab), ChrW(&HB), ChrW(Keys.Back), ChrW(&H7), ChrW(&H27), ChrW(&H22), ChrW(Keys.Space), ChrW(&H3000), Chr(-32409)}
-        TrimStr = value.Trim(split)
+        Dim trimChars As Char() = New Char() {ChrW(Keys.Return), ChrW(&HA), ChrW(Keys.Tab), ChrW(&HB), ChrW(Keys.Back), ChrW(&H7), ChrW(&H27), ChrW(&H22), ChrW(Keys.Space), ChrW(&H3000), Chr(-32409)}
+        TrimStr = value.Trim(trimChars)
     End Function
 
     ''' <summary>
@@ -472,8 +472,8 @@ Public MustInherit Class clsOfficeQuest
                 ' The file of the same name prefixed with "~$" is escaped too. The recursive call
                 ' passes False so no "~$~$" name is tried. A prefixed file that is absent is still
                 ' recorded, so its restore only clears that path.
-                Dim tmpDirectoryName As String = System.IO.Path.Combine(fileInfo.DirectoryName, "~$" & fileInfo.Name)
-                Escape(tmpDirectoryName, isDeleteSourceFile, False)
+                Dim tmpFileName As String = System.IO.Path.Combine(fileInfo.DirectoryName, "~$" & fileInfo.Name)
+                Escape(tmpFileName, isDeleteSourceFile, False)
             End If
         End Sub
 
@@ -483,8 +483,6 @@ Public MustInherit Class clsOfficeQuest
         ''' <param name="sourceFileName">戻し先のファイルパス</param>
         ''' <remarks></remarks>
         Public Function Restore(Optional ByVal sourceFileName As String = Nothing) As Integer
-            Restore = 0
-
             ' Returns how many records were restored.
             Restore = _RemoveStatus(sourceFileName)
 
@@ -617,10 +615,10 @@ Public MustInherit Class clsOfficeQuest
         ''' <param name="isDeleteSourceFile">元のディレクトリを削除する場合trueを指定</param>
         ''' <remarks></remarks>
         Public Sub Escape(ByVal escapeDirectoryName As String, Optional ByVal isDeleteSourceFile As Boolean = True)
-            Dim fileInfo As New System.IO.DirectoryInfo(escapeDirectoryName)
+            Dim dirInfo As New System.IO.DirectoryInfo(escapeDirectoryName)
             ' Only the folder name is kept, so two folders with the same name share one backup
             ' location.
-            Dim destDirectoryName As String = System.IO.Path.Combine(_EscapeDirectoryName, fileInfo.Name)
+            Dim destDirectoryName As String = System.IO.Path.Combine(_EscapeDirectoryName, dirInfo.Name)
 
             If (Not System.IO.Directory.Exists(_EscapeDirectoryName)) Then
                 System.IO.Directory.CreateDirectory(_EscapeDirectoryName)
@@ -635,8 +633,6 @@ Public MustInherit Class clsOfficeQuest
         ''' <param name="sourceDirectoryName">戻し先のディレクトリパス</param>
         ''' <remarks></remarks>
         Public Function Restore(Optional ByVal sourceDirectoryName As String = Nothing) As Integer
-            Restore = 0
-
             Restore = _RemoveStatus(sourceDirectoryName)
 
             If System.IO.Directory.Exists(_EscapeDirectoryName) Then

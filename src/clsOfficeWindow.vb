@@ -300,7 +300,7 @@ Public MustInherit Class clsOfficeWindow
                 ' showCmd of 0 means hidden.
                 placement.length = Len(placement)
                 If NativeMethods.GetWindowPlacement(Hwnd, placement) Then
-                    Return Not (placement.showCmd = 0)
+                    Return Not (placement.showCmd = NativeMethods.ShowWindowStatuses.SW_HIDE)
                 End If
             End If
             Return False
@@ -333,12 +333,12 @@ Public MustInherit Class clsOfficeWindow
     Protected Function _GetWindowSize(ByVal handle As IntPtr) As Rectangle
         Dim area As New Rectangle
 
-        Dim office As NativeMethods.RECT
-        If NativeMethods.IsWindow(handle) AndAlso NativeMethods.GetWindowRect(handle, office) Then
-            area.X = office.Left
-            area.Y = office.Top
-            area.Width = office.Right - office.Left
-            area.Height = office.Bottom - office.Top
+        Dim windowRect As NativeMethods.RECT
+        If NativeMethods.IsWindow(handle) AndAlso NativeMethods.GetWindowRect(handle, windowRect) Then
+            area.X = windowRect.Left
+            area.Y = windowRect.Top
+            area.Width = windowRect.Right - windowRect.Left
+            area.Height = windowRect.Bottom - windowRect.Top
         End If
 
         Return area
@@ -520,34 +520,34 @@ Public MustInherit Class clsOfficeWindow
         If NativeMethods.IsWindow(Hwnd) Then
             Dim ProcessId As Integer
             Try
-                Dim nID As Integer = NativeMethods.GetWindowThreadProcessId(Hwnd, ProcessId)
+                Dim threadId As Integer = NativeMethods.GetWindowThreadProcessId(Hwnd, ProcessId)
 
                 ' スレッドＩＤが取得できない場合
-                If nID = 0 Then Exit Function
+                If threadId = 0 Then Exit Function
 
                 ' スレッド内の全てのウィンドウをサーチし、ダイアログクラスの
                 ' ウィンドウかどうか判定する(1)
-                nID = NativeMethods.GetWindowThreadProcessId(Hwnd, ProcessId)
-                If nID = 0 Then Exit Function
+                threadId = NativeMethods.GetWindowThreadProcessId(Hwnd, ProcessId)
+                If threadId = 0 Then Exit Function
 
-                Dim tmp As Integer = 0
+                Dim foundHandle As Integer = 0
 
 
-                ' The callback writes the found handle into tmp through ByRef and returns 0 to
-                ' stop at the first match.
-                NativeMethods.EnumThreadWindows(nID, AddressOf _EnumThreadSubProc, tmp)
+                ' The callback writes the found handle into foundHandle through ByRef and returns 0
+                ' to stop at the first match.
+                NativeMethods.EnumThreadWindows(threadId, AddressOf _EnumThreadSubProc, foundHandle)
 
-                If tmp <> 0 Then
-                    Return tmp
+                If foundHandle <> 0 Then
+                    Return foundHandle
                 End If
 
 
                 'Officeダイアログ
-                tmp = 0
-                NativeMethods.EnumThreadWindows(nID, AddressOf _EnumThreadSubOfficeDialogBox, tmp)
+                foundHandle = 0
+                NativeMethods.EnumThreadWindows(threadId, AddressOf _EnumThreadSubOfficeDialogBox, foundHandle)
 
-                If tmp <> 0 Then
-                    Return tmp
+                If foundHandle <> 0 Then
+                    Return foundHandle
                 End If
 
             Catch ex As Exception
@@ -560,12 +560,11 @@ Public MustInherit Class clsOfficeWindow
     ''' コールバック関数
     ''' </summary>
     ''' <param name="windowHandle">ウィンドウハンドラ</param>
-    ''' <param name="lngPrm">0以外を返すとこの関数で見つかったウィンドウが返る</param>
+    ''' <param name="foundHandle">0以外を返すとこの関数で見つかったウィンドウが返る</param>
     ''' <returns>0を返すとEnumThreadWindowsは処理を終了する</returns>
-    Protected Function _EnumThreadSubProc(ByVal windowHandle As IntPtr, ByRef lngPrm As Integer) As Integer
+    Protected Function _EnumThreadSubProc(ByVal windowHandle As IntPtr, ByRef foundHandle As Integer) As Integer
         Dim wndClsName As String   'クラス名
         Dim wndTitle As String   'タイトル
-        Dim wLen As Integer
 
         '返り値を一応初期化
         _EnumThreadSubProc = 1
@@ -576,27 +575,26 @@ Public MustInherit Class clsOfficeWindow
         wndTitle = Space(516)
 
         'クラス名取得
-        wLen = NativeMethods.GetClassName(windowHandle, wndClsName, Len(wndClsName))
+        NativeMethods.GetClassName(windowHandle, wndClsName, Len(wndClsName))
 
 
         'クラス名の確認
         If wndClsName.Substring(0, InStr(wndClsName, vbNullChar) - 1) = "#32770" Then
 
             'タイトル取得
-            wLen = NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
+            NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
             ' A null first character means an empty title, so untitled dialogs are skipped.
             If wndTitle.Substring(0, 1) <> vbNullChar Then
-                lngPrm = windowHandle
+                foundHandle = windowHandle
                 _EnumThreadSubProc = 0
             End If
 
         End If
 
     End Function
-    Protected Function _EnumThreadSubProcIE(ByVal windowHandle As IntPtr, ByRef lngPrm As Integer) As Integer
+    Protected Function _EnumThreadSubProcIE(ByVal windowHandle As IntPtr, ByRef foundHandle As Integer) As Integer
         Dim wndClsName As String   'クラス名
         Dim wndTitle As String   'タイトル
-        Dim wLen As Integer
 
         '返り値を一応初期化
         _EnumThreadSubProcIE = 1
@@ -605,31 +603,30 @@ Public MustInherit Class clsOfficeWindow
         wndTitle = Space(516)
 
         'クラス名取得
-        wLen = NativeMethods.GetClassName(windowHandle, wndClsName, Len(wndClsName))
+        NativeMethods.GetClassName(windowHandle, wndClsName, Len(wndClsName))
 
 
         'クラス名の確認
         If wndClsName.Substring(0, InStr(wndClsName, vbNullChar) - 1) = "#32770" Then
 
             'タイトル取得
-            wLen = NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
+            NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
             If wndTitle.Substring(0, 1) <> vbNullChar Then
-                lngPrm = windowHandle
+                foundHandle = windowHandle
                 _EnumThreadSubProcIE = 0
             End If
         ElseIf wndClsName.Substring(0, InStr(wndClsName, vbNullChar) - 1) = "Internet Explorer_TridentDlgFrame" Then
-            lngPrm = windowHandle
+            foundHandle = windowHandle
             _EnumThreadSubProcIE = 0
 
         End If
     End Function
 
 
-    Protected Function _EnumThreadSubOfficeDialogBox(ByVal windowHandle As IntPtr, ByRef lngPrm As Integer) As Integer
+    Protected Function _EnumThreadSubOfficeDialogBox(ByVal windowHandle As IntPtr, ByRef foundHandle As Integer) As Integer
 
         Dim wndClsName As String   'クラス名
         Dim wndTitle As String   'タイトル
-        Dim wLen As Integer
 
         '返り値を一応初期化
         _EnumThreadSubOfficeDialogBox = 1
@@ -637,14 +634,14 @@ Public MustInherit Class clsOfficeWindow
         wndClsName = Space(128)
         wndTitle = Space(516)
         'クラス名取得
-        wLen = NativeMethods.GetClassName(windowHandle, wndClsName, Len(wndClsName))
+        NativeMethods.GetClassName(windowHandle, wndClsName, Len(wndClsName))
 
 
         'クラス名の確認
         If wndClsName.Substring(0, InStr(wndClsName, vbNullChar) - 1) = "NUIDialog" Then
 
             'タイトル取得
-            wLen = NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
+            NativeMethods.GetWindowText(windowHandle, wndTitle, Len(wndTitle))
 
             ' NUIDialog windows with this placeholder title or with no title are not reported as
             ' dialogs.
@@ -661,7 +658,7 @@ Public MustInherit Class clsOfficeWindow
                 End If
             Next
             If Not isIgnoreTitle Then
-                lngPrm = windowHandle
+                foundHandle = windowHandle
                 _EnumThreadSubOfficeDialogBox = 0
             End If
         End If
@@ -675,7 +672,7 @@ Public MustInherit Class clsOfficeWindow
         Dim handle As IntPtr = NativeMethods.FindWindow(className, windowName)
         Dim processId As Integer
         If NativeMethods.IsWindowVisible(handle) Then
-            Dim nID As Integer = NativeMethods.GetWindowThreadProcessId(handle, processId)
+            NativeMethods.GetWindowThreadProcessId(handle, processId)
             If processId = parentProcessId Then
                 Return handle
             End If

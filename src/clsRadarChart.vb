@@ -120,9 +120,6 @@ Public Class clsRadarChart
         Dim linePen As New Pen(LineColor, 2)
         Dim fillPen As New Pen(LineColor, 2)
 
-        Dim font As Font = Control.DefaultFont
-        Dim brush2 As Brush = Brushes.Black
-
         '中心点
         Dim x0 As Integer = CInt(_Canvas.Width / 2)
         Dim y0 As Integer = CInt(_Canvas.Height / 2)

@@ -88,7 +88,6 @@ Public Class clsRegistryWOW64_64Key
         Dim wRegValue As Integer
         Dim regData As Byte()
         Dim gch As System.Runtime.InteropServices.GCHandle
-        Dim regDataPointer As IntPtr
         Dim regValue As String
         Dim keyOpened As Boolean = False
 
@@ -124,7 +123,6 @@ Public Class clsRegistryWOW64_64Key
                         ' Pinned so the array's address stays fixed while native code writes into
                         ' it.
                         gch = System.Runtime.InteropServices.GCHandle.Alloc(regData, Runtime.InteropServices.GCHandleType.Pinned)
-                        regDataPointer = CType(gch.AddrOfPinnedObject.ToInt32, IntPtr)
                         For i As Integer = 0 To regData.Length - 1
                             regData(i) = &H0
                         Next
@@ -137,7 +135,6 @@ Public Class clsRegistryWOW64_64Key
                                                                    regData.Length)
 
                         If resultCode = 0& Then
-                            regValue = Space(256)
                             ' The bytes are decoded as UTF-8 and cut at the first NUL. If none of
                             ' the 257 bytes is NUL, IndexOf returns -1 and Substring throws, which
                             ' the Catch turns into defaultValue.

@@ -7,8 +7,6 @@ Public Class dlgAnswer
     Protected _QuestList As ucAnswerQuest()
     Private _ActiveQuestIndex As Integer = 0
     Private _QuestCheckList As New Dictionary(Of Integer, ucPictureCheckboxPanel)
-    Private ucEQT As ucAnswerExamTitle = Nothing
-    Private ucEQH As ucAnswerExamHeader = Nothing
     Private ucEQ As ucAnswerExamQuest = Nothing
 
     Public Sub New(Optional isOneQuest As Boolean = False)
@@ -71,15 +69,15 @@ Public Class dlgAnswer
         ' The exam must hold at least one question, because the scroll below reads QuestList at
         ' _ActiveQuestIndex, so that index must be in range.
         ReDim Me._QuestList(Me._StartMenu.Exam.QuestList.Count - 1)
-        Dim initPointX As Integer = 2
+        Dim rowTop As Integer = 2
 
         Dim pointX As Integer = 6
         Dim headerNo As Integer = 1
         Dim t As Integer
         Dim maxIndex As Integer = Me._QuestList.Length - 1
-        Dim chekFirst As Boolean = True
+        Dim isDarkBand As Boolean = True
         Dim pointY As Integer = 2
-        Dim tanPanel As New Panel
+        Dim bandPanel As New Panel
 
         For i As Integer = 0 To maxIndex
             t = Me._StartMenu.Exam.QuestList(i).Task
@@ -88,50 +86,50 @@ Public Class dlgAnswer
             ' Task 1 starts a new project row, which gets its own colour band and header, and the
             ' following questions are laid out beside it.
             If t = 1 Then
-                tanPanel = New Panel
+                bandPanel = New Panel
                 Dim header As ucAnswerHeader = New ucAnswerHeader
                 ' Each band is one question high plus 1 pixel, matching the row step used for
-                ' initPointX below.
-                tanPanel.Size = New Size(Me.pnlQuestList.Width - 17, Me._QuestList(i).Height + 1)
-                tanPanel.Location = New Point(0, pointY)
+                ' rowTop below.
+                bandPanel.Size = New Size(Me.pnlQuestList.Width - 17, Me._QuestList(i).Height + 1)
+                bandPanel.Location = New Point(0, pointY)
                 pointY += Me._QuestList(i).Height + 1
 
                 ' Band colours alternate by project, starting with the darker blue for the first
                 ' project.
-                If chekFirst Then
-                    tanPanel.BackColor = Color.FromArgb(&H99, &HB7, &HE3)
+                If isDarkBand Then
+                    bandPanel.BackColor = Color.FromArgb(&H99, &HB7, &HE3)
                     header.BackColor = Color.FromArgb(&H99, &HB7, &HE3)
-                    chekFirst = False
+                    isDarkBand = False
                 Else
-                    tanPanel.BackColor = Color.FromArgb(&HC9, &HDB, &HF1)
+                    bandPanel.BackColor = Color.FromArgb(&HC9, &HDB, &HF1)
                     header.BackColor = Color.FromArgb(&HC9, &HDB, &HF1)
-                    chekFirst = True
+                    isDarkBand = True
                 End If
-                Me.pnlQuestList.Controls.Add(tanPanel)
+                Me.pnlQuestList.Controls.Add(bandPanel)
 
                 header.TabStop = False
                 header.setData(headerNo)
                 headerNo += 1
-                ' initPointX is used as the row's vertical position. The first row stays at 2, and
+                ' rowTop is used as the row's vertical position. The first row stays at 2, and
                 ' each later row moves down by question height plus 1.
                 If i <> 0 Then
-                    initPointX += Me._QuestList(i).Height + 1
+                    rowTop += Me._QuestList(i).Height + 1
                 End If
                 pointX = 6
-                header.Location = New Point(pointX, initPointX)
+                header.Location = New Point(pointX, rowTop)
 
                 Me.pnlQuestList.Controls.Add(header)
                 pointX += header.Width + 5
             End If
 
-            Me._QuestList(i).Location = New Point(pointX, initPointX)
+            Me._QuestList(i).Location = New Point(pointX, rowTop)
             Me._QuestList(i).SetData(i, Me._StartMenu.Exam.QuestList(i))
             pointX += Me._QuestList(i).Width + 5
             Me._QuestList(i).TabStop = False
             Me.pnlQuestList.Controls.Add(Me._QuestList(i))
             ' This is called after every add so the band stays behind the header and question
             ' controls that share its row.
-            tanPanel.SendToBack()
+            bandPanel.SendToBack()
             AddHandler Me._QuestList(i).UserCaseMouseUp, AddressOf Me.ucQuestCase_MouseUp
         Next
         ' The list scrolls 17 pixels per project, so project 3 scrolls to 34. This only lines up
@@ -277,11 +275,11 @@ Public Class dlgAnswer
         Call Me._MakeQuestPanel(Me.pnlExam, ucQuests.QuestIndex)
 
         ' Taskリストの生成
-        Dim qCateogryList As New clsExamQuestCategoryList()
-        qCateogryList.SetCategoryList(Me._StartMenu.Exam.QuestList(ucQuests.QuestIndex).ExamNo)
+        Dim questCategoryList As New clsExamQuestCategoryList()
+        questCategoryList.SetCategoryList(Me._StartMenu.Exam.QuestList(ucQuests.QuestIndex).ExamNo)
         ' The category number is looked up from the exam's category list by question number and
         ' passed on to the animation.
-        Dim t As Int16 = qCateogryList.GetCategory(Me._StartMenu.Exam.QuestList(ucQuests.QuestIndex).QuestNo, False).CategoryNo
+        Dim t As Int16 = questCategoryList.GetCategory(Me._StartMenu.Exam.QuestList(ucQuests.QuestIndex).QuestNo, False).CategoryNo
         Call Me.ucAnswer.PlayAnimation(Me._StartMenu.Exam.QuestList(ucQuests.QuestIndex).ExamNo, _
                                           Me._StartMenu.Exam.QuestList(ucQuests.QuestIndex).QuestNo, _
                                           t, _
@@ -350,12 +348,12 @@ Public Class dlgAnswer
     End Sub
 
     Private Sub dlgAnswer_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-        ' ChrW(8) is Backspace. These keys reach the form because KeyPreview is True.
-        If e.KeyChar = ChrW(8) Then
+        ' ControlChars.Back is Backspace. These keys reach the form because KeyPreview is True.
+        If e.KeyChar = ControlChars.Back Then
             If Me.pbpPrev.Visible Then
                 Call Me.pbpPrev_Click(Me.pbpPrev, EventArgs.Empty)
             End If
-        ElseIf e.KeyChar = ChrW(13) Then
+        ElseIf e.KeyChar = ControlChars.Cr Then
             ' Enter
             If Me.pbpNext.Visible Then
                 Call Me.pbpNext_Click(Me.pbpNext, EventArgs.Empty)

@@ -13,28 +13,28 @@ Public Class ucAnswerExamQuest
         _SetBackColor(viewIndex)
         ' One label per CRLF-separated line, stacked downward; each copies the hidden template
         ' label's size limits and font.
-        Dim words() As String = Split(examQuest.Text, vbCrLf)
+        Dim lines() As String = Split(examQuest.Text, vbCrLf)
         Dim h As Integer = 0
         lblQuestBase.Visible = False
         Dim y As Integer = lblQuestBase.Location.Y
-        For i As Integer = 0 To words.Length - 1
+        For i As Integer = 0 To lines.Length - 1
             Dim lbl As Label = New Label()
             lbl.AutoSize = lblQuestBase.AutoSize
             lbl.MaximumSize = lblQuestBase.MaximumSize
             lbl.Font = lblQuestBase.Font
             lbl.UseMnemonic = False
-            lbl.Text = words(i)
+            lbl.Text = lines(i)
             lbl.Location = New Point(lblQuestBase.Location.X, y)
 
             ' Extra 5 px above the first line and below the last; a single line gets both.
             If i = 0 Then
-                If words.Length <= 1 Then
+                If lines.Length <= 1 Then
                     lbl.Padding = New Padding(0, 5, 0, 5)
                 Else
                     lbl.Padding = New Padding(0, 5, 0, 0)
                 End If
             Else
-                If i = words.Length - 1 Then
+                If i = lines.Length - 1 Then
                     lbl.Padding = New Padding(0, 0, 0, 5)
                 Else
                     lbl.Padding = New Padding(0, 0, 0, 0)
@@ -43,19 +43,19 @@ Public Class ucAnswerExamQuest
 
             ' Leading full-width spaces become 10 px each. The 7-space test comes first so it is
             ' not taken as 3, and a line with four spaces matches 3 and keeps one space.
-            If words(i).Length >= 7 AndAlso words(i).Substring(0, 7) = "　　　　　　　" Then
+            If lines(i).Length >= 7 AndAlso lines(i).Substring(0, 7) = "　　　　　　　" Then
                 lbl.Padding = New Padding(70, lbl.Padding.Top, lbl.Padding.Right, lbl.Padding.Bottom)
-                lbl.Text = words(i).Substring(7)
+                lbl.Text = lines(i).Substring(7)
             Else
-                If words(i).Length >= 5 AndAlso words(i).Substring(0, 5) = "　　　　　" Then
+                If lines(i).Length >= 5 AndAlso lines(i).Substring(0, 5) = "　　　　　" Then
                     lbl.Padding = New Padding(50, lbl.Padding.Top, lbl.Padding.Right, lbl.Padding.Bottom)
-                    lbl.Text = words(i).Substring(5)
+                    lbl.Text = lines(i).Substring(5)
                 Else
-                    If words(i).Length >= 3 AndAlso words(i).Substring(0, 3) = "　　　" Then
+                    If lines(i).Length >= 3 AndAlso lines(i).Substring(0, 3) = "　　　" Then
                         lbl.Padding = New Padding(30, lbl.Padding.Top, lbl.Padding.Right, lbl.Padding.Bottom)
-                        lbl.Text = words(i).Substring(3)
+                        lbl.Text = lines(i).Substring(3)
                     Else
-                        lbl.Text = words(i)
+                        lbl.Text = lines(i)
                     End If
                 End If
             End If

@@ -280,9 +280,9 @@ Public Class velrovikExam
             _NowQuest.MakeExamFile(_StartMenu.StudyFolder.Path)
 
             _LastWriteTime = Nothing
-            Dim historyExamfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo))
-            If IO.File.Exists(historyExamfile) Then
-                _LastWriteTime = IO.File.GetLastWriteTime(historyExamfile)
+            Dim studyExamFile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo))
+            If IO.File.Exists(studyExamFile) Then
+                _LastWriteTime = IO.File.GetLastWriteTime(studyExamFile)
             End If
         Else
             ' On restore, every quest before the saved index counts as answered.
@@ -376,7 +376,7 @@ Public Class velrovikExam
         Me.lblExam.Text = _ClsQuestCategory.Text
 
         _QuestCurrentCnt = 0
-        Dim questZenbuNo As String = CStr(container.ExamQuest.ExamNo) & CStr(Me._QuestCategoryList.GetCategory(container.ExamQuest.QuestNo, False).CategoryNo)
+        Dim projectKey As String = CStr(container.ExamQuest.ExamNo) & CStr(Me._QuestCategoryList.GetCategory(container.ExamQuest.QuestNo, False).CategoryNo)
 
         For index = 1 To 7
 
@@ -424,8 +424,8 @@ Public Class velrovikExam
                 ' CategoryNo string matches the project's first task.
                 If Me._QuestContainerList.Count > (startNum + index - 1) Then
                     Dim cont = Me._QuestContainerList(startNum + index - 1)
-                    Dim questChekNo As String = CStr(cont.ExamQuest.ExamNo) & CStr(Me._QuestCategoryList.GetCategory(cont.ExamQuest.QuestNo, False).CategoryNo)
-                    If questChekNo = questZenbuNo AndAlso Me._QuestContainerList.Count >= (Me._QuestStartNum - container.ExamQuest.Task + index) + 1 Then
+                    Dim questProjectKey As String = CStr(cont.ExamQuest.ExamNo) & CStr(Me._QuestCategoryList.GetCategory(cont.ExamQuest.QuestNo, False).CategoryNo)
+                    If questProjectKey = projectKey AndAlso Me._QuestContainerList.Count >= (Me._QuestStartNum - container.ExamQuest.Task + index) + 1 Then
                         _QuestCurrentCnt += 1
                         Dim cont2 = Me._QuestContainerList(Me._QuestStartNum - container.ExamQuest.Task + index)
                         velrovikQuest.mark.Visible = cont2.ExamQuest.Mark
@@ -451,7 +451,7 @@ Public Class velrovikExam
                             End If
                         End If
                         velrovikQuest.Visible = True
-                        questZenbuNo = questChekNo
+                        projectKey = questProjectKey
                     Else
                         velrovikQuest.Visible = False
                     End If
@@ -796,15 +796,15 @@ Public Class velrovikExam
 
         Me._ClsQuestCategory = Me._QuestCategoryList.GetCategory(Me._NowQuest.QuestNo, False)
 
-        Dim historyExamfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo))
+        Dim studyExamFile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, clsMosBase.ExamFileName(Me._NowQuest.FileName, Me._NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo))
         Dim timerflg As Boolean = Me.ExamTime._Timer.IsRunning
-        If IO.File.Exists(historyExamfile) And Not IsNothing(Me._QuestStartTime) Then
-            Dim date1 = IO.File.GetLastWriteTime(historyExamfile)
+        If IO.File.Exists(studyExamFile) And Not IsNothing(Me._QuestStartTime) Then
+            Dim fileWriteTime = IO.File.GetLastWriteTime(studyExamFile)
 
             Dim backupFlg As Boolean = False
-            If Not IsNothing(_LastWriteTime) AndAlso Not Me._LastWriteTime = date1 Then
+            If Not IsNothing(_LastWriteTime) AndAlso Not Me._LastWriteTime = fileWriteTime Then
                 backupFlg = True
-                Me._LastWriteTime = date1
+                Me._LastWriteTime = fileWriteTime
 
             ElseIf IsNothing(_nextBackupTime) OrElse DateTime.Now > _nextBackupTime Then
                 backupFlg = True
@@ -823,7 +823,7 @@ Public Class velrovikExam
             End If
 
             Dim stopTime As Long = ExamTime._GetStopTime()
-            If DateTime.Now > date1 + New TimeSpan(0, 5, 0) + New TimeSpan(0, 0, CInt(stopTime)) And timerflg Then
+            If DateTime.Now > fileWriteTime + New TimeSpan(0, 5, 0) + New TimeSpan(0, 0, CInt(stopTime)) And timerflg Then
                 changed = True
             End If
         End If
@@ -961,9 +961,9 @@ Public Class velrovikExam
 
         If Not Me.IsReview Then
 
-            Dim bkupExamfile As String = clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo)
+            Dim projectFileName As String = clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo)
             Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
-            Dim backupfile As String = IO.Path.Combine(backupFolder, bkupExamfile)
+            Dim backupfile As String = IO.Path.Combine(backupFolder, projectFileName)
             If (IO.File.Exists(backupfile)) Then
                 _OfcApp.CloseFile()
                 ' IOエラー回避策
@@ -1556,13 +1556,13 @@ Public Class velrovikExam
         'すべてのタブを非アクティブに
         allActiveOff()
 
-        ' This local upt0 hides the form's upt0 field inside this method. PreTask is visible only
+        ' targetTab is the tab before the current one. PreTask is visible only
         ' when current exceeds start, so the tab number is at least 1. With start 7 and current 9
         ' it activates upt2, and the index becomes 8.
-        Dim upt0 As ucPictureTabPanel = DirectCast(Me.Controls("upt" & (Me._QuestCurrentNum - Me._QuestStartNum)), ucPictureTabPanel)
-        upt0.Active = True
-        upt0.BackColor = Color.White
-        upt0.pnlButtom.Visible = False
+        Dim targetTab As ucPictureTabPanel = DirectCast(Me.Controls("upt" & (Me._QuestCurrentNum - Me._QuestStartNum)), ucPictureTabPanel)
+        targetTab.Active = True
+        targetTab.BackColor = Color.White
+        targetTab.pnlButtom.Visible = False
 
 
         Me._QuestCurrentNum = Me._QuestCurrentNum - 1
@@ -1580,10 +1580,10 @@ Public Class velrovikExam
         ' The tab after the current one is current - start + 2. With start 7 and current 9 that is
         ' upt3, for index 10.
         Dim uptNo As Integer = Me._QuestCurrentNum - Me._QuestStartNum + 2
-        Dim upt0 As ucPictureTabPanel = DirectCast(Me.Controls("upt" & uptNo), ucPictureTabPanel)
-        upt0.Active = True
-        upt0.BackColor = Color.White
-        upt0.pnlButtom.Visible = False
+        Dim targetTab As ucPictureTabPanel = DirectCast(Me.Controls("upt" & uptNo), ucPictureTabPanel)
+        targetTab.Active = True
+        targetTab.BackColor = Color.White
+        targetTab.pnlButtom.Visible = False
 
         Me._QuestCurrentNum = Me._QuestCurrentNum + 1
 
@@ -1703,8 +1703,8 @@ Public Class velrovikExam
         pbpSaiten.ChangeHover()
 
         If _CanClose() Then
-            Dim hight As Integer = 20
-            Dim dlgResultQuestes As New dlgResultQuestes
+            Dim panelLeft As Integer = 20
+            Dim resultDialog As New dlgResultQuestes
             ' The loop runs from 0 to _QuestEndNum - _QuestStartNum inclusive, one pass per task.
             ' With start 7 and end 11 that is 5 tasks.
             For QuestNum = 0 To Me._QuestEndNum - Me._QuestStartNum
@@ -1713,42 +1713,42 @@ Public Class velrovikExam
                 _OfcApp.Enabled = False
                 ' In VB, + binds tighter than &, so this is "upt" & (QuestNum + 1); QuestNum 0
                 ' gives upt1.
-                Dim quest As ucPictureTabPanel = DirectCast(Me.Controls("upt" & QuestNum + 1), ucPictureTabPanel)
+                Dim taskTab As ucPictureTabPanel = DirectCast(Me.Controls("upt" & QuestNum + 1), ucPictureTabPanel)
 
-                Dim ucRQD = New ucResultQuestDialog
-                ucRQD.Location = New Point(hight, 36)
-                ucRQD.Label1.Text = String.Format("タスク（{0}）", QuestNum + 1)
-                ucRQD.picResult.SizeMode = PictureBoxSizeMode.StretchImage
-                quest.backPic.SizeMode = PictureBoxSizeMode.StretchImage
+                Dim resultPanel = New ucResultQuestDialog
+                resultPanel.Location = New Point(panelLeft, 36)
+                resultPanel.Label1.Text = String.Format("タスク（{0}）", QuestNum + 1)
+                resultPanel.picResult.SizeMode = PictureBoxSizeMode.StretchImage
+                taskTab.backPic.SizeMode = PictureBoxSizeMode.StretchImage
                 ' Both images default to the miss picture and are switched to the right picture
                 ' only when the result is Right. In review the review result is used; otherwise
                 ' the exam result is used.
-                ucRQD.picResult.Image = clsCommon.GetImageFromFile("btn_result_quest_case_miss.png")
-                quest.backPic.Image = clsCommon.GetImageFromFile("btn_result_quest_case_miss.png")
+                resultPanel.picResult.Image = clsCommon.GetImageFromFile("btn_result_quest_case_miss.png")
+                taskTab.backPic.Image = clsCommon.GetImageFromFile("btn_result_quest_case_miss.png")
                 If Me.IsReview Then
                     If cont.ExamQuest.ReviewResult = clsResult.ResultTypes.Right Then
-                        ucRQD.picResult.Image = clsCommon.GetImageFromFile("btn_result_quest_case_right.png")
-                        quest.backPic.Image = clsCommon.GetImageFromFile("btn_result_quest_case_right.png")
+                        resultPanel.picResult.Image = clsCommon.GetImageFromFile("btn_result_quest_case_right.png")
+                        taskTab.backPic.Image = clsCommon.GetImageFromFile("btn_result_quest_case_right.png")
                     End If
                 Else
                     If cont.ExamQuest.Result = clsResult.ResultTypes.Right Then
-                        ucRQD.picResult.Image = clsCommon.GetImageFromFile("btn_result_quest_case_right.png")
-                        quest.backPic.Image = clsCommon.GetImageFromFile("btn_result_quest_case_right.png")
+                        resultPanel.picResult.Image = clsCommon.GetImageFromFile("btn_result_quest_case_right.png")
+                        taskTab.backPic.Image = clsCommon.GetImageFromFile("btn_result_quest_case_right.png")
                     End If
                 End If
                 ' Each result panel starts one pixel left of the previous panel's right edge.
                 ' Starting at 20 with 100-pixel panels, five tasks sit at x = 20, 119, 218, 317
-                ' and 416, leaving hight at 515 and a dialog width of 552.
-                hight += ucRQD.Width - 1
+                ' and 416, leaving panelLeft at 515 and a dialog width of 552.
+                panelLeft += resultPanel.Width - 1
 
-                dlgResultQuestes.Controls.Add(ucRQD)
+                resultDialog.Controls.Add(resultPanel)
             Next
-            dlgResultQuestes.Width = hight + 37
-            dlgResultQuestes.Label1.Left = CInt((dlgResultQuestes.Width / 2) - (dlgResultQuestes.Label1.Width / 2)) - 8
-            dlgResultQuestes.Button1.Left = CInt((dlgResultQuestes.Width / 2) - (dlgResultQuestes.Button1.Width / 2)) - 8
-            dlgResultQuestes.TopMost = True
-            dlgResultQuestes.ShowDialog()
-            For Each ctlTmp As Control In dlgResultQuestes.Controls
+            resultDialog.Width = panelLeft + 37
+            resultDialog.Label1.Left = CInt((resultDialog.Width / 2) - (resultDialog.Label1.Width / 2)) - 8
+            resultDialog.Button1.Left = CInt((resultDialog.Width / 2) - (resultDialog.Button1.Width / 2)) - 8
+            resultDialog.TopMost = True
+            resultDialog.ShowDialog()
+            For Each ctlTmp As Control In resultDialog.Controls
                 If TypeOf ctlTmp Is ucResultQuestDialog Then
                     Dim rqdTmp = DirectCast(ctlTmp, ucResultQuestDialog)
                     If rqdTmp.picResult.Image IsNot Nothing Then
@@ -1757,7 +1757,7 @@ Public Class velrovikExam
                     End If
                 End If
             Next
-            dlgResultQuestes.Dispose()
+            resultDialog.Dispose()
             _setForegroundOfficeWindow()
 
         End If
@@ -1768,15 +1768,15 @@ Public Class velrovikExam
     End Sub
 
     Private Sub _moveUserFile()
-        Dim bkupExamfile As String = clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo)
-        Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, bkupExamfile)
+        Dim projectFileName As String = clsMosBase.ExamFileName(_NowQuest.FileName, _NowQuest.ExamNo, Me._ClsQuestCategory.CategoryNo)
+        Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, projectFileName)
 
         Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
         If Not IO.Directory.Exists(backupFolder) Then
             IO.Directory.CreateDirectory(backupFolder)
         End If
 
-        Dim backupfile As String = IO.Path.Combine(backupFolder, bkupExamfile)
+        Dim backupfile As String = IO.Path.Combine(backupFolder, projectFileName)
 
 
         If IO.File.Exists(backupfile) Then
@@ -1804,12 +1804,12 @@ Public Class velrovikExam
         If IO.Directory.Exists(backupFolder) Then
             ' Only exam numbers 1 to 5 and project numbers 1 to 7 are tried. A study copy that
             ' already exists is kept, and the backup is dropped either way.
-            For examNum As Integer = 1 To 5
-                For questNo = 1 To 7
-                    Dim bkupExamfile As String = clsMosBase.ExamFileName(Me._NowQuest.FileName, CShort(examNum), CShort(questNo))
+            For examNum As Integer = 1 To clsMosBase.ExamQty
+                For categoryNo = 1 To 7
+                    Dim projectFileName As String = clsMosBase.ExamFileName(Me._NowQuest.FileName, CShort(examNum), CShort(categoryNo))
 
-                    Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, bkupExamfile)
-                    Dim backupfile As String = IO.Path.Combine(backupFolder, bkupExamfile)
+                    Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, projectFileName)
+                    Dim backupfile As String = IO.Path.Combine(backupFolder, projectFileName)
                     If IO.File.Exists(backupfile) Then
                         If Not IO.File.Exists(examfile) Then
                             IO.File.Copy(backupfile, examfile)
@@ -1833,12 +1833,12 @@ Public Class velrovikExam
 
         ' Every study copy in the tried ranges is moved into the backup folder. After that, only
         ' the file for container index is copied back.
-        For examNum As Integer = 1 To 5
-            For questNo = 1 To 7
-                Dim bkupExamfile As String = clsMosBase.ExamFileName(Me._NowQuest.FileName, CShort(examNum), CShort(questNo))
+        For examNum As Integer = 1 To clsMosBase.ExamQty
+            For categoryNo = 1 To 7
+                Dim projectFileName As String = clsMosBase.ExamFileName(Me._NowQuest.FileName, CShort(examNum), CShort(categoryNo))
 
-                Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, bkupExamfile)
-                Dim backupfile As String = IO.Path.Combine(backupFolder, bkupExamfile)
+                Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, projectFileName)
+                Dim backupfile As String = IO.Path.Combine(backupFolder, projectFileName)
                 If IO.File.Exists(examfile) Then
                     If IO.File.Exists(backupfile) Then
                         ' IOエラー回避策
@@ -1860,12 +1860,12 @@ Public Class velrovikExam
         Dim container = Me._QuestContainerList(index)
         Dim categoryList As New clsExamQuestCategoryList
         categoryList.SetCategoryList(container.ExamQuest.ExamNo)
-        Dim bckexamfile As String = clsMosBase.ExamFileName(Me._NowQuest.FileName, container.ExamQuest.ExamNo, categoryList.GetCategory(container.ExamQuest.QuestNo, False).CategoryNo)
-        Dim exafile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, bckexamfile)
-        Dim bkcupfile As String = IO.Path.Combine(backupFolder, bckexamfile)
+        Dim currentProjectFileName As String = clsMosBase.ExamFileName(Me._NowQuest.FileName, container.ExamQuest.ExamNo, categoryList.GetCategory(container.ExamQuest.QuestNo, False).CategoryNo)
+        Dim currentStudyFile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, currentProjectFileName)
+        Dim currentBackupFile As String = IO.Path.Combine(backupFolder, currentProjectFileName)
 
-        If IO.File.Exists(bkcupfile) Then
-            IO.File.Copy(bkcupfile, exafile)
+        If IO.File.Exists(currentBackupFile) Then
+            IO.File.Copy(currentBackupFile, currentStudyFile)
         End If
 
     End Sub
@@ -1881,11 +1881,11 @@ Public Class velrovikExam
             IO.Directory.CreateDirectory(backupFolder)
         End If
 
-        For examNum As Integer = 1 To 5
-            For questNo = 1 To 7
-                Dim bkupExamfile As String = clsMosBase.ExamFileName(_NowQuest.FileName, CShort(examNum), CShort(questNo))
-                Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, bkupExamfile)
-                Dim backupfile As String = IO.Path.Combine(backupFolder, bkupExamfile)
+        For examNum As Integer = 1 To clsMosBase.ExamQty
+            For categoryNo = 1 To 7
+                Dim projectFileName As String = clsMosBase.ExamFileName(_NowQuest.FileName, CShort(examNum), CShort(categoryNo))
+                Dim examfile As String = IO.Path.Combine(_StartMenu.StudyFolder.Path, projectFileName)
+                Dim backupfile As String = IO.Path.Combine(backupFolder, projectFileName)
                 If IO.File.Exists(examfile) Then
                     If IO.File.Exists(backupfile) Then
                         ' IOエラー回避策
@@ -1926,12 +1926,12 @@ Public Class velrovikExam
 
     Private Sub _deleteAllFiles(path As String)
         Dim files() As String = IO.Directory.GetFiles(path, "*", IO.SearchOption.AllDirectories)
-        For Each filesPath In files
+        For Each filePath In files
             ' EndsWith is case-sensitive here, so .pdf and .doc files are kept while ".PDF" and
             ' ".docx" files are deleted.
-            If Not filesPath.EndsWith(".pdf") And Not filesPath.EndsWith(".doc") Then
+            If Not filePath.EndsWith(".pdf") And Not filePath.EndsWith(".doc") Then
                 ' IOエラー回避策
-                IO.File.Delete(filesPath)
+                IO.File.Delete(filePath)
             End If
         Next
     End Sub
@@ -1956,8 +1956,8 @@ Public Class velrovikExam
             Me._QuestCategoryList.SetCategoryList(container.ExamQuest.ExamNo)
             Dim category As clsExamQuestCategory = Me._QuestCategoryList.GetCategory(container.ExamQuest.QuestNo, False)
             Dim historyFile As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), clsMosBase.ExamReviewFileName(container.ExamQuest.ProjectNo, timeStr))
-            Dim bkupExamfile As String = clsMosBase.ExamFileName(container.ExamQuest.FileName, container.ExamQuest.ExamNo, category.CategoryNo)
-            Dim backupfile As String = IO.Path.Combine(backupFolder, bkupExamfile)
+            Dim projectFileName As String = clsMosBase.ExamFileName(container.ExamQuest.FileName, container.ExamQuest.ExamNo, category.CategoryNo)
+            Dim backupfile As String = IO.Path.Combine(backupFolder, projectFileName)
             ' An existing backup copy is never replaced by the history file.
             If IO.File.Exists(historyFile) AndAlso IO.File.Exists(historyFile) AndAlso Not IO.File.Exists(backupfile) Then
                 IO.File.Copy(historyFile, backupfile)

@@ -356,11 +356,11 @@ Public Class velrovikExamInstruction
         ' The index box gets the room below the title minus a 12-pixel margin, but never more than
         ' its content height, so short lists leave no empty space. lblIndexLine sits 1 pixel
         ' larger on each side and shows as its border.
-        Dim tmp_Height As Integer = Height - lblTitle.Bottom - 12
-        If pnlIndex.DisplayRectangle.Height < tmp_Height Then
-            tmp_Height = pnlIndex.DisplayRectangle.Height
+        Dim indexHeight As Integer = Height - lblTitle.Bottom - 12
+        If pnlIndex.DisplayRectangle.Height < indexHeight Then
+            indexHeight = pnlIndex.DisplayRectangle.Height
         End If
-        pnlIndex.Height = tmp_Height
+        pnlIndex.Height = indexHeight
         lblIndexLine.Size = New Size(pnlIndex.Width + 2, pnlIndex.Height + 2)
         lblIndexLine.Location = New Point(pnlIndex.Left - 1, pnlIndex.Top - 1)
 

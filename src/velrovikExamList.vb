@@ -22,7 +22,7 @@ Public Class velrovikExamList
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub velrovikExam_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+    Private Sub velrovikExamList_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         '表示位置を自動計算
         Dim rect As Rectangle = Screen.PrimaryScreen.WorkingArea
         ' Fills the primary screen's working area, which leaves the taskbar uncovered.
@@ -42,7 +42,7 @@ Public Class velrovikExamList
         ' Kept for the exit button, so SetData must run before the exit button is clicked.
         Me.velrovikExam = velrovikExam
         Dim top As Integer = 0
-        Dim No As Integer = 0
+        Dim projectCount As Integer = 0
         For i As Integer = 0 To questContainerList.Count - 1
             Dim ExamQuestCategoryList As New clsExamQuestCategoryList()
             'カテゴリーが返ってくる
@@ -52,7 +52,7 @@ Public Class velrovikExamList
             If IsNothing(ExamQuestCategory) = False Then
                 ' Counts section headers, so every question under a header gets that header's
                 ' number. It stays 0 for questions placed before the first header.
-                No = No + 1
+                projectCount = projectCount + 1
                 Dim ucExamListHeader As New ucExamListHeader()
                 ' top is the sum of the heights of the rows already placed, which stacks the rows
                 ' one under another.
@@ -67,7 +67,7 @@ Public Class velrovikExamList
             ucExamListQuest.Location = New Point(0, top)
             ucExamListQuest.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
             ucExamListQuest.Width = Me.pnlExamList.ClientSize.Width
-            ucExamListQuest.SetData(i, velrovikExam, questContainerList(i).ExamQuest, No)
+            ucExamListQuest.SetData(i, velrovikExam, questContainerList(i).ExamQuest, projectCount)
             top = top + ucExamListQuest.Height
             '最後の行
             If i = questContainerList.Count - 1 Then

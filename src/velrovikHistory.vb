@@ -86,21 +86,21 @@ Public Class velrovikHistory
                     pnl.Dock = DockStyle.Top
                     pnl.TabIndex = 0
 
-                    Dim Left As Label = New Label()
-                    Left.Location = New Point(0, 0)
-                    Left.Size = New Size(1, 34)
-                    Left.Anchor = AnchorStyles.Left
-                    Left.BackColor = Color.FromArgb(-7294222)
-                    Left.Visible = True
-                    pnl.Controls.Add(Left)
-                    Dim Right As Label = New Label()
+                    Dim leftBorder As Label = New Label()
+                    leftBorder.Location = New Point(0, 0)
+                    leftBorder.Size = New Size(1, 34)
+                    leftBorder.Anchor = AnchorStyles.Left
+                    leftBorder.BackColor = Color.FromArgb(-7294222)
+                    leftBorder.Visible = True
+                    pnl.Controls.Add(leftBorder)
+                    Dim rightBorder As Label = New Label()
                     ' x 1007 is the last pixel column of the 1008-wide list.
-                    Right.Location = New Point(1007, 0)
-                    Right.Size = New Size(1, 34)
-                    Right.BackColor = Color.FromArgb(-7294222)
-                    Right.BringToFront()
-                    Right.Visible = True
-                    pnl.Controls.Add(Right)
+                    rightBorder.Location = New Point(1007, 0)
+                    rightBorder.Size = New Size(1, 34)
+                    rightBorder.BackColor = Color.FromArgb(-7294222)
+                    rightBorder.BringToFront()
+                    rightBorder.Visible = True
+                    pnl.Controls.Add(rightBorder)
                     Dim ExamNo As Label = New Label()
                     ExamNo.Location = New Point(42, 9)
                     ExamNo.Size = New Size(136, 20)

@@ -20,7 +20,7 @@ Public Class velrovikPrintResult
 
     End Sub
 
-    Private Sub velrovikResult_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub velrovikPrintResult_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
 
         ' 開始フォーム
@@ -147,10 +147,10 @@ Public Class velrovikPrintResult
 
         '配置データ
         Dim i, j As Integer
-        Dim Layout() As Integer
+        Dim columnBottom() As Integer
         Dim PanelCount As Integer
         Dim LayoutPanel As Panel()
-        Dim ccc As Integer
+        Dim rowsPerColumn As Integer
 
 
         Dim objQuestList As New List(Of ucPrintResultQuest)
@@ -189,8 +189,8 @@ Public Class velrovikPrintResult
 
 
         '配置設定
-        ccc = 21
-        Layout = New Integer() {0, 0}
+        rowsPerColumn = 21
+        columnBottom = New Integer() {0, 0}
 
         LayoutPanel = {Me.pnlQuestList, Me.pnlQuestList2}
 
@@ -203,7 +203,7 @@ Public Class velrovikPrintResult
         For i = 0 To objQuestList.Count - 1
 
             '改行
-            If j > ccc Then
+            If j > rowsPerColumn Then
                 PanelCount = PanelCount + 1
                 j = 1
 
@@ -213,20 +213,20 @@ Public Class velrovikPrintResult
             End If
 
             '高さシフト
-            objQuestList(i).Location = New Point(0, Layout(PanelCount))
+            objQuestList(i).Location = New Point(0, columnBottom(PanelCount))
 
             '配置
             LayoutPanel(PanelCount).Controls.Add(objQuestList(i))
-            Layout(PanelCount) += objQuestList(i).Height
+            columnBottom(PanelCount) += objQuestList(i).Height
 
             j = j + 1
         Next
 
         '仕切り線移動
-        Me.Label15.Location = New Point(0, Layout(0))
+        Me.Label15.Location = New Point(0, columnBottom(0))
         Me.Label15.Visible = True
 
-        Me.Label20.Location = New Point(0, Layout(1))
+        Me.Label20.Location = New Point(0, columnBottom(1))
         Me.Label20.Visible = True
 
     End Sub

@@ -8,10 +8,6 @@ Imports System.Drawing.Printing
 Public Class velrovikResult
 
     Private _StartMenu As velrovikStartMenu
-    Private _InitRateWidth As Integer
-    Private _InitStandartListWidth As Integer
-    Private _InitRateHeight As Integer
-    Private _InitQuestListHeight As Integer
     Private LastWidth As Integer
     Private LastHeight As Integer
 
@@ -54,10 +50,6 @@ Public Class velrovikResult
         pcpUseTimeCount.SetImageFiles("bg_small_checkbox.png", "bg_small_checkbox_on.png")
         pcpUseResult.SetImageFiles("bg_small_checkbox.png", "bg_small_checkbox_on.png")
         pcpUseAnswer.SetImageFiles("bg_small_checkbox.png", "bg_small_checkbox_on.png")
-        _InitRateWidth = pnlRate.Width
-        _InitStandartListWidth = pnlStandardList.Width
-        _InitRateHeight = pnlRate.Height
-        _InitQuestListHeight = pnlQuestList.Height
         pnlQuestList.SyncMouseWheel(True)
 
     End Sub
@@ -199,20 +191,20 @@ Public Class velrovikResult
         categoryHeader = Nothing
         categoryCount = 0
         For qIdx As Integer = 0 To _StartMenu.Exam.QuestList.Count - 1
-            Dim cat As New clsExamQuestCategoryList
-            cat.SetCategoryList(_StartMenu.Exam.QuestList(qIdx).ExamNo)
+            Dim examCategoryList As New clsExamQuestCategoryList
+            examCategoryList.SetCategoryList(_StartMenu.Exam.QuestList(qIdx).ExamNo)
             ' When a category comes back for this quest, a new header goes directly above it.
             ' Following quests attach to that header until the next one. Quests before the first
             ' header have no category parent.
-            Dim catt As clsExamQuestCategory = cat.GetCategory(_StartMenu.Exam.QuestList(qIdx).QuestNo, True)
-            If Not IsNothing(catt) Then
+            Dim questCategory As clsExamQuestCategory = examCategoryList.GetCategory(_StartMenu.Exam.QuestList(qIdx).QuestNo, True)
+            If Not IsNothing(questCategory) Then
                 categoryCount += 1
                 categoryHeader = New ucResultQuestCategoryHeader
                 With categoryHeader
                     .Location = New Point(0, nextTop)
                     .Anchor = AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right
                     .Width = pnlQuestList.ClientSize.Width
-                    .SetData(qIdx, catt, categoryCount)
+                    .SetData(qIdx, questCategory, categoryCount)
                     nextTop += .Height
                     pnlQuestList.Controls.Add(categoryHeader)
                     categoryHeaderList.Add(categoryHeader)
@@ -221,7 +213,6 @@ Public Class velrovikResult
                     questHeaderExam.ChildReviewList.Add(.pcpReview)
                 End With
             End If
-            Dim quest As New clsExamQuestCategoryList
             Dim uc As New ucResultQuest
             With uc
                 .Location = New Point(0, nextTop)
@@ -350,7 +341,7 @@ Public Class velrovikResult
     ''' </summary>
     Private Sub pbpPrint_Click(sender As System.Object, e As System.EventArgs) Handles pbpPrint.Click
 
-        Dim clsPrint As New clsPrint
+        Dim printer As New clsPrint
 
         ' Printer availability is checked up front, so the PDF route is also blocked when no
         ' printer is set up.
@@ -377,7 +368,7 @@ Public Class velrovikResult
             ' Form.Opacity clamps values above 1 to 1, so 100 means fully opaque.
             velrovikPrintResult.Opacity = 100
             '    'Printing
-            clsPrint.PrintControl(velrovikPrintResult.pnlPrint)
+            printer.PrintControl(velrovikPrintResult.pnlPrint)
             velrovikPrintResult.Close()
         ElseIf (dlgInputName.DialogResult = DialogResult.No) Then
             '   pdfとして保存

@@ -11,13 +11,6 @@ Public Class velrovikStartMenu
     'ボタン選択状態
     Private _ExamNo As Short
 
-    '初期レイアウト
-    Private MenuLeftDefaultSize As Size
-    Private _InitMenuHeight As Integer    'メニュー全体コンテナの元サイズ
-    Private _InitTitleHeight As Integer   'タイトル部分の元サイズ
-    Private _InitExamHeight As Integer    '試験番号選択部分の元サイズ
-    Private _InitExamOptionHeight As Integer '試験オプション部分の元サイズ
-    Private _InitStartHeight As Integer   'スタートボタン部の元サイズ
     '画面遷移時に画面状態を保持する用
     Private _tmpWindowState As FormWindowState
 
@@ -96,13 +89,6 @@ Public Class velrovikStartMenu
         _ExamButtonList.Add(pcpExam04)
         _ExamButtonList.Add(pcpExam05)
         _ExamButtonList.Add(pcpExam06)
-
-        'レイアウト保持
-        _InitMenuHeight = pnlMenu.Height                'メニュー全体コンテナの元サイズ
-        _InitTitleHeight = pnlTitle.Height              'タイトル部分の元サイズ
-        _InitExamHeight = pnlExam.Height                '試験番号選択部分の元サイズ
-        _InitExamOptionHeight = pnlExamOption.Height    '試験オプション部分の元サイズ
-        _InitStartHeight = pnlStart.Height              'スタートボタン部の元サイズ
 
         'version位置はフォームの右上に配置
         lblVersion.Parent = picMenu
@@ -248,12 +234,12 @@ Public Class velrovikStartMenu
         If clsBackup.IsExist Then
             dlgMessage.ShowDialog("これまで操作したファイルを復元し、試験を再開します。" & vbCrLf & _
                 "《復元》ボタンをクリックしてください。", "復元", MessageBoxIcon.Information)
-            Dim Worklog As New clsBackup
+            Dim backup As New clsBackup
 
             '初期化
             Exam = Nothing
 
-            Exam = Worklog.ReadBackupXml
+            Exam = backup.ReadBackupXml
             If IsNothing(Exam) Or Not IO.Directory.Exists(StudyFolder.Path) Then
                 dlgMessage.ShowDialog("復元ファイルの読み込みに失敗しました。", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 clsBackup.DeleteBackupXml()
@@ -524,16 +510,16 @@ Public Class velrovikStartMenu
     '受渡ファイルフォルダクリア処理
     Private Sub _clearBackupDirectory()
         '問題集ファイル配置先フォルダ削除処理
-        Dim di As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath, "backup")
-        Dim sr As String
+        Dim backupFolder As String = IO.Path.Combine(clsMosBase.GetHistoryFolderPath, "backup")
+        Dim filePath As String
         ' The files are deleted first, and the folder is then removed together with its
         ' subfolders.
-        If IO.Directory.Exists(di) Then
-            Dim allFilePath As String() = IO.Directory.GetFiles(di, "*", IO.SearchOption.AllDirectories)
-            For Each sr In allFilePath
-                IO.File.Delete(sr)
+        If IO.Directory.Exists(backupFolder) Then
+            Dim allFilePath As String() = IO.Directory.GetFiles(backupFolder, "*", IO.SearchOption.AllDirectories)
+            For Each filePath In allFilePath
+                IO.File.Delete(filePath)
             Next
-            IO.Directory.Delete(di, True)
+            IO.Directory.Delete(backupFolder, True)
         End If
     End Sub
 
