@@ -10,8 +10,8 @@ Public Class Q1_05
         Try
             Dim xDoc As New Xml.XmlDocument
             Dim tbl As Xml.XmlNameTable = xDoc.NameTable
-            Dim xNamespase As New Xml.XmlNamespaceManager(tbl)
-            clsXml.AddNamespace(xNamespase)
+            Dim xNamespace As New Xml.XmlNamespaceManager(tbl)
+            clsXml.AddNamespace(xNamespace)
             Dim nodeList As Xml.XmlNodeList
             Dim xEle As Xml.XmlElement
             tempPath = clsExcelQuest.WriteExcelXML(_Excel.App)
@@ -20,15 +20,20 @@ Public Class Q1_05
                 xDoc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(tempPath, "userCustomization\customUI.xml")))
                 xEle = xDoc.DocumentElement
                 '
-                ' Checking the Customizations.xml file, Save As Command is added to the Quick Access Toolbar
+                ' Checking the customUI.xml part, Save As Command is added to the Quick Access Toolbar
                 '
                 nodeList = xEle.GetElementsByTagName("mso:documentControls")
+                Dim found As Boolean = False
                 For i As Integer = 0 To nodeList.Item(0).ChildNodes.Count - 1
-                    ' A missing idQ or visible attribute throws and counts as a failure. Values
+                    ' A missing visible attribute on the Save As control throws and counts as a failure. Values
                     ' are compared as exact strings.
-                    ret.AddResult(nodeList.Item(0).ChildNodes(0).Attributes("idQ").Value = "mso:FileSaveAs")
-                    ret.AddResult(nodeList.Item(0).ChildNodes(0).Attributes("visible").Value = "true")
+                    Dim child As Xml.XmlNode = nodeList.Item(0).ChildNodes(i)
+                    If child.Attributes IsNot Nothing AndAlso child.Attributes("idQ") IsNot Nothing AndAlso child.Attributes("idQ").Value = "mso:FileSaveAs" Then
+                        ret.AddResult(child.Attributes("visible").Value = "true")
+                        found = True
+                    End If
                 Next i
+                ret.AddResult(found)
             Else
                 ' Finally still deletes the temp folder before this return.
                 Return False

@@ -7,17 +7,13 @@ Public Class Q3_26
 
         Dim res As New clsResult
         Dim pathDir = ""
-        Dim bRet As Boolean
+        Dim scaleMatches As Boolean
 
         Try
 
             Dim objXmlDoc = New System.Xml.XmlDocument
-            Dim xmlNT = objXmlDoc.NameTable
-            Dim xmlNS = New System.Xml.XmlNamespaceManager(xmlNT)
 
-            clsXml.AddNamespace(xmlNS)
-
-            bRet = False
+            scaleMatches = False
 
             pathDir = clsExcelQuest.WriteExcelXML(_Excel.App)
 
@@ -30,14 +26,12 @@ Public Class Q3_26
             Dim objElement = objXmlDoc.DocumentElement
             Dim elementList As System.Xml.XmlNodeList = objElement.GetElementsByTagName("pageSetup")
 
-            For i = 0 To elementList.Item(0).ChildNodes.Count - 1
-                If elementList.Item(0).ChildNodes(i).Attributes("scale").Value = "95" Then
-                    bRet = True
-                Else
-                    bRet = False
-                End If
-                res.AddResult(bRet)
-            Next
+            If elementList.Item(0).Attributes("scale").Value = "95" Then
+                scaleMatches = True
+            Else
+                scaleMatches = False
+            End If
+            res.AddResult(scaleMatches)
 
         Catch ex As Exception
             ' A missing pageSetup element or scale attribute lands here as a single False.

@@ -13,8 +13,7 @@ Public Class Q4_37
             Dim sheetNumber As Integer = findSheetNumber("団体総合")
             If 0 < sheetNumber Then
 
-                Dim targetBook As Excel.Workbook = _Excel.App.ActiveWorkbook
-                Dim targetSheet As Excel.Worksheet = CType(_Excel.App.ActiveWorkbook, Excel.Workbook).Sheets(sheetNumber)
+                Dim targetSheet As Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets(sheetNumber)
 
                 ' Counting first lets the second pass assume there is a single chart.
                 Dim chartCounter As Integer = 0
@@ -38,8 +37,7 @@ Public Class Q4_37
                             Dim targetChart As Excel.Chart = CType(targetSheet.Shapes.Item(cnt).OLEFormat.Object, Excel.ChartObject).Chart
                             result.AddResult(targetChart.ChartType = Excel.XlChartType.xlColumnClustered)
                             ' Series formula and position are checked only when the chart
-                            ' plots by rows. By columns, only visibility and type are
-                            ' recorded.
+                            ' plots by rows. A chart plotted by columns fails.
                             If targetChart.PlotBy = Excel.XlRowCol.xlRows Then
                                 ' The first series must take its name from B4, categories from
                                 ' C3:H3 and values from C4:H4.
@@ -69,6 +67,8 @@ Public Class Q4_37
 
                                 End With
 
+                            Else
+                                result.AddResult(False)
                             End If
 
                         End If

@@ -526,9 +526,9 @@ Public MustInherit Class clsExcelQuest
 
         ' Strips everything up to the first colon of object1 only, such as an "Author:" prefix.
         ' object2 is compared whole after trimming.
-        Dim smithIndex As Integer = object1.IndexOf(":")
-        If smithIndex < 0 Then Return CompStr(object1.Trim(), object2.Trim())
-        Return CompStr(object1.Substring(smithIndex + 1).Trim(), object2.Trim())
+        Dim colonIndex As Integer = object1.IndexOf(":")
+        If colonIndex < 0 Then Return CompStr(object1.Trim(), object2.Trim())
+        Return CompStr(object1.Substring(colonIndex + 1).Trim(), object2.Trim())
 
     End Function
 
@@ -720,7 +720,7 @@ Public MustInherit Class clsExcelQuest
             clsXml.AddNamespace(nm)
             nm.AddNamespace("xl", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
             doc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(excelXmlPath, "xl\workbook.xml")))
-            Dim sheetNode As XmlNode = doc.SelectSingleNode(String.Format("/xl:workbook/xl:sheets/xl:sheet[@name='{0}']", sheetName), nm)
+            Dim sheetNode As XmlNode = doc.SelectSingleNode(String.Format("/xl:workbook/xl:sheets/xl:sheet[@name=concat('{0}', '')]", sheetName.Replace("'", "', ""'"", '")), nm)
 
             If Not IsNothing(sheetNode) Then
                 Dim relId As XmlAttribute = sheetNode.Attributes("r:id")

@@ -139,8 +139,8 @@ Public MustInherit Class clsOfficeQuest
     Public Shared Function TrimStr(ByVal value As String) As String
         ' Trims only the ends; inner characters stay. Example: "  'Total'" followed by CR LF
         ' becomes "Total".
-        Dim split As Char() = New Char() {ChrW(Keys.Return), ChrW(&HA), ChrW(Keys.Tab), ChrW(&HB), ChrW(Keys.Back), ChrW(&H7), ChrW(&H27), ChrW(&H22), ChrW(Keys.Space), ChrW(&H3000), Chr(-32409)}
-        TrimStr = value.Trim(split)
+        Dim trimChars As Char() = New Char() {ChrW(Keys.Return), ChrW(&HA), ChrW(Keys.Tab), ChrW(&HB), ChrW(Keys.Back), ChrW(&H7), ChrW(&H27), ChrW(&H22), ChrW(Keys.Space), ChrW(&H3000), Chr(-32409)}
+        TrimStr = value.Trim(trimChars)
     End Function
 
     ''' <summary>
@@ -446,8 +446,8 @@ Public MustInherit Class clsOfficeQuest
         ''' the same "tmp.xml". Each class restores only its own element name, "file" or
         ''' "directory".
         ''' </summary>
-        Private Shared ReadOnly _EscapeDirectoryName As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "tmp")
-        Private Shared ReadOnly _StatusFileName As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "tmp.xml")
+        Private Shared ReadOnly _EscapeDirectoryName As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "tmp")
+        Private Shared ReadOnly _StatusFileName As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "tmp.xml")
 
         ''' <summary>
         ''' ファイルを退避する
@@ -472,8 +472,8 @@ Public MustInherit Class clsOfficeQuest
                 ' The file of the same name prefixed with "~$" is escaped too. The recursive call
                 ' passes False so no "~$~$" name is tried. A prefixed file that is absent is still
                 ' recorded, so its restore only clears that path.
-                Dim tmpDirectoryName As String = System.IO.Path.Combine(fileInfo.DirectoryName, "~$" & fileInfo.Name)
-                Escape(tmpDirectoryName, isDeleteSourceFile, False)
+                Dim tmpFileName As String = System.IO.Path.Combine(fileInfo.DirectoryName, "~$" & fileInfo.Name)
+                Escape(tmpFileName, isDeleteSourceFile, False)
             End If
         End Sub
 
@@ -483,13 +483,11 @@ Public MustInherit Class clsOfficeQuest
         ''' <param name="sourceFileName">戻し先のファイルパス</param>
         ''' <remarks></remarks>
         Public Function Restore(Optional ByVal sourceFileName As String = Nothing) As Integer
-            Restore = 0
-
             ' Returns how many records were restored.
             Restore = _RemoveStatus(sourceFileName)
 
             If System.IO.Directory.Exists(_EscapeDirectoryName) Then
-                If System.IO.Directory.GetFiles(_EscapeDirectoryName).Length <= 0 Then
+                If System.IO.Directory.GetFileSystemEntries(_EscapeDirectoryName).Length <= 0 Then
                     Try
                         System.IO.Directory.Delete(_EscapeDirectoryName, True)
                     Catch ex As Exception
@@ -501,7 +499,7 @@ Public MustInherit Class clsOfficeQuest
 
         ''' <summary>
         ''' The record is appended before the move but saved after it. If the move throws, the save
-        ''' is skipped and the error swallowed, so nothing is recorded.
+        ''' is skipped and the error is passed to the caller, so nothing is recorded.
         ''' </summary>
         Private Sub _AddStatus(ByVal sourceFileName As String, ByVal destFileName As String, ByVal isDeleteSourceFile As Boolean)
             Try
@@ -515,13 +513,20 @@ Public MustInherit Class clsOfficeQuest
 
                 _EscapeFile(sourceFileName, destFileName, isDeleteSourceFile)
 
-                xmlDocument.Save(_StatusFileName)
+                Try
+                    xmlDocument.Save(_StatusFileName)
+                Catch
+                    If isDeleteSourceFile AndAlso System.IO.File.Exists(destFileName) AndAlso Not System.IO.File.Exists(sourceFileName) Then
+                        clsCommon.MoveFile(destFileName, sourceFileName)
+                    End If
+                    Throw
+                End Try
 
                 xmlItemNode = Nothing
                 xmlRootNode = Nothing
                 xmlDocument = Nothing
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 
@@ -540,9 +545,12 @@ Public MustInherit Class clsOfficeQuest
                             ' Nothing restores every file record. A path restores only records
                             ' whose source is that exact string.
                             If (IsNothing(sourceFileName)) OrElse (xmlItemNode.Attributes("source").Value = sourceFileName) Then
-                                _RestoreFile(xmlItemNode.Attributes("source").Value, xmlItemNode.Attributes("dest").Value)
-                                xmlRootNode.RemoveChild(xmlItemNode)
-                                ret = ret + 1
+                                Try
+                                    _RestoreFile(xmlItemNode.Attributes("source").Value, xmlItemNode.Attributes("dest").Value)
+                                    xmlRootNode.RemoveChild(xmlItemNode)
+                                    ret = ret + 1
+                                Catch ex As Exception
+                                End Try
                             End If
                         End If
                     End If
@@ -589,7 +597,7 @@ Public MustInherit Class clsOfficeQuest
                     clsCommon.MoveFile(destFileName, sourceFileName)
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 
@@ -597,8 +605,8 @@ Public MustInherit Class clsOfficeQuest
 
     Public Class EscapeDirectory
 
-        Private Shared ReadOnly _EscapeDirectoryName As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "tmp")
-        Private Shared ReadOnly _StatusFileName As String = System.IO.Path.Combine(clsMosBase.GetHistoyFolderPath(), "tmp.xml")
+        Private Shared ReadOnly _EscapeDirectoryName As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "tmp")
+        Private Shared ReadOnly _StatusFileName As String = System.IO.Path.Combine(clsMosBase.GetHistoryFolderPath(), "tmp.xml")
 
         ''' <summary>
         ''' ディレクトリを退避する
@@ -607,10 +615,10 @@ Public MustInherit Class clsOfficeQuest
         ''' <param name="isDeleteSourceFile">元のディレクトリを削除する場合trueを指定</param>
         ''' <remarks></remarks>
         Public Sub Escape(ByVal escapeDirectoryName As String, Optional ByVal isDeleteSourceFile As Boolean = True)
-            Dim fileInfo As New System.IO.DirectoryInfo(escapeDirectoryName)
+            Dim dirInfo As New System.IO.DirectoryInfo(escapeDirectoryName)
             ' Only the folder name is kept, so two folders with the same name share one backup
             ' location.
-            Dim destDirectoryName As String = System.IO.Path.Combine(_EscapeDirectoryName, fileInfo.Name)
+            Dim destDirectoryName As String = System.IO.Path.Combine(_EscapeDirectoryName, dirInfo.Name)
 
             If (Not System.IO.Directory.Exists(_EscapeDirectoryName)) Then
                 System.IO.Directory.CreateDirectory(_EscapeDirectoryName)
@@ -625,12 +633,10 @@ Public MustInherit Class clsOfficeQuest
         ''' <param name="sourceDirectoryName">戻し先のディレクトリパス</param>
         ''' <remarks></remarks>
         Public Function Restore(Optional ByVal sourceDirectoryName As String = Nothing) As Integer
-            Restore = 0
-
             Restore = _RemoveStatus(sourceDirectoryName)
 
             If System.IO.Directory.Exists(_EscapeDirectoryName) Then
-                If System.IO.Directory.GetFiles(_EscapeDirectoryName).Length <= 0 Then
+                If System.IO.Directory.GetFileSystemEntries(_EscapeDirectoryName).Length <= 0 Then
                     Try
                         System.IO.Directory.Delete(_EscapeDirectoryName, True)
                     Catch ex As Exception
@@ -659,13 +665,20 @@ Public MustInherit Class clsOfficeQuest
 
                 _EscapeDirectory(sourceDirectoryName, destDirectoryName, isDeleteSourceFile)
 
-                xmlDocument.Save(_StatusFileName)
+                Try
+                    xmlDocument.Save(_StatusFileName)
+                Catch
+                    If isDeleteSourceFile AndAlso exist = "1" AndAlso System.IO.Directory.Exists(destDirectoryName) AndAlso Not System.IO.Directory.Exists(sourceDirectoryName) Then
+                        System.IO.Directory.Move(destDirectoryName, sourceDirectoryName)
+                    End If
+                    Throw
+                End Try
 
                 xmlItemNode = Nothing
                 xmlRootNode = Nothing
                 xmlDocument = Nothing
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 

@@ -41,13 +41,19 @@ Public Class clsRadarChart
     ''' ラージサムネイルの使用
     ''' </summary>
     ''' <remarks></remarks>
-    Public IsLergeThumbnail As Boolean = False
+    Public IsLargeThumbnail As Boolean = False
 
     ''' <summary>
     ''' キャンパス
     ''' </summary>
     ''' <remarks></remarks>
     Protected _Canvas As PictureBox
+
+    ''' <summary>
+    ''' 描画済みビットマップ
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private _ChartImage As Bitmap
 
     ''' <summary>
     ''' 座標半径
@@ -64,7 +70,7 @@ Public Class clsRadarChart
     ''' Largeサムネイル
     ''' </summary>
     ''' <remarks></remarks>
-    Protected _ThumbnailLergeImageList() As Image
+    Protected _ThumbnailLargeImageList() As Image
 
 #Region "コンストラクタ"
 
@@ -78,11 +84,11 @@ Public Class clsRadarChart
         ' ReDim with upper bound 7 gives eight slots, filled from img_standard1 to img_standard8;
         ' a missing file leaves its slot Nothing.
         ReDim _ThumbnailImageList(7)
-        ReDim _ThumbnailLergeImageList(7)
+        ReDim _ThumbnailLargeImageList(7)
 
         For i As Integer = 0 To _ThumbnailImageList.Length - 1
             _ThumbnailImageList(i) = clsCommon.GetImageFromFile(String.Format("img_standard{0}.png", i + 1))
-            _ThumbnailLergeImageList(i) = clsCommon.GetImageFromFile(String.Format("img_standard{0}_large.png", i + 1))
+            _ThumbnailLargeImageList(i) = clsCommon.GetImageFromFile(String.Format("img_standard{0}_large.png", i + 1))
         Next
 
     End Sub
@@ -98,7 +104,10 @@ Public Class clsRadarChart
     Public Sub WriteChart(ByVal rateList As Integer())
 
         ' A new bitmap of the canvas size is made on every call.
-        _Canvas.Image = New Bitmap(_Canvas.Width, _Canvas.Height)
+        Dim oldImage As Bitmap = _ChartImage
+        _ChartImage = New Bitmap(_Canvas.Width, _Canvas.Height)
+        _Canvas.Image = _ChartImage
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim g As Graphics = Graphics.FromImage(_Canvas.Image)
         g.SmoothingMode = SmoothingMode.AntiAlias
 
@@ -111,9 +120,6 @@ Public Class clsRadarChart
         Dim linePen As New Pen(LineColor, 2)
         Dim fillPen As New Pen(LineColor, 2)
 
-        Dim font As Font = Control.DefaultFont
-        Dim brush2 As Brush = Brushes.Black
-
         '中心点
         Dim x0 As Integer = CInt(_Canvas.Width / 2)
         Dim y0 As Integer = CInt(_Canvas.Height / 2)
@@ -123,8 +129,8 @@ Public Class clsRadarChart
 
         'サムネイル選定
         Dim thumbnailList As Image()
-        If IsLergeThumbnail Then
-            thumbnailList = _ThumbnailLergeImageList
+        If IsLargeThumbnail Then
+            thumbnailList = _ThumbnailLargeImageList
         Else
             thumbnailList = _ThumbnailImageList
         End If

@@ -30,7 +30,7 @@ Public Class clsRegistryWOW64_64Key
                                                  0&, _
                                                  &H13F, _
                                                  Nothing, _
-                                                 resultCode, _
+                                                 handleKey, _
                                                  0&)
 
         ' Zero is the API success code. On any other result nothing is written, no handle is
@@ -88,8 +88,8 @@ Public Class clsRegistryWOW64_64Key
         Dim wRegValue As Integer
         Dim regData As Byte()
         Dim gch As System.Runtime.InteropServices.GCHandle
-        Dim regDataPointer As IntPtr
         Dim regValue As String
+        Dim keyOpened As Boolean = False
 
         Try
             resultCode = NativeMethods.RegOpenKeyEx(hKey, _
@@ -99,6 +99,7 @@ Public Class clsRegistryWOW64_64Key
                                                    handleKey)
 
             If resultCode = 0& Then
+                keyOpened = True
                 Select Case regType
                     Case NativeMethods.RegTypeConstants.REG_DWORD
                         wRegValue = 0
@@ -122,7 +123,6 @@ Public Class clsRegistryWOW64_64Key
                         ' Pinned so the array's address stays fixed while native code writes into
                         ' it.
                         gch = System.Runtime.InteropServices.GCHandle.Alloc(regData, Runtime.InteropServices.GCHandleType.Pinned)
-                        regDataPointer = CType(gch.AddrOfPinnedObject.ToInt32, IntPtr)
                         For i As Integer = 0 To regData.Length - 1
                             regData(i) = &H0
                         Next
@@ -135,7 +135,6 @@ Public Class clsRegistryWOW64_64Key
                                                                    regData.Length)
 
                         If resultCode = 0& Then
-                            regValue = Space(256)
                             ' The bytes are decoded as UTF-8 and cut at the first NUL. If none of
                             ' the 257 bytes is NUL, IndexOf returns -1 and Substring throws, which
                             ' the Catch turns into defaultValue.
@@ -143,12 +142,17 @@ Public Class clsRegistryWOW64_64Key
                             value = regValue.Substring(0, regValue.IndexOf(ControlChars.NullChar))
                         End If
                 End Select
-
-                resultCode = NativeMethods.RegCloseKey(handleKey)
             End If
 
         Catch ex As Exception
             value = defaultValue
+        Finally
+            If gch.IsAllocated Then
+                gch.Free()
+            End If
+            If keyOpened Then
+                resultCode = NativeMethods.RegCloseKey(handleKey)
+            End If
         End Try
 
         Return value

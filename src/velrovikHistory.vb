@@ -47,7 +47,12 @@ Public Class velrovikHistory
         Me._Data = New clsHistory()
         Me._Data.ReadListXml()
 
+        Dim oldControls(Me.pnlResultList.Controls.Count - 1) As Control
+        Me.pnlResultList.Controls.CopyTo(oldControls, 0)
         Me.pnlResultList.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
 
         Dim intIndex As Integer
 
@@ -81,21 +86,21 @@ Public Class velrovikHistory
                     pnl.Dock = DockStyle.Top
                     pnl.TabIndex = 0
 
-                    Dim Left As Label = New Label()
-                    Left.Location = New Point(0, 0)
-                    Left.Size = New Size(1, 34)
-                    Left.Anchor = AnchorStyles.Left
-                    Left.BackColor = Color.FromArgb(-7294222)
-                    Left.Visible = True
-                    pnl.Controls.Add(Left)
-                    Dim Right As Label = New Label()
+                    Dim leftBorder As Label = New Label()
+                    leftBorder.Location = New Point(0, 0)
+                    leftBorder.Size = New Size(1, 34)
+                    leftBorder.Anchor = AnchorStyles.Left
+                    leftBorder.BackColor = Color.FromArgb(-7294222)
+                    leftBorder.Visible = True
+                    pnl.Controls.Add(leftBorder)
+                    Dim rightBorder As Label = New Label()
                     ' x 1007 is the last pixel column of the 1008-wide list.
-                    Right.Location = New Point(1007, 0)
-                    Right.Size = New Size(1, 34)
-                    Right.BackColor = Color.FromArgb(-7294222)
-                    Right.BringToFront()
-                    Right.Visible = True
-                    pnl.Controls.Add(Right)
+                    rightBorder.Location = New Point(1007, 0)
+                    rightBorder.Size = New Size(1, 34)
+                    rightBorder.BackColor = Color.FromArgb(-7294222)
+                    rightBorder.BringToFront()
+                    rightBorder.Visible = True
+                    pnl.Controls.Add(rightBorder)
                     Dim ExamNo As Label = New Label()
                     ExamNo.Location = New Point(42, 9)
                     ExamNo.Size = New Size(136, 20)
@@ -159,19 +164,18 @@ Public Class velrovikHistory
     End Sub
 
     ''' <summary>
-    ''' iva-2353 add
     ''' Backup directoryを削除する
     ''' </summary>
     Private Sub _clearBackupDirectory()
-        Dim dirTarget As String = Path.Combine(clsMosBase.GetHistoyFolderPath(), "backup")
+        Dim dirTarget As String = Path.Combine(clsMosBase.GetHistoryFolderPath(), "backup")
         If Directory.Exists(dirTarget) Then
-            ' Files are removed first because a non-recursive Directory.Delete needs an empty
-            ' directory.
+            ' Files are removed first, then the directory is deleted together with its emptied
+            ' subfolders.
             Dim files = Directory.GetFiles(dirTarget, "*", SearchOption.AllDirectories)
             For Each strFile In files
                 File.Delete(strFile)
             Next
-            Directory.Delete(dirTarget)
+            Directory.Delete(dirTarget, True)
         End If
 
     End Sub
