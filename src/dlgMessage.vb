@@ -13,8 +13,8 @@ Public Class dlgMessage
         Dim btns() As Button = {_GetNewButton(buttonText, DialogResult.OK)}
         ' Buttons from an earlier call on the same instance are disposed and cleared first, so
         ' they neither stay in the footer nor pile up.
-        For Each oldButton As Control In pnlFooter.Controls.OfType(Of Control).ToArray()
-            oldButton.Dispose()
+        For i As Integer = pnlFooter.Controls.Count - 1 To 0 Step -1
+            pnlFooter.Controls(i).Dispose()
         Next
         pnlFooter.Controls.Clear()
         pnlFooter.Controls.AddRange(btns)
@@ -51,8 +51,8 @@ Public Class dlgMessage
             Case Else
                 btns = {_GetNewButton("OK", DialogResult.OK)}
         End Select
-        For Each oldButton As Control In pnlFooter.Controls.OfType(Of Control).ToArray()
-            oldButton.Dispose()
+        For i As Integer = pnlFooter.Controls.Count - 1 To 0 Step -1
+            pnlFooter.Controls(i).Dispose()
         Next
         pnlFooter.Controls.Clear()
         pnlFooter.Controls.AddRange(btns)

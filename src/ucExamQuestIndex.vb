@@ -39,7 +39,7 @@ Public Class ucExamQuestIndex
 
     Private _LinkControl As Control = Nothing
     Private _ExamQuest As clsExamQuest
-    Private _OwnedFonts As New System.Collections.Generic.List(Of Font)
+    Private _OwnedFonts As New List(Of Font)
 
 
     Public Sub New()

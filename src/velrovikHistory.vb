@@ -47,12 +47,10 @@ Public Class velrovikHistory
         Me._Data = New clsHistory()
         Me._Data.ReadListXml()
 
-        Dim oldControls(Me.pnlResultList.Controls.Count - 1) As Control
-        Me.pnlResultList.Controls.CopyTo(oldControls, 0)
-        Me.pnlResultList.Controls.Clear()
-        For Each oldControl As Control In oldControls
-            oldControl.Dispose()
+        For i As Integer = Me.pnlResultList.Controls.Count - 1 To 0 Step -1
+            Me.pnlResultList.Controls(i).Dispose()
         Next
+        Me.pnlResultList.Controls.Clear()
 
         Dim intIndex As Integer
 
