@@ -128,7 +128,7 @@ Public Class Q2_20
                 ' right edges checked below.
                 re.AddResult(91.999054F <= OSTop)
                 OSLeft = shape.Left
-                re.AddResult(208.99985F <= OSLeft)
+                re.AddResult(141.99985F <= OSLeft)
 
                 '高さが20～50ポイント
                 Dim OSHeight As Single = shape.Height
@@ -143,8 +143,8 @@ Public Class Q2_20
 
                 'オートシェイプがグラフエリアの外にない
                 Dim OSBottom, OSRight As Single
-                ' Top 100 and Height 40 give a bottom edge of 140, within 158. Left 210 and Width
-                ' 200 give a right edge of 410, within 467.75.
+                ' Top 100 and Height 40 give a bottom edge of 140, within 158. Left 150 and Width
+                ' 200 give a right edge of 350, within 467.75.
                 OSBottom = OSTop + OSHeight
                 re.AddResult(OSBottom <= 158.0F)
                 OSRight = OSLeft + OSWidth

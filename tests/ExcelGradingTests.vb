@@ -179,6 +179,28 @@ Public Class ExcelGradingTests
         Assert.NotEqual(clsResult.ResultTypes.Right, _Grade(2, 11, AddressOf _Untouched))
     End Sub
 
+    ''' <summary>Q2_20 takes the callout placed 150 points right and 100 down from the chart's corner.</summary>
+    <Fact>
+    Public Sub Q2_20_CalloutPlacement()
+        Dim callout = Sub(book As Excel.Workbook)
+                          Dim sheet As Excel.Worksheet = book.Sheets(1)
+                          sheet.ChartObjects.Count = 1
+                          Dim chart As Excel.Chart = sheet.ChartObjects(1).Chart
+                          chart.Shapes.Count = 1
+                          With chart.Shapes.Item(1)
+                              .AutoShapeType = Microsoft.Office.Core.MsoAutoShapeType.msoShapeRectangularCallout
+                              .TextFrame2.TextRange.Text = "人気第1位"
+                              .Left = 150
+                              .Top = 100
+                              .Width = 200
+                              .Height = 40
+                          End With
+                      End Sub
+
+        Assert.Equal(clsResult.ResultTypes.Right, _Grade(2, 20, callout))
+        Assert.NotEqual(clsResult.ResultTypes.Right, _Grade(2, 20, AddressOf _Untouched))
+    End Sub
+
     Private Shared Sub _Table(book As Excel.Workbook)
         Dim sheet As Excel.Worksheet = book.Sheets(1)
         sheet.ListObjects.Count = 1
