@@ -200,11 +200,19 @@ Friend NotInheritable Class NativeMethods
     End Function
 
     <DllImport("advapi32.dll", CharSet:=CharSet.Unicode)>
+    Public Shared Function RegSetValueEx(ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As RegTypeConstants, ByRef lpData As Integer, ByVal cbData As Integer) As Integer
+    End Function
+
+    <DllImport("advapi32.dll", CharSet:=CharSet.Unicode)>
     Public Shared Function RegOpenKeyEx(ByVal hKey As HKeyConstants, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As IntPtr) As Integer
     End Function
 
     <DllImport("advapi32.dll", CharSet:=CharSet.Unicode)>
     Public Shared Function RegQueryValueEx(ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As RegTypeConstants, ByRef lpData As Integer, ByRef lpcbData As Integer) As Integer
+    End Function
+
+    <DllImport("advapi32.dll", CharSet:=CharSet.Unicode)>
+    Public Shared Function RegQueryValueEx(ByVal hKey As IntPtr, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As RegTypeConstants, ByVal lpData As IntPtr, ByRef lpcbData As Integer) As Integer
     End Function
 
     <DllImport("advapi32.dll")>

@@ -43,7 +43,7 @@ Public Class clsRegistryWOW64_64Key
                                                             valName, _
                                                             0&, _
                                                             NativeMethods.RegTypeConstants.REG_DWORD, _
-                                                            CType(wRegValue, String), _
+                                                            wRegValue, _
                                                             Len(wRegValue))
 
                     If resultCode = 0& Then
@@ -131,14 +131,14 @@ Public Class clsRegistryWOW64_64Key
                                                                    valName, _
                                                                    0&, _
                                                                    NativeMethods.RegTypeConstants.REG_SZ, _
-                                                                   gch.AddrOfPinnedObject.ToInt32, _
+                                                                   gch.AddrOfPinnedObject, _
                                                                    regData.Length)
 
                         If resultCode = 0& Then
-                            ' The bytes are decoded as UTF-8 and cut at the first NUL. If none of
-                            ' the 257 bytes is NUL, IndexOf returns -1 and Substring throws, which
+                            ' The bytes are decoded as UTF-16 and cut at the first NUL. If none of
+                            ' the 128 characters is NUL, IndexOf returns -1 and Substring throws, which
                             ' the Catch turns into defaultValue.
-                            regValue = Encoding.UTF8.GetString(regData)
+                            regValue = Encoding.Unicode.GetString(regData)
                             value = regValue.Substring(0, regValue.IndexOf(ControlChars.NullChar))
                         End If
                 End Select
