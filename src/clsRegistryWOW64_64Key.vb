@@ -135,9 +135,9 @@ Public Class clsRegistryWOW64_64Key
                                                                    regData.Length)
 
                         If resultCode = 0& Then
-                            ' The bytes are decoded as UTF-16 and cut at the first NUL. If none of
-                            ' the 128 characters is NUL, IndexOf returns -1 and Substring throws, which
-                            ' the Catch turns into defaultValue.
+                            ' The bytes are decoded as UTF-16 and cut at the first NUL. If the buffer
+                            ' holds no NUL, IndexOf returns -1 and Substring throws, which the Catch
+                            ' turns into defaultValue.
                             regValue = Encoding.Unicode.GetString(regData)
                             value = regValue.Substring(0, regValue.IndexOf(ControlChars.NullChar))
                         End If
